@@ -1,0 +1,6 @@
+Imports ASBaseLibrary
+
+Partial Public Class TalvedexRoofAntiSag
+    Inherits RoofAntiSagBase1
+
+End Class
