@@ -13,6 +13,7 @@ Public Module Program
         Public ReadOnly Objects As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         Public ReadOnly UI As New AstUI
         Public ReadOnly Settings As New List(Of String())
+        Public ReadOnly PageEdits As New List(Of String())
     End Class
 
     Function Main(args() As String) As Integer
@@ -51,7 +52,8 @@ Public Module Program
     End Function
 
     ''' <summary>Reads a model file: `rule Name`, `beam id "class" "section" x1 y1 z1 x2 y2 z2`, the user's picks in order
-    ''' (`pick id [start|end]`, `picks id id ...`, `pick -` for none) and `set Property Value` lines.</summary>
+    ''' (`pick id [start|end]`, `picks id id ...`, `pick -` for none), `set Property Value` lines and, after the insert,
+    ''' the user's edits in the joint dialog (`page n ControlName value`, n counted from 1).</summary>
     Public Function LoadModel(path As String) As Model
         Dim m As New Model
         For Each line As String In File.ReadAllLines(path)
@@ -76,6 +78,7 @@ Public Module Program
                     Next
                     m.UI.AddPick(arr)
                 Case "set" : m.Settings.Add({t(1), String.Join(" ", t, 2, t.Length - 2)})
+                Case "page" : m.PageEdits.Add({t(1), t(2), String.Join(" ", t, 3, t.Length - 3)})
                 Case Else : Throw New InvalidDataException("unknown model line: " & line)
             End Select
         Next
@@ -91,8 +94,29 @@ Public Module Program
             CallByName(rule, s(0), CallType.Let, s(1))
         Next
         rule.CreateObjects()
+        If m.PageEdits.Count > 0 Then
+            Dim pages As New RulePageArray
+            rule.GetUserPages(pages, New PropertySheetData)
+            For Each edit As String() In m.PageEdits
+                EditControl(CType(pages.Item(CInt(edit(0)) - 1), Control).Controls.Find(edit(1), True)(0), edit(2))
+            Next
+        End If
         Return rule
     End Function
+
+    ''' <summary>Changes a page control's value as the user would; the control raises its change event.</summary>
+    Public Sub EditControl(ctl As Object, value As String)
+        Select Case TypeName(ctl)
+            Case "AxAstCheckBoxControl" : ctl.Value = CBool(value)
+            Case "AxAstUnitControl" : ctl.DoubleValue = Val(value)
+            Case "AxAstComboTableControl" : ctl.stringKey = value
+            Case "AxAstComboProfile"
+                ctl.CurrentClass = value.Split("|"c)(0)
+                ctl.CurrentSection = value.Split("|"c)(1)
+            Case "NumericUpDown" : ctl.Value = CDec(value)
+            Case Else : ctl.Levels = value
+        End Select
+    End Sub
 
     Public Function CreateRule(ruleName As String) As Object
         GC.KeepAlive(GetType(ObleRa.TalvedexLatticeBeam))

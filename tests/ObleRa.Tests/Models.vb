@@ -1,0 +1,26 @@
+Imports System.IO
+
+''' <summary>Runs the sample models through the example host, as a user would.</summary>
+Friend Module Models
+    Private ReadOnly ModelDir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "examples", "models")
+
+    ''' <summary>Inserts the joint of a sample model, with extra model lines appended.</summary>
+    Friend Function Insert(modelName As String, ParamArray extraLines As String()) As Object
+        Dim file As String = Path.GetTempFileName()
+        IO.File.WriteAllLines(file, IO.File.ReadAllLines(Path.Combine(ModelDir, modelName)).Concat(extraLines))
+        Return JointHost.Program.Insert(JointHost.Program.LoadModel(file))
+    End Function
+
+    ''' <summary>One line per object the joint created.</summary>
+    Friend Function Parts(rule As Object) As List(Of String)
+        Dim list As New List(Of String)
+        For Each o As Object In rule.Joint.CreatedObjects
+            list.Add(o.ToString())
+        Next
+        Return list
+    End Function
+
+    Friend Function Count(parts As List(Of String), prefix As String) As Integer
+        Return parts.Where(Function(s) s.StartsWith(prefix)).Count()
+    End Function
+End Module
