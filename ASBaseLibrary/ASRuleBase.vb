@@ -140,6 +140,7 @@ Public Class ASRuleBase
 
     Private m_Joint As AstSTEELAUTOMATIONLib.Joint
     Private m_Inserting As Boolean
+    Private m_PagesHanded As Integer
 
     Public Property Version As Integer = 1
     Public Property ApplicationPrompt As Integer
@@ -206,7 +207,11 @@ Public Class ASRuleBase
         Next
     End Sub
 
+    ''' <summary>Hands the host the pages added since the last call (the pages of an earlier dialog are dropped).</summary>
     Public Overridable Sub GetUserPages(ByVal pagesRet As AstSTEELAUTOMATIONLib.RulePageArray, ByVal pPropSheetData As AstSTEELAUTOMATIONLib.PropertySheetData) Implements AstSTEELAUTOMATIONLib.IRule.GetUserPages
+        Dialogs.Pages.RemoveRange(0, m_PagesHanded)
+        Dialogs.Titles.RemoveRange(0, m_PagesHanded)
+        m_PagesHanded = Dialogs.Pages.Count
         For i As Integer = 0 To Dialogs.Pages.Count - 1
             Dialogs.Pages(i).CurrentRule = Me
             pagesRet.Add(Dialogs.Pages(i), GeneralHelpers.DatabaseUtilities.GetGUIString(Dialogs.Titles(i)))

@@ -269,7 +269,7 @@ Namespace AxASTCONTROLSLib
         Private Shared Function Sections() As List(Of String())
             Dim f As String = IO.Path.Combine(DSCODBCCOMLib.OdbcTable.AssemblyFolder, "Sections.csv")
             If Not IO.File.Exists(f) Then Return New List(Of String())
-            Dim all As List(Of String()) = DSCODBCCOMLib.OdbcTable.ReadFile(f)
+            Dim all As List(Of String()) = DSCODBCCOMLib.OdbcTable.ReadFile(f).Where(Function(r) Not r(0).StartsWith("#")).ToList()
             Dim c As Integer = Math.Max(0, Array.FindIndex(all(0), Function(h) h.Equals("ClassName", StringComparison.OrdinalIgnoreCase)))
             Dim s As Integer = Math.Max(0, Array.FindIndex(all(0), Function(h) h.Equals("SectionName", StringComparison.OrdinalIgnoreCase)))
             Return all.Skip(1).Where(Function(r) r.Length > Math.Max(c, s)).Select(Function(r) New String() {r(c), r(s)}).ToList()

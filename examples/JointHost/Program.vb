@@ -62,7 +62,7 @@ Public Module Program
             Select Case t(0).ToLowerInvariant()
                 Case "rule" : m.RuleName = t(1)
                 Case "beam"
-                    m.Objects(t(1)) = New StraightBeam(t(2), t(3), New Role(t(1)), Pt(t, 4), Pt(t, 7), Nothing)
+                    m.Objects(t(1)) = New StraightBeam(t(2), t(3), New Role(t(1)), Pt(t, 4), Pt(t, 7), Nothing) With {.Name = t(1)}
                     AstSTEELAUTOMATIONLib.Drawing.Add(m.Objects(t(1)))
                 Case "pick"
                     If t(1) = "-" Then
@@ -140,6 +140,9 @@ Public Module Program
     End Function
 
     Public Sub PrintParts(rule As Object)
+        For Each o As Object In rule.Joint.InputObjects
+            Console.WriteLine("input: " & o.ToString())
+        Next
         For Each o As Object In rule.Joint.CreatedObjects
             Console.WriteLine(o.ToString())
         Next
