@@ -1147,7 +1147,7 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
                 ' Lacings in between use the previous and next lacing.
                 If Me.m_Count = 0 Then
                     tBeam0 = CType(Me.m_NodeLines(Me.m_Count), StraightBeam)
-                    tBeam2 = CType(Me.m_Lacings(Me.m_Count + 1), StraightBeam)
+                    tBeam2 = CType(If(Me.NumberOfNodes = 2, Me.m_NodeLines(Me.m_Count + 1), Me.m_Lacings(Me.m_Count + 1)), StraightBeam)
                 ElseIf Me.m_Count = Me.NumberOfNodes - 2 Then
                     tBeam0 = CType(Me.m_Lacings(Me.m_Count - 1), StraightBeam)
                     tBeam2 = CType(Me.m_NodeLines(Me.m_Count + 1), StraightBeam)

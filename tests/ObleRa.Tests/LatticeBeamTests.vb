@@ -36,6 +36,13 @@ Public Class LatticeBeamTests
     End Sub
 
     <Fact>
+    Public Sub TwoSetOutMembersGiveOneLacingLengthenedToThem()
+        Dim p As List(Of String) = Parts(Insert("lattice-beam.model", "pick TC start", "pick BC start", "picks S1 S2"))
+        Assert.Equal(1, Count(p, "StraightBeam role=Lacing"))
+        Assert.Contains("from (500.0,985.2,0.0) to (2000.0,14.8,0.0)", p(0))
+    End Sub
+
+    <Fact>
     Public Sub SaveAndReopenRebuildsTheSameParts()
         Dim rule As Object = Insert("lattice-beam.model")
         Dim before As List(Of String) = Parts(rule)

@@ -4,10 +4,13 @@ Imports System.IO
 Friend Module Models
     Private ReadOnly ModelDir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "examples", "models")
 
-    ''' <summary>Inserts the joint of a sample model, with extra model lines appended.</summary>
+    ''' <summary>Inserts the joint of a sample model, with extra model lines appended; extra picks replace the sample's
+    ''' picks and page edits.</summary>
     Friend Function Insert(modelName As String, ParamArray extraLines As String()) As Object
         Dim file As String = Path.GetTempFileName()
-        IO.File.WriteAllLines(file, IO.File.ReadAllLines(Path.Combine(ModelDir, modelName)).Concat(extraLines))
+        Dim sample As IEnumerable(Of String) = IO.File.ReadAllLines(Path.Combine(ModelDir, modelName))
+        If extraLines.Any(Function(l) l.StartsWith("pick")) Then sample = sample.Where(Function(l) Not l.StartsWith("pick") AndAlso Not l.StartsWith("page"))
+        IO.File.WriteAllLines(file, sample.Concat(extraLines))
         Return JointHost.Program.Insert(JointHost.Program.LoadModel(file))
     End Function
 
