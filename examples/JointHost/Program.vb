@@ -51,7 +51,8 @@ Public Module Program
         End Try
     End Function
 
-    ''' <summary>Reads a model file: `rule Name`, `beam id "class" "section" x1 y1 z1 x2 y2 z2`, the user's picks in order
+    ''' <summary>Reads a model file: `rule Name`, `beam id "class" "section" x1 y1 z1 x2 y2 z2 [zx zy zz]` (optional: the
+    ''' section's depth direction, else as near the vertical as it goes), the user's picks in order
     ''' (`pick id [start|end]`, `picks id id ...`, `pick -` for none), `set Property Value` lines and, after the insert,
     ''' the user's edits in the joint dialog (`page n ControlName value`, n counted from 1).</summary>
     Public Function LoadModel(path As String) As Model
@@ -62,7 +63,7 @@ Public Module Program
             Select Case t(0).ToLowerInvariant()
                 Case "rule" : m.RuleName = t(1)
                 Case "beam"
-                    m.Objects(t(1)) = New StraightBeam(t(2), t(3), New Role(t(1)), Pt(t, 4), Pt(t, 7), Nothing)
+                    m.Objects(t(1)) = New StraightBeam(t(2), t(3), New Role(t(1)), Pt(t, 4), Pt(t, 7), DepthCS(t))
                     AstSTEELAUTOMATIONLib.Drawing.Add(m.Objects(t(1)))
                 Case "pick"
                     If t(1) = "-" Then
@@ -196,6 +197,14 @@ Public Module Program
 
     Private Function Tokens(line As String) As String()
         Return Regex.Matches(line, """([^""]*)""|(\S+)").Cast(Of Match).Select(Function(x) If(x.Groups(1).Success, x.Groups(1).Value, x.Value)).ToArray()
+    End Function
+
+    Private Function DepthCS(t As String()) As CS3d
+        If t.Length < 13 Then Return Nothing
+        DepthCS = New CS3d
+        Dim z As New Vector3d
+        z.Create(Val(t(10)), Val(t(11)), Val(t(12)))
+        DepthCS.ZAxis = z
     End Function
 
     Private Function Pt(t As String(), i As Integer) As Point3d
