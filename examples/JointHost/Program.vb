@@ -52,7 +52,8 @@ Public Module Program
     End Function
 
     ''' <summary>Reads a model file: `rule Name`, `beam id "class" "section" x1 y1 z1 x2 y2 z2`, the user's picks in order
-    ''' (`pick id [start|end]`, `picks id id ...`, `pick -` for none), `set Property Value` lines and, after the insert,
+    ''' (`pick id [start|end]`, `picks id id ...`, `pick -` for none), existing bolts (`bolt id diameter x y z ax ay az part part ...`:
+    ''' one bolt at x y z, its axis along a, connecting the parts), `set Property Value` lines and, after the insert,
     ''' the user's edits in the joint dialog (`page n ControlName value`, n counted from 1).</summary>
     Public Function LoadModel(path As String) As Model
         Dim m As New Model
@@ -64,6 +65,21 @@ Public Module Program
                 Case "beam"
                     m.Objects(t(1)) = New StraightBeam(t(2), t(3), New Role(t(1)), Pt(t, 4), Pt(t, 7), Nothing)
                     AstSTEELAUTOMATIONLib.Drawing.Add(m.Objects(t(1)))
+                Case "bolt"
+                    Dim ax As Vector3d = Pt(t, 6).Subtract(New Point3d), side As New Vector3d
+                    ax.Normalize()
+                    side.Create(0, 0, 1)
+                    If Math.Abs(ax.z) > 0.9 Then side.Create(1, 0, 0)
+                    Dim x As Vector3d = side.CrossProduct(ax)
+                    x.Normalize()
+                    Dim cs As New CS3d With {.Origin = Pt(t, 3), .XAxis = x, .YAxis = ax.CrossProduct(x), .ZAxis = ax}
+                    Dim b As New Bolt(New Role(t(1)), "8.8", "", 0, 0, 1, 1, Val(t(2)), cs), parts As New AstObjectsArr
+                    For i As Integer = 9 To t.Length - 1
+                        parts.Add(m.Objects(t(i)))
+                    Next
+                    b.Connect(parts, eAssembleLocation.MAIN_PART_ASSEMBLY)
+                    m.Objects(t(1)) = b
+                    AstSTEELAUTOMATIONLib.Drawing.Add(b)
                 Case "pick"
                     If t(1) = "-" Then
                         m.UI.AddPick(Nothing)
