@@ -140,6 +140,7 @@ Public Class ASRuleBase
 
     Private m_Joint As AstSTEELAUTOMATIONLib.Joint
     Private m_Inserting As Boolean
+    Private m_PagesHanded As Integer
 
     Public Property Version As Integer = 1
     Public Property ApplicationPrompt As Integer
@@ -207,10 +208,12 @@ Public Class ASRuleBase
     End Sub
 
     Public Overridable Sub GetUserPages(ByVal pagesRet As AstSTEELAUTOMATIONLib.RulePageArray, ByVal pPropSheetData As AstSTEELAUTOMATIONLib.PropertySheetData) Implements AstSTEELAUTOMATIONLib.IRule.GetUserPages
-        For i As Integer = 0 To Dialogs.Pages.Count - 1
+        ' The rule adds fresh pages on every call: the host gets those; the earlier ones are still refreshed by UpdateDisplays.
+        For i As Integer = m_PagesHanded To Dialogs.Pages.Count - 1
             Dialogs.Pages(i).CurrentRule = Me
             pagesRet.Add(Dialogs.Pages(i), GeneralHelpers.DatabaseUtilities.GetGUIString(Dialogs.Titles(i)))
         Next
+        m_PagesHanded = Dialogs.Pages.Count
     End Sub
 
     Public Overridable Sub GetExportData(ByVal pExportFiler As AstSTEELAUTOMATIONLib.IRuleExportFiler) Implements AstSTEELAUTOMATIONLib.IRule.GetExportData
