@@ -2,7 +2,7 @@ Imports System.IO
 
 ''' <summary>Runs the sample models through the example host, as a user would.</summary>
 Friend Module Models
-    Private ReadOnly ModelDir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "examples", "models")
+    Friend ReadOnly ModelDir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "examples", "models")
 
     ''' <summary>Inserts the joint of a sample model, with extra model lines appended.</summary>
     Friend Function Insert(modelName As String, ParamArray extraLines As String()) As Object

@@ -1,0 +1,122 @@
+Public Class RoofAntiSagTests
+
+    ''' <summary>The beams of one section the joint created.</summary>
+    Private Shared Function Beams(p As List(Of String), section As String) As List(Of String)
+        Return p.Where(Function(s) s.StartsWith("StraightBeam") AndAlso s.Contains("/" & section & " ")).ToList()
+    End Function
+
+    <Fact>
+    Public Sub InsertBuildsARestrainedStrutPerGapAtMidSpanWithHolesAndTheEavesBrace()
+        Dim p As List(Of String) = Parts(Insert("roof-antisag-standard.model"))
+        Assert.Equal(5, Beams(p, "RL 200").Count)
+        Assert.True(Beams(p, "RL 200").All(Function(s) s.Contains("from (2500.0,")))
+        Assert.Equal(6, Count(p, "Hole role=Hole round"))
+        Assert.Single(Beams(p, "EB 60"))
+        Assert.Single(Beams(p, "PP 100x3"))
+        Assert.Equal(1, Count(p, "Bolt role=EavesStiffenerBolts 8.8 CSK"))
+        Assert.Equal(1, Count(p, "Weld"))
+    End Sub
+
+    <Fact>
+    Public Sub RestraintPageSagBarTypeNoneRebuildsWithoutStruts()
+        Dim rule As Object = Insert("roof-antisag-standard.model", "page 1 SagBarTypeList None")
+        Dim p As List(Of String) = Parts(rule)
+        Assert.Equal("None", rule.SagbarType)
+        Assert.Empty(Beams(p, "RL 200"))
+        Assert.Equal(0, Count(p, "Hole role=Hole round"))
+        Assert.Single(Beams(p, "EB 60"))
+    End Sub
+
+    <Fact>
+    Public Sub DiagonalsPageLevelRebuildsBracesWithBoltsAndSlottedHoles()
+        Dim rule As Object = Insert("roof-antisag-standard.model", "page 2 DbDesignRuleCheck False", "page 2 DbPurlinLevelsList 3,")
+        Dim p As List(Of String) = Parts(rule)
+        Assert.Equal("3,", rule.DiagonalBracePurlinLevels)
+        Assert.Equal(2, Beams(p, "TDB 50").Count)
+        Assert.Equal(2, Count(p, "Bolt role=DiagonalBraceBolts"))
+        Assert.Equal(2, Count(p, "Hole role=Hole#20 slotted"))
+    End Sub
+
+    <Fact>
+    Public Sub CantileverPageReplacesTheRestraintPageAndSetsTheRowFromTheStubEnd()
+        Dim rule As Object = Insert("roof-antisag-standard.model", "set RoofCondition Cantilever", "page 1 RestraintOffsetEdit 1000")
+        Assert.True(Beams(Parts(rule), "RL 200").All(Function(s) s.Contains("from (1000.0,")))
+        Dim pages As New RulePageArray
+        rule.GetUserPages(pages, New PropertySheetData)
+        Assert.IsType(Of ObleRa.TalvedexCantileverSystemPage)(pages(0))
+        Assert.IsType(Of ObleRa.TalvedexRoofDiagonalsPage)(pages(1))
+        Assert.Equal(1000.0, CType(CType(pages(0), Control).Controls.Find("RestraintOffsetEdit", True)(0), AxASTCONTROLSLib.AxAstUnitControl).DoubleValue)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAndReopenRebuildTheSameParts()
+        Dim rule As Object = Insert("roof-antisag-diagonals.model")
+        Dim before As List(Of String) = Parts(rule)
+        Assert.Equal(before, Parts(JointHost.Program.Reopen(rule)))
+    End Sub
+
+    <Fact>
+    Public Sub ExportGivesTheRuleTablesAndIds()
+        Dim filer As New IRuleExportFiler
+        Insert("roof-antisag-standard.model").GetExportData(filer)
+        Dim items As List(Of Object) = filer.Items.Select(Function(kv) kv.Key).ToList()
+        Assert.Contains("UK_CMB_AntiSagStrutSysType_3", items)
+        Assert.Contains("UK_CMB_SagBarType_2", items)
+        Assert.Contains(83945, items)
+    End Sub
+
+    <Fact>
+    Public Sub ExistingCleatsSetOutTheRowsAndTakeTheBraces()
+        Dim rule As Object = Insert("roof-antisag-cleats.model")
+        Dim p As List(Of String) = Parts(rule)
+        Assert.Equal(1500.0, rule.SettingOut1)
+        Assert.Equal(2000.0, rule.SettingOut2)
+        Assert.Equal(5, Beams(p, "RL 200").Where(Function(s) s.Contains("from (1500.0,")).Count)
+        Assert.Equal(5, Beams(p, "RL 200").Where(Function(s) s.Contains("from (3500.0,")).Count)
+        For Each cleat As String In {"C1", "C2", "C3", "C4"}
+            Assert.Single(p.Where(Function(s) s.StartsWith("Weld") AndAlso s.Contains("," & cleat & ",")))
+        Next
+        Assert.Empty(Beams(p, "EBC 150"))
+    End Sub
+
+    <Fact>
+    Public Sub CleatsAtOtherSetOutsOnTheTwoSidesAreRefused()
+        Dim file As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(file, IO.File.ReadAllLines(IO.Path.Combine(ModelDir, "roof-antisag-cleats.model")).
+            Select(Function(l) l.Replace("3460 7716", "3560 7716").Replace("3500 7751", "3600 7751")))
+        JointHost.Program.Messages.Clear()
+        Assert.Throws(Of ASBaseLibrary.CancelRuleException)(Sub() Insert(file))
+        Assert.Contains(ASBaseLibrary.GeneralHelpers.DatabaseUtilities.GetGUIString(83586), JointHost.Program.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub DesignRuleBracesATiledRoofAtTheFirstAndComputedLevels()
+        Dim rule As Object = Insert("roof-antisag-standard.model", "set RoofCondition Tiled")
+        Assert.Equal("1,4,", rule.DiagonalBracePurlinLevels)
+        Assert.Equal(4, Beams(Parts(rule), "TDB 50").Count)
+    End Sub
+
+    <Fact>
+    Public Sub BracesOutsideTheAngleLimitsAreReportedAndMarked()
+        JointHost.Program.Messages.Clear()
+        Dim p As List(Of String) = Parts(Insert("roof-antisag-diagonals.model", "set MinimumDiagonalBraceAngle 35"))
+        Assert.Contains(JointHost.Program.Messages, Function(m) m.Contains("purlin level 2") AndAlso m.Contains("35 and 47.5"))
+        Assert.Contains(JointHost.Program.Messages, Function(m) m.Contains("purlin level 4"))
+        Assert.Equal(4, Beams(p, "MET-Unavailable").Count)
+        Assert.Empty(Beams(p, "TDB 50"))
+    End Sub
+
+    <Fact>
+    Public Sub ClipTypeOfTheTableChoosesRoundLokOrAngleStruts()
+        Dim rule As Object = Insert("roof-antisag-standard.model")
+        Assert.Equal("RoundLok", rule.SagbarType)
+        rule = Insert("roof-antisag-standard.model", "set CladdingType NonRestrained")
+        Dim p As List(Of String) = Parts(rule)
+        Assert.Equal("Angle", rule.SagbarType)
+        Assert.Empty(Beams(p, "RL 200"))
+        Assert.Equal(5, Beams(p, "SA 200").Count)
+        Assert.Equal(10, p.Where(Function(s) s.StartsWith("StraightBeam role=Cold_Rolled_Acc#28") OrElse s.StartsWith("StraightBeam role=Cold_Rolled_Acc#48")).Count)
+        Assert.Equal(6, Count(p, "Weld"))
+    End Sub
+
+End Class
