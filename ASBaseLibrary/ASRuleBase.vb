@@ -207,15 +207,14 @@ Public Class ASRuleBase
         Next
     End Sub
 
-    ''' <summary>Hands the host the pages added since the last call (the pages of an earlier dialog are dropped).</summary>
+    ''' <summary>Hands the host the pages added since the last call.</summary>
     Public Overridable Sub GetUserPages(ByVal pagesRet As AstSTEELAUTOMATIONLib.RulePageArray, ByVal pPropSheetData As AstSTEELAUTOMATIONLib.PropertySheetData) Implements AstSTEELAUTOMATIONLib.IRule.GetUserPages
-        Dialogs.Pages.RemoveRange(0, m_PagesHanded)
-        Dialogs.Titles.RemoveRange(0, m_PagesHanded)
-        m_PagesHanded = Dialogs.Pages.Count
-        For i As Integer = 0 To Dialogs.Pages.Count - 1
+        ' The rule adds fresh pages on every call: the host gets those; the earlier ones are still refreshed by UpdateDisplays.
+        For i As Integer = m_PagesHanded To Dialogs.Pages.Count - 1
             Dialogs.Pages(i).CurrentRule = Me
             pagesRet.Add(Dialogs.Pages(i), GeneralHelpers.DatabaseUtilities.GetGUIString(Dialogs.Titles(i)))
         Next
+        m_PagesHanded = Dialogs.Pages.Count
     End Sub
 
     Public Overridable Sub GetExportData(ByVal pExportFiler As AstSTEELAUTOMATIONLib.IRuleExportFiler) Implements AstSTEELAUTOMATIONLib.IRule.GetExportData
