@@ -11,13 +11,6 @@ Imports VB = Microsoft.VisualBasic
 
 Partial Public Class TalvedexVRatColumn : Inherits VCRAtColumnBase1
 
-#Region "Variables"
-    Private m_BoltsRole As Role
-    Private m_WeldsRole As Role
-    Private m_StrutData As ColdRolledStrut
-
-#End Region
-
 #Region "Overrides Methods.."
     Public Overrides Sub GetUserPages(pagesRet As AstSTEELAUTOMATIONLib.RulePageArray, ByVal pPropSheetData As AstSTEELAUTOMATIONLib.PropertySheetData)
         Try

@@ -53,7 +53,9 @@ Public Module Program
 
     ''' <summary>Reads a model file: `rule Name`, `beam id "class" "section" x1 y1 z1 x2 y2 z2`, the user's picks in order
     ''' (`pick id [start|end]`, `picks id id ...`, `pick -` for none), `set Property Value` lines and, after the insert,
-    ''' the user's edits in the joint dialog (`page n ControlName value`, n counted from 1).</summary>
+    ''' the user's edits in the joint dialog (`page n ControlName value`, n counted from 1). An existing bolt group:
+    ''' `bolt id diameter x y z ax ay az nx ny dx dy part ...` (centre, bolt axis, nx × ny bolts spaced dx along world X
+    ''' (Y when the axis runs along X) and dy across, connecting the parts named).</summary>
     Public Function LoadModel(path As String) As Model
         Dim m As New Model
         For Each line As String In File.ReadAllLines(path)
@@ -64,6 +66,18 @@ Public Module Program
                 Case "beam"
                     m.Objects(t(1)) = New StraightBeam(t(2), t(3), New Role(t(1)), Pt(t, 4), Pt(t, 7), Nothing)
                     AstSTEELAUTOMATIONLib.Drawing.Add(m.Objects(t(1)))
+                Case "bolt"
+                    Dim cs As New CS3d With {.Origin = Pt(t, 3), .ZAxis = Vec(t, 6)}
+                    cs.XAxis = If(cs.ZAxis.IsParallelTo(Vec({"1", "0", "0"}, 0)), Vec({"0", "1", "0"}, 0), Vec({"1", "0", "0"}, 0))
+                    cs.YAxis = cs.ZAxis.CrossProduct(cs.XAxis)
+                    Dim bolt As New Bolt(New Role(t(1)), "8.8", "SET", Val(t(11)), Val(t(12)), CInt(t(9)), CInt(t(10)), Val(t(2)), cs)
+                    Dim parts As New AstObjectsArr
+                    For i As Integer = 13 To t.Length - 1
+                        parts.Add(m.Objects(t(i)))
+                    Next
+                    bolt.Connect(parts, eAssembleLocation.eOnSiteAssembly)
+                    m.Objects(t(1)) = bolt
+                    AstSTEELAUTOMATIONLib.Drawing.Add(bolt)
                 Case "pick"
                     If t(1) = "-" Then
                         m.UI.AddPick(Nothing)
@@ -196,6 +210,11 @@ Public Module Program
 
     Private Function Tokens(line As String) As String()
         Return Regex.Matches(line, """([^""]*)""|(\S+)").Cast(Of Match).Select(Function(x) If(x.Groups(1).Success, x.Groups(1).Value, x.Value)).ToArray()
+    End Function
+
+    Private Function Vec(t As String(), i As Integer) As Vector3d
+        Vec = New Vector3d
+        Vec.Create(Val(t(i)), Val(t(i + 1)), Val(t(i + 2)))
     End Function
 
     Private Function Pt(t As String(), i As Integer) As Point3d
