@@ -99,7 +99,7 @@ Partial Public Class TalvedexVRatColumn : Inherits VCRAtColumnBase1
         Dim lReplace As String, lProfileCategory As Object, lbeamkey As String, lOffset As Double
         Dim lOffsetValue As String
 
-        If Left(CStr(m_RailData.StandardKEY), 8) = "Talvedex_C" Then
+        If Left(CStr(m_RailData.StandardKEY), 10) = "Talvedex_C" Then
             Me.IsCSection = True
         Else
             Me.IsCSection = False

@@ -648,7 +648,7 @@ Partial Public Class TalvedexVRatColumn
         ' when the weld is created.
         upperWeld.ChangeSeamType(eWeldSeam.eTopSeam, CType(UpperWeldType, eWeldType), CType(UpperWeldSurfaceShape, eWeldSurface), CType(UpperWeldPreparation, eWeldSeamExecType), FinPlateWeldSize, VRatColumnPlateThickness)
         upperWeld.ChangeSeamType(eWeldSeam.eBottomSeam, CType(LowerWeldType, eWeldType), CType(LowerWeldSurfaceShape, eWeldSurface), CType(LowerWeldPreparation, eWeldSeamExecType), FinPlateWeldSize, VRatColumnPlateThickness)
-        upperWeld.ChangeWeldInfos(WeldSingleLength, 1, WeldText)
+        upperWeld.ChangeWeldInfos(FinPlateWeldSingleLength, FinPlateWeldContinuous, FinPlateWeldText)
 
         'Connect the welds
         upperWeld.Connect(currentWelpart, eAssembleLocation.eShop)
@@ -768,7 +768,7 @@ Partial Public Class TalvedexVRatColumn
         upperWeld1.AssemblyLocation = eAssembleLocation.eShop
         upperWeld1.ChangeSeamType(eWeldSeam.eTopSeam, CType(UpperWeldType, eWeldType), CType(UpperWeldSurfaceShape, eWeldSurface), CType(UpperWeldPreparation, eWeldSeamExecType), FinPlateWeldSize, VRatColumnPlateThickness)
         upperWeld1.ChangeSeamType(eWeldSeam.eBottomSeam, CType(LowerWeldType, eWeldType), CType(LowerWeldSurfaceShape, eWeldSurface), CType(LowerWeldPreparation, eWeldSeamExecType), FinPlateWeldSize, VRatColumnPlateThickness)
-        upperWeld1.ChangeWeldInfos(WeldSingleLength, 1, WeldText)
+        upperWeld1.ChangeWeldInfos(FinPlateWeldSingleLength, FinPlateWeldContinuous, FinPlateWeldText)
 
         'Connect the welds
         upperWeld1.Connect(currentWelpart, eAssembleLocation.eShop)

@@ -181,7 +181,7 @@ Partial Public Class TalvedexVRatColumn
                 lVector.Multiply(2)
                 lPoint.Add(lVector)
 
-                RailCleatThickness = Me.GetRailCleatThickness(lFixingBolt2, lPoint, IsSlot, IsCleat, lCleatThickness)
+                RailCleatThickness = Me.GetRailCleatThickness(If(lFixingBolt2, lFixingBolt1), lPoint, IsSlot, IsCleat, lCleatThickness)
                 ' A slotted result keeps the value returned by GetRailCleatThickness. With no
                 ' cleat the thickness is 0. A measured thickness under 0.005 is treated as absent
                 ' and replaced by PointRefFactor for a C section or by the rail thickness
@@ -214,7 +214,7 @@ Partial Public Class TalvedexVRatColumn
                 lRightStrutEndCleat.EndPoint = lPoint
                 lConnectObjs = ThisJoint.CreateObjectsArray
                 lConnectObjs.Add(lRightStrutEndCleat)
-                lFixingBolt2.Connect(lConnectObjs, eAssembleLocation.eOnSiteAssembly)
+                Call If(lFixingBolt2, lFixingBolt1).Connect(lConnectObjs, eAssembleLocation.eOnSiteAssembly)
             End If
             If Not lFixingBolt2 Is Nothing Then
                 lConnectObjs = ThisJoint.CreateObjectsArray
@@ -258,7 +258,7 @@ Partial Public Class TalvedexVRatColumn
                 Else
                     lHoleParam.HoleOffset = 53 - (Me.m_RailData.Height - Me.m_RailData.GaugeLine1 - Me.m_RailData.GaugeLine2 - 1.6)
                 End If
-                If lFixingBolt2.cs.XAxis.IsParallelTo(Me.m_SystemCS.ZAxis, 1) Then
+                If lFixingBolt1.cs.XAxis.IsParallelTo(Me.m_SystemCS.ZAxis, 1) Then
                     lHoleParam.HoleDirection = eAxisDirection.eXAxisDir
                 Else
                     lHoleParam.HoleDirection = eAxisDirection.eZAxisDir
@@ -538,7 +538,7 @@ Partial Public Class TalvedexVRatColumn
                 lVector.Multiply(-2)
                 lPoint.Add(lVector)
 
-                CleatThickness = Me.GetRailCleatThickness(lFixingBolt3, lPoint, IsSlot, IsCleat, lCleatThickness)
+                CleatThickness = Me.GetRailCleatThickness(If(lFixingBolt3, lFixingBolt4), lPoint, IsSlot, IsCleat, lCleatThickness)
                 If Not IsSlot Then
                     If Not IsCleat Then
                         CleatThickness = 0
@@ -598,7 +598,7 @@ Partial Public Class TalvedexVRatColumn
                 Else
                     lHoleParam.HoleOffset = 53 - (Me.m_RailData.Height - Me.m_RailData.GaugeLine1 - Me.m_RailData.GaugeLine2 - 1.6)
                 End If
-                If lFixingBolt3.cs.XAxis.IsParallelTo(Me.m_SystemCS.ZAxis, 1) Then
+                If lFixingBolt4.cs.XAxis.IsParallelTo(Me.m_SystemCS.ZAxis, 1) Then
                     lHoleParam.HoleDirection = eAxisDirection.eXAxisDir
                 Else
                     lHoleParam.HoleDirection = eAxisDirection.eZAxisDir
