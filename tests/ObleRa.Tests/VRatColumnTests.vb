@@ -1,0 +1,110 @@
+Imports System.IO
+
+Public Class VRatColumnTests
+
+    ''' <summary>A sample model with the rails' section replaced (written to a temporary file).</summary>
+    Private Shared Function WithRails(modelName As String, className As String, sectionName As String) As String
+        Dim file As String = Path.GetTempFileName()
+        Dim sample As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "examples", "models", modelName)
+        IO.File.WriteAllText(file, IO.File.ReadAllText(sample).Replace("""Talvedex Zeds"" ""TZ 17016""", """" & className & """ """ & sectionName & """"))
+        Return file
+    End Function
+
+    <Fact>
+    Public Sub InsertBuildsAStrutBetweenNeighbouringRailsAndToTheEavesBeamOnColumnCleats()
+        Dim p As List(Of String) = Parts(Insert("vratcolumn-columncleat.model"))
+        Assert.Equal(3, Count(p, "StraightBeam role=HCS#5"))
+        Assert.Equal(6, Count(p, "StraightBeam role=Cleat#6"))
+        Assert.Equal(6, Count(p, "Bolt role=Bolt#1"))
+        Assert.Equal(6, Count(p, "Hole role=Hole#11"))
+        Assert.Equal(3, Count(p, "Weld role=Weld#9"))
+        Assert.StartsWith("StraightBeam role=HCS#50 section=Talvedex Struts/HCS 50 from (-70.0,1532.5,85.0) to (-70.0,2967.5,85.0)", p(0))
+        Assert.Contains(p, Function(s) s.StartsWith("StraightBeam role=HCS#52 section=Talvedex Struts/HCS 50 from (-70.0,4532.5,85.0) to (-70.0,5760.0,85.0)"))
+    End Sub
+
+    <Fact>
+    Public Sub FaceEditOnTheFirstPageRebuildsWithWideStruts()
+        Dim p As List(Of String) = Parts(Insert("vratcolumn-columncleat.model", "page 1 VerticalRailFixingFaceList Wide"))
+        Assert.Equal(3, Count(p, "StraightBeam role=PJR#4"))
+        Assert.Equal(0, Count(p, "StraightBeam role=HCS"))
+    End Sub
+
+    <Fact>
+    Public Sub MethodEditOnTheSecondPageRebuildsWithFinPlates()
+        Dim rule As Object = Insert("vratcolumn-columncleat.model", "page 2 FixingMethodList FinPlate")
+        Assert.Equal("FinPlate", rule.VRatColumnFixingMethod)
+        Assert.Equal(6, Count(Parts(rule), "Plate role=FinPlate#8"))
+    End Sub
+
+    <Fact>
+    Public Sub PlateWidthEditOnTheThirdPageRebuildsTheFinPlates()
+        Dim p As List(Of String) = Parts(Insert("vratcolumn-finplate.model", "page 3 PlateWidthEdit 120"))
+        Assert.Equal(6, Count(p, "Plate role=FinPlate#8"))
+        Assert.All(p.Where(Function(s) s.StartsWith("Plate")), Sub(s) Assert.Contains("x120x8 ", s))
+    End Sub
+
+    <Fact>
+    Public Sub SaveAndReopenRebuildsTheSameParts()
+        Dim rule As Object = Insert("vratcolumn-railcleat.model", "set VRatColumnChangeHanding True")
+        Dim before As List(Of String) = Parts(rule)
+        Assert.Equal(before, Parts(JointHost.Program.Reopen(rule)))
+    End Sub
+
+    <Fact>
+    Public Sub FinPlatesAreWeldedToTheColumnWithTheFinPlateWeldSettings()
+        Dim rule As Object = Insert("vratcolumn-finplate.model")
+        Dim welds As List(Of Weld) = CType(rule.Joint.CreatedObjects, AstObjectsArr).OfType(Of Weld).ToList()
+        Assert.Equal(6, welds.Count)
+        Assert.All(welds, Sub(w)
+                              Assert.Equal({60.0, 1.0}, {w.SingleLength, w.Continuous})
+                              Assert.Equal("FP", w.Text)
+                          End Sub)
+        Assert.Equal(6, Count(Parts(rule), "Bolt role=Bolt#1 8.8 SET d=12 2x1 pitch 56x0"))
+    End Sub
+
+    <Fact>
+    Public Sub RailCleatStrutsStandOffTheExistingRailCleatsAndTheEavesStrutIsBoltedToTheEavesBeam()
+        Dim p As List(Of String) = Parts(Insert("vratcolumn-railcleat.model"))
+        Assert.Equal(3, Count(p, "StraightBeam role=HCS#5"))
+        Assert.Contains("StraightBeam role=Cleat#60 section=Talvedex Cleats/SC 100x6 from (-65.0,1540.5,55.0)", p(0))
+        Assert.Equal(1, Count(p, "Bolt role=Bolt#1 8.8 SET d=12 1x2 pitch 0x40 at (-28.0,5760.0,30.0) axis (0.000,1.000,0.000) site connects [Cleat#622,EB]"))
+        Assert.Equal(1, Count(p, "Hole role=Hole#11 round d=14 1x2 pitch 0x40 in TEB 17016"))
+    End Sub
+
+    <Fact>
+    Public Sub RailCleat3TakesTheBoltOfTheOtherSideWhenOnlyOneIsFoundAtARail()
+        Dim p As List(Of String) = Parts(Insert("vratcolumn-nobolts.model", "set VRatColumnChangeHanding True", "set VRatColumnFixingMethod RailCleat3"))
+        Assert.Equal(3, Count(p, "StraightBeam role=HCS#5"))
+        Assert.Equal(5, p.Where(Function(s) s.Contains("section=Talvedex Cleats/SC3 114x6")).Count())
+        Assert.StartsWith("StraightBeam role=Cleat#70 section=Talvedex Cleats/SC3 114x6 from (-22.0,1540.5,83.4)", p(0))
+    End Sub
+
+    <Fact>
+    Public Sub ChangedHandingBuildsOnTheRightRails()
+        Dim p As List(Of String) = Parts(Insert("vratcolumn-columncleat.model", "set VRatColumnChangeHanding True"))
+        Assert.Equal(3, Count(p, "StraightBeam role=HCS#5"))
+        Assert.StartsWith("StraightBeam role=HCS#50 section=Talvedex Struts/HCS 50 from (70.0,2967.5,85.0) to (70.0,1532.5,85.0)", p(0))
+        Assert.Equal(6, Count(p, "StraightBeam role=Cleat#7"))
+    End Sub
+
+    <Fact>
+    Public Sub MissingRailBoltsFallBackToFinPlatesWithTheRulesMessage()
+        Dim rule As Object = Insert("vratcolumn-nobolts.model")
+        Assert.StartsWith("Existing Rail Cleat bolts are not found", JointHost.Program.Messages.Last())
+        Assert.Equal("FinPlate", rule.VRatColumnFixingMethod)
+        Assert.Equal(6, Count(Parts(rule), "Plate role=FinPlate#8"))
+    End Sub
+
+    <Fact>
+    Public Sub RailsWithoutAccessoriesCancelTheRuleNamingTheSection()
+        Assert.Throws(Of ASBaseLibrary.CancelRuleException)(Function() Insert(WithRails("vratcolumn-columncleat.model", "UKB", "UB 203x133x25")))
+        Assert.Equal("No cold rolled accessories for the section UB 203x133x25", JointHost.Program.Messages.Last())
+    End Sub
+
+    <Fact>
+    Public Sub CSectionRailsAreKnownByTheirStandardKey()
+        Assert.True(Insert(WithRails("vratcolumn-finplate.model", "Talvedex Cees", "TC 17016")).IsCSection)
+        Assert.False(Insert("vratcolumn-finplate.model").IsCSection)
+    End Sub
+
+End Class
