@@ -45,7 +45,7 @@ Partial Public Class TalvedexSideRailAntiSag
         Vector_a.setFrom(sagod.XAxis)
         Vector_a.Normalize()
 
-        Vector_a.Multiply(m_StrutData.HolesPitch_X * multiFactor)
+        Vector_a.Multiply(m_DiagonalBrace.HolesPitchX * multiFactor)
         Point_n.setFrom(BottomPoint)
         Point_n.Add(Vector_a)
 
@@ -53,7 +53,7 @@ Partial Public Class TalvedexSideRailAntiSag
         ' both the bottom and the top offsets along -X.
         Vector_a.Normalize()
         If IsQuarterMid Then
-            Vector_a.Multiply((settingOut - m_StrutData.HolesPitch_X))
+            Vector_a.Multiply((settingOut - m_DiagonalBrace.HolesPitchX))
         Else
             ' The top offset is settingOut less the bolt position of the chosen fixing, e.g.
             ' settingOut 600 with a pitch of 100 under RailCleatStandard gives 550. For a fixing
@@ -61,7 +61,7 @@ Partial Public Class TalvedexSideRailAntiSag
             ' by 1.
             If multiFactor < 0 Then
                 If Me.SideDiagonalBraceTopFixingLeft = "RailCleatStandard" Then
-                    Vector_a.Multiply((settingOut - m_StrutData.HolesPitch_X / 2))
+                    Vector_a.Multiply((settingOut - m_DiagonalBrace.HolesPitchX / 2))
                 ElseIf Me.SideDiagonalBraceTopFixingLeft = "RailCleatNonStandard" Then
                     Vector_a.Multiply((settingOut - Me.SideDiagonalBraceBoltPositionXLeft))
                 ElseIf Me.SideDiagonalBraceTopFixingLeft = "RailCleatFirewall" Then
@@ -70,7 +70,7 @@ Partial Public Class TalvedexSideRailAntiSag
                 End If
             Else
                 If Me.SideDiagonalBraceTopFixingRight = "RailCleatStandard" Then
-                    Vector_a.Multiply((settingOut - m_StrutData.HolesPitch_X / 2))
+                    Vector_a.Multiply((settingOut - m_DiagonalBrace.HolesPitchX / 2))
                 ElseIf Me.SideDiagonalBraceTopFixingRight = "RailCleatNonStandard" Then
                     Vector_a.Multiply((settingOut - Me.SideDiagonalBraceBoltPositionXRight))
                 ElseIf Me.SideDiagonalBraceTopFixingRight = "RailCleatFirewall" Then

@@ -462,18 +462,18 @@ Partial Public Class TalvedexSideRailAntiSag
         _cs.setFrom(_wcs)
         _cs.RotateCSAroundZ(PI / 2)
 
-        m_HCSRole = ConstructionHelpers.ConstructRole(HCSRoleName & "#" & 8 & m_RailCount & m_RowCount, eClassType.StraightBeam, False)
+        m_HCSRole = ConstructionHelpers.ConstructRole(PJRRoleName & "#" & 8 & m_RailCount & m_RowCount, eClassType.StraightBeam, False)
         EnableBeamAttributes(m_HCSRole)
         Dim _strut As StraightBeam = ThisJoint.CreateStraightBeam(strutData.ClassName, strutData.SectionName, m_HCSRole, _newPtRails, _newPtRails2, _cs)
         _strut.refAxis = eProfRefAxis.PROF_RefAxis_Standard
-        _strut.Material = HCSMaterial
-        _strut.Coating = HCSCoating
-        _strut.Denotation = HCSName
-        _strut.Note = HCSOthers
-        If (HCSCommodity <> "") Then _strut.ItemNumber = HCSCommodity
+        _strut.Material = PJRMaterial
+        _strut.Coating = PJRCoating
+        _strut.Denotation = PJRName
+        _strut.Note = PJROthers
+        If (PJRCommodity <> "") Then _strut.ItemNumber = PJRCommodity
         _strut.Assembly = LotOrPhase
         _strut.IsMainPart = True
-        _strut.MainPartPrefix = HCSPrefix
+        _strut.MainPartPrefix = PJRPrefix
 
         ResultObjects.Add(_strut)
         'Create shortening plane according to flange panels

@@ -411,20 +411,20 @@ Partial Public Class TalvedexSideRailAntiSag
         End If
         PlateCS.setFrom(pCurrentCs3d)
         PlateCS.RotateCSAroundZ(pi / 2)
-        m_HCSRole = ConstructRole(HCSRoleName & "#8" & m_RailCount & m_RowCount, eClassType.eStraightBeam, False)
+        m_HCSRole = ConstructRole(RCRRoleName & "#8" & m_RailCount & m_RowCount, eClassType.eStraightBeam, False)
         EnableBeamAttributes(m_HCSRole)
         Dim [strut] As StraightBeam = ThisJoint.CreateStraightBeam(strutData.ClassName, strutData.SectionName, m_HCSRole, PlatePosition1, PlatePosition2, PlateCS)
         [strut].refAxis = strutData.Cleat.RefAxis
-        [strut].Material = HCSMaterial
-        [strut].Coating = HCSCoating
-        [strut].Denotation = HCSName
-        [strut].Note = HCSOthers
-        If HCSCommodity <> "" Then
-            [strut].ItemNumber = HCSCommodity
+        [strut].Material = RCRMaterial
+        [strut].Coating = RCRCoating
+        [strut].Denotation = RCRName
+        [strut].Note = RCROthers
+        If RCRCommodity <> "" Then
+            [strut].ItemNumber = RCRCommodity
         End If
         [strut].Assembly = LotOrPhase
         [strut].IsMainPart = True
-        [strut].MainPartPrefix = HCSPrefix
+        [strut].MainPartPrefix = RCRPrefix
 
         ResultObjects.Add(strut)
 

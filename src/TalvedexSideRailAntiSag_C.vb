@@ -181,7 +181,7 @@ Partial Public Class TalvedexSideRailAntiSag
         Me.m_NumberOfRows = NumberOfDiagonalBrace
 
 
-        If Left(CStr(RailData.StandardKEY), 8) = "Talvedex_C" Then
+        If Left(CStr(RailData.StandardKEY), 10) = "Talvedex_C" Then
             IsCSection = True
         Else
             IsCSection = False
