@@ -1,0 +1,100 @@
+Public Class SideRailAntiSagTests
+    Private Const Eaves As String = "side-rail-eaves.model", Vertical As String = "side-rail-vertical.model", TallC As String = "side-rail-tall-c.model"
+
+    <Fact>
+    Public Sub InsertBuildsStrutsEavesHangerAndBracesAtTheChosenLevels()
+        Dim p As List(Of String) = Parts(Insert(Eaves))
+        Assert.Equal(8, Count(p, "StraightBeam role=SRS#6"))
+        Assert.Contains(p, Function(s) s.StartsWith("StraightBeam role=SRS#600 section=Talvedex Strut/SRS 70 from (3014.0,30.9,-10.0) to (3014.0,1767.5,-10.0)"))
+        Assert.Equal(2, Count(p, "StraightBeam role=SRS#63"))
+        Assert.Equal(2, Count(p, "StraightBeam role=Cold_Rolled_Acc#43"))
+        Assert.Equal(2, Count(p, "StraightBeam role=Cold_Rolled_Acc#33"))
+        Assert.Equal(2, Count(p, "StraightBeam role=Cold_Rolled_Tie#20"))
+        Assert.Contains(p, Function(s) s.StartsWith("StraightBeam role=Cold_Rolled_Tie#200 section=Talvedex Diagonal Brace/DB 50x2 from (2900.0,32.5,35.0) to (50.0,1767.5,35.0)"))
+        Assert.Equal(2, Count(p, "StraightBeam role=Cold_Rolled_Tie#22"))
+        Assert.Equal(4, Count(p, "StraightBeam role=Cold_Rolled_Tie#"))
+    End Sub
+
+    <Fact>
+    Public Sub AnEditOnEachPageRebuildsTheJoint()
+        Assert.Equal(6, Count(Parts(Insert(Eaves, "page 1 StrutTypeList RCR")), "StraightBeam role=RCR#8"))
+        Assert.Equal(6, Count(Parts(Insert(Vertical, "page 2 VerticalRailFixingFaceList Narrow")), "StraightBeam role=HCS#8"))
+        Assert.Equal(0, Count(Parts(Insert(Eaves, "page 3 EavesHangerStrutCheck False")), "StraightBeam role=SRS#63"))
+        Dim p As List(Of String) = Parts(Insert(Eaves, "page 4 DbRailLevelsList 2,"))
+        Assert.Equal(2, Count(p, "StraightBeam role=Cold_Rolled_Tie#21"))
+        Assert.Equal(2, Count(p, "StraightBeam role=Cold_Rolled_Tie#"))
+    End Sub
+
+    <Fact>
+    Public Sub SaveAndReopenRebuildsTheSameParts()
+        Dim rule As Object = Insert(Vertical)
+        Dim before As List(Of String) = Parts(rule)
+        Assert.Equal(before, Parts(JointHost.Program.Reopen(rule)))
+    End Sub
+
+    <Fact>
+    Public Sub TheDialogShowsThePagesWithTheJointsValuesAndTheEavesPageOnlyWithAnEavesBeam()
+        Dim pages As RulePageArray = UserPages(Insert(Eaves))
+        Assert.Equal("Eaves hanger", pages.Title(2))
+        Assert.Equal("SRS", ComboKey(pages(0), "StrutTypeList"))
+        pages = UserPages(Insert(Vertical))
+        Assert.Equal(3, pages.Count)
+        Assert.Equal("Alternate", ComboKey(pages(1), "VerticalRailFixingFaceList"))
+    End Sub
+
+    Private Shared Function UserPages(rule As Object) As RulePageArray
+        UserPages = New RulePageArray
+        rule.GetUserPages(UserPages, New PropertySheetData)
+    End Function
+
+    Private Shared Function ComboKey(page As Object, name As String) As String
+        Return DirectCast(CType(page, Control).Controls.Find(name, True)(0), AxASTCONTROLSLib.AxAstComboTableControl).stringKey
+    End Function
+
+    <Fact>
+    Public Sub TheStrutTypeFollowsTheFixingFaceAndAPJRStrutCarriesThePJRSettings()
+        Dim p As List(Of String) = Parts(Insert(Vertical, "set SwapFirstType True", "set PJRMaterial S390"))
+        Assert.Equal(4, Count(p, "StraightBeam role=HCS#8"))
+        Assert.Equal(2, Count(p, "StraightBeam role=PJR#8"))
+        Assert.All(p.Where(Function(s) s.StartsWith("StraightBeam role=PJR#")), Sub(s) Assert.Contains("material=S390", s))
+        Assert.Equal(6, Count(Parts(Insert(Vertical, "set VerticalRailFixingFace Wide")), "StraightBeam role=PJR#8"))
+    End Sub
+
+    <Fact>
+    Public Sub CSectionRailsTakeTheCSectionBranch()
+        Dim rule As Object = Insert(TallC)
+        Assert.True(rule.IsCSection)
+        Assert.Equal("None", rule.SideRailFlushWeb)
+        Assert.Equal("Both", Insert(Eaves).SideRailFlushWeb)
+    End Sub
+
+    <Fact>
+    Public Sub TheDesignRulePicksTheBraceLevelsOnATallWall()
+        Assert.Equal("1,5,", Insert(TallC).DiagonalBraceRailLevels)
+    End Sub
+
+    <Fact>
+    Public Sub BracesOutsideTheAngleLimitsAreBuiltAsCleatsAndReported()
+        JointHost.Program.Messages.Clear()
+        Dim p As List(Of String) = Parts(Insert(Eaves, "set MinAngleOfDiagonalBrace 35"))
+        Assert.Equal(4, p.Where(Function(s) s.Contains("section=Talvedex Purlin Cleat/MET-Unavailable")).Count())
+        Assert.Contains("No diagonal brace fits at rail level 3: a brace must slope between 35° and 47.5° to the rails.", JointHost.Program.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub AStandardSpanOver15000IsSetOutAtHalfSpanWithAMessage()
+        JointHost.Program.Messages.Clear()
+        Dim rule As Object = Insert(TallC)
+        Assert.Contains("The bay span is over 15000: the struts are set out at half span.", JointHost.Program.Messages)
+        Assert.Equal(8000.0, rule.SettingOut1)
+        Assert.Equal(8, Count(Parts(rule), "StraightBeam role=SRS#6"))
+    End Sub
+
+    <Fact>
+    Public Sub ARestraintTypeWithoutAccessoryRowsCancelsTheInsert()
+        JointHost.Program.Messages.Clear()
+        Assert.Throws(Of ASBaseLibrary.CancelRuleException)(Function() Insert(Eaves, "set SideRailRestraintType XYZ"))
+        Assert.Contains("Support database not found for the selected cold rolled members", JointHost.Program.Messages)
+    End Sub
+
+End Class
