@@ -40,6 +40,18 @@ Public Class EavesBrace
     Public StiffenerClassName, StiffenerSectionName As String
 End Class
 
+''' <summary>A cold-rolled member's section: the standard key the accessory tables are keyed by, its depth, web gauge
+''' lines and thickness (table UK_SPT_CR_Accessories, keyed by section name; depth and thickness default to the profile's).</summary>
+Public Class MemberSectionData
+    Public StandardKEY As String = ""
+    Public Height, GaugeLine1, GaugeLine2, Thickness As Double
+
+    Public Shared Function ForSection(prof As ProfType) As MemberSectionData
+        ForSection = New MemberSectionData With {.Height = prof.getGeometricalData(eProfCommonData.profDepth), .Thickness = prof.getGeometricalData(eProfCommonData.eWebThickness)}
+        FillFromTable(ForSection, "UK_SPT_CR_Accessories", prof.getSectionName())
+    End Function
+End Class
+
 Public Class DiagonalBrace
     Public SectionName As String = ""
     Public ClassName As String = ""

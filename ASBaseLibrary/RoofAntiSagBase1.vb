@@ -41,7 +41,7 @@ Public Class RoofAntiSagBase1
     ''' <summary>X along the purlins from the bay start, Y up the slope from eaves to ridge, Z the roof normal with z = 0
     ''' at the purlins' bottom face (where the gauge lines are measured from).</summary>
     Public Property SystemCS As New CS3d
-    Public Property PurlinData As New PurlinProperties
+    Public Property PurlinData As MemberSectionData
     Public Property RoofSlope As Double
     Public Property RoofBaySpan As Double
     Protected m_SettingOut As Double()
@@ -56,12 +56,6 @@ Public Class RoofAntiSagBase1
     Protected BoltType, BoltGrade, BoltAssembly, WeldText As String
     Protected UpperWeldType, UpperWeldShape, UpperWeldPreparation, LowerWeldType, LowerWeldShape, LowerWeldPreparation, WeldContinuous As Integer
     Protected UpperWeldSize, LowerWeldSize, LowerWeldUpperDist, WeldSingleLength As Double
-
-    ''' <summary>Gauge lines and standard of the purlin section (table UK_SPT_CR_Accessories_Sections), its depth and thickness.</summary>
-    Public Class PurlinProperties
-        Public StandardKEY As String = ""
-        Public GaugeLine1, GaugeLine2, Thickness, Height As Double
-    End Class
 
     Protected Overrides Sub SupplyProperties()
         MyBase.SupplyProperties()
@@ -270,10 +264,9 @@ Public Class RoofAntiSagBase1
         RoofSlope = Math.Asin(Math.Min(1, Math.Abs(y.z))) * 180 / Math.PI
         RoofBaySpan = first.StartPoint.DistanceTo(first.EndPoint)
 
-        PurlinData = New PurlinProperties With {.Height = prof.getGeometricalData(eProfCommonData.profDepth), .Thickness = prof.getGeometricalData(eProfCommonData.eWebThickness)}
-        FillFromTable(PurlinData, "UK_SPT_CR_Accessories_Sections", prof.getSectionName())
+        PurlinData = MemberSectionData.ForSection(prof)
         ' Hot-rolled: a ridge beam that is not one of the cold-rolled sections of the accessory tables.
-        IsRidgeHotRolled = IsRidgeEavesBeam AndAlso Not DSCODBCCOMLib.OdbcTable.ReadRows("UK_SPT_CR_Accessories_Sections").Any(Function(r) String.Equals(r(0), RidgeEavesBeam.getProfType().getSectionName(), StringComparison.OrdinalIgnoreCase))
+        IsRidgeHotRolled = IsRidgeEavesBeam AndAlso Not DSCODBCCOMLib.OdbcTable.ReadRows("UK_SPT_CR_Accessories").Any(Function(r) String.Equals(r(0), RidgeEavesBeam.getProfType().getSectionName(), StringComparison.OrdinalIgnoreCase))
 
         If IsCantilever Then
             SettingOut1 = If(CantileverPosition = "Right", RoofBaySpan - CantileverOffset, CantileverOffset)

@@ -3,15 +3,6 @@
 Public Class RoofApexTieBase1
     Inherits ASRuleBase
 
-    ''' <summary>Data of the purlins' section: standard key (the section key), gauge lines (from table
-    ''' UK_SPT_CR_PurlinGaugeLines by standard key) and depth.</summary>
-    Public Class PurlinSection
-        Public StandardKEY As String = ""
-        Public GaugeLine1 As Double
-        Public GaugeLine2 As Double
-        Public Height As Double
-    End Class
-
     Public Property ManufacturerName As String = ""
     Public Property Purlin1 As StraightBeam
     Public Property Purlin2 As StraightBeam
@@ -20,7 +11,7 @@ Public Class RoofApexTieBase1
     Public Property SystemCS1 As CS3d
     ''' <summary>Purlin2's system CS at the end nearer SystemCS1's origin, with X running opposite to SystemCS1's X.</summary>
     Public Property SystemCS2 As CS3d
-    Public Property PurlinData As PurlinSection
+    Public Property PurlinData As MemberSectionData
     ''' <summary>Slope of Purlin1's roof plane in degrees (the angle of its depth direction to the vertical).</summary>
     Public Property RoofSlope1 As Double
     Public Property ExistingReferencePoints As Point3dArray
@@ -252,9 +243,7 @@ Public Class RoofApexTieBase1
         vertical.Create(0, 0, 1)
         RoofSlope1 = SystemCS1.ZAxis.GetAngle(vertical) * 180 / Math.PI
 
-        Dim prof As ProfType = Purlin1.getProfType()
-        PurlinData = New PurlinSection With {.StandardKEY = prof.getKey(), .Height = prof.getGeometricalData(eProfCommonData.profDepth)}
-        FillFromTable(PurlinData, "UK_SPT_CR_PurlinGaugeLines", PurlinData.StandardKEY)
+        PurlinData = MemberSectionData.ForSection(Purlin1.getProfType())
 
         Dim span As Double = Purlin1.StartPoint.DistanceTo(Purlin1.EndPoint)
         If ApexSystemType = "MidSpan" Then

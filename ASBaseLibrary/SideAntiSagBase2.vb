@@ -1,12 +1,3 @@
-''' <summary>The side rails' cold-rolled section: its depth, the web gauge lines measured from one face, and the
-''' standard key the accessory tables are keyed by (table UK_SPT_CR_Accessories_Members).</summary>
-Public Class SideRailData
-    Public StandardKEY As String = ""
-    Public Height As Double
-    Public GaugeLine1 As Double
-    Public GaugeLine2 As Double
-End Class
-
 ''' <summary>Base of the side-rail anti-sag rule: picks a stack of side rails and an optional eaves beam, and derives
 ''' the wall bay's system from them on every run.</summary>
 Public Class SideAntiSagBase2
@@ -22,7 +13,7 @@ Public Class SideAntiSagBase2
     ''' <summary>Bay system: origin at the bottom rail's start on its face, X along the rails, Y up the wall,
     ''' Z across the rail depth (0 to RailData.Height).</summary>
     Public Property SystemCS As New CS3d
-    Public Property RailData As New SideRailData
+    Public Property RailData As MemberSectionData
     Public Property BaySpan As Double
     Public Property EavesBraceData As New EavesBrace
 
@@ -129,11 +120,7 @@ Public Class SideAntiSagBase2
         y.Normalize()
         Dim z As Vector3d = x.CrossProduct(y)
 
-        Dim prof As ProfType = bottom.getProfType()
-        RailData = New SideRailData
-        FillFromTable(RailData, "UK_SPT_CR_Accessories_Members", prof.getKey())
-        RailData.StandardKEY = prof.getKey()
-        RailData.Height = prof.getGeometricalData(eProfCommonData.profDepth)
+        RailData = MemberSectionData.ForSection(bottom.getProfType())
 
         Dim origin As Point3d = bottom.StartPoint
         Dim toFace As Vector3d = ConstructVector3d(z.x, z.y, z.z)
