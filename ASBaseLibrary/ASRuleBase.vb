@@ -54,8 +54,6 @@ Public Class JointProperty
     Public Property Persistent As ePersistency
     Public Property Version As Integer
     Public Property FromDefaults As Boolean
-    Public Property InTemplate As Boolean
-    Public Property TemplateMatching As eTemplateMatching
 
     Public Sub WriteToFiler(pFiler As AstSTEELAUTOMATIONLib.IFiler)
         pFiler.WriteItem(Value, Name)
@@ -78,7 +76,7 @@ Public Class JointPropertyList
                         Optional version As Object = 1, Optional reserved As Object = Nothing, Optional fromDefaults As Boolean = True,
                         Optional inTemplate As Boolean = False, Optional matching As eTemplateMatching = eTemplateMatching.tmNone) As JointProperty
         Dim p As New JointProperty With {.Name = name, .Value = defaultValue, .DefaultValue = defaultValue, .Persistent = persistency,
-            .Version = If(version Is Nothing, 1, CInt(version)), .FromDefaults = fromDefaults, .InTemplate = inTemplate, .TemplateMatching = matching}
+            .Version = If(version Is Nothing, 1, CInt(version)), .FromDefaults = fromDefaults}
         If m_ByName.ContainsKey(name) Then m_Items.Remove(m_ByName(name))
         m_Items.Add(p)
         m_ByName(name) = p

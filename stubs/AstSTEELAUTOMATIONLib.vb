@@ -29,13 +29,6 @@ Namespace AstSTEELAUTOMATIONLib
         Public Shared Sub Remove(obj As AstObject)
             Objects.Remove(obj)
         End Sub
-        Public Shared Function FindAll(kind As eClassType) As AstObjectsArr
-            Dim r As New AstObjectsArr
-            For Each o In Objects
-                If o.IsKindOf(kind) Then r.Add(o)
-            Next
-            Return r
-        End Function
     End Class
 
     Friend Module Fmt
@@ -663,13 +656,11 @@ Namespace AstSTEELAUTOMATIONLib
     ''' Selection: answers each pick from the queue the host fills; an empty queue is the user cancelling.
     Public Class AstUI
         Private ReadOnly picks As New Queue(Of KeyValuePair(Of Object, Point3d))
-        Public Property LastPrompt As String = ""
         ''' obj: a model object, an AstObjectsArr (multi-pick) or Nothing (Enter, no selection).
         Public Sub AddPick(obj As Object, Optional pickPoint As Point3d = Nothing)
             picks.Enqueue(New KeyValuePair(Of Object, Point3d)(obj, pickPoint))
         End Sub
         Public Function PickObject(prompt As String, ByRef pickPoint As Point3d) As Object
-            LastPrompt = prompt
             If picks.Count = 0 Then Throw New COMException("Selection cancelled", &H80040100)
             Dim p = picks.Dequeue()
             If p.Value IsNot Nothing Then pickPoint = p.Value.Clone()
