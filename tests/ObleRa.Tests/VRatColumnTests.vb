@@ -5,7 +5,7 @@ Public Class VRatColumnTests
     ''' <summary>A sample model with the rails' section replaced (written to a temporary file).</summary>
     Private Shared Function WithRails(modelName As String, className As String, sectionName As String) As String
         Dim file As String = Path.GetTempFileName()
-        Dim sample As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "examples", "models", modelName)
+        Dim sample As String = Path.Combine(ModelDir, modelName)
         IO.File.WriteAllText(file, IO.File.ReadAllText(sample).Replace("""Talvedex Zeds"" ""TZ 17016""", """" & className & """ """ & sectionName & """"))
         Return file
     End Function
