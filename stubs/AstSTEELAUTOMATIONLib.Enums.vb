@@ -77,12 +77,15 @@ Namespace AstSTEELAUTOMATIONLib
         eXAxisDir = 1 : ASTDIRECTION_Y = 2 : eZAxisDir = 3 : Z_Axis = 3 : W = 3
     End Enum
 
-    ''' Profile dimension codes: 1 depth (h), 2 width (b), 3 web thickness.
+    ''' Profile dimension codes: 1 depth (h), 2 width (b), 3 web thickness, 4 flange thickness, 6 lip length. The spellings
+    ''' the rules read a plate's thickness by (h, PROF_H, Depth_h, t1, LSecondDim, ISTRAIGHT_PROF_WIDTH) read the depth,
+    ''' which is a flat's thickness.
     Public Enum eProfCommonData
         profDepth = 1 : eProfCD_Height = 1 : h = 1 : PROF_H = 1 : Depth_h = 1 : t1 = 1 : LSecondDim = 1
+        ISTRAIGHT_PROF_WIDTH = 1
         profWidth = 2 : eProfWidth = 2 : b = 2 : PCD_WIDTH = 2 : ePCD_PROF_WIDTH = 2 : eWidth = 2
-        ISTRAIGHT_PROF_WIDTH = 2 : ISTRAIGHT_PROF_FLANGE_WIDTH = 2 : eDataCode_bflange = 2 : eDataCode_tflange = 2
-        eWebThickness = 3
+        ISTRAIGHT_PROF_FLANGE_WIDTH = 2 : eDataCode_bflange = 2 : eDataCode_tflange = 2
+        eWebThickness = 3 : eFlangeThickness = 4 : eLipLength = 6
     End Enum
 
     ''' Reference axis on the section, value = 3·row + column: row 0 top (+Z), 1 centre, 2 bottom (−Z);

@@ -589,6 +589,12 @@ Namespace AstSTEELAUTOMATIONLib
                 Return getGeometricalData(eProfCommonData.profWidth)
             End Get
         End Property
+        ''' The section's shape: I, Z, C, HOLLOW, ANGLE, FLAT or ROUND ("" for a row without one).
+        Public ReadOnly Property Shape As String
+            Get
+                Return If(row.Length > 7, row(7).ToUpperInvariant(), "")
+            End Get
+        End Property
         Private Shared Function Rows() As Dictionary(Of String, String())
             If table Is Nothing Then
                 Dim t As New Dictionary(Of String, String())(StringComparer.OrdinalIgnoreCase)
@@ -616,8 +622,9 @@ Namespace AstSTEELAUTOMATIONLib
         Public Sub getSectionClass(className As String, sectionName As String, ByRef sectionClass As String)
             sectionClass = row(0)
         End Sub
-        ''' Column 3 + code: 1 depth, 2 width, 3 web thickness.
+        ''' Field 2 + code (from 0): 1 depth, 2 width, 3 web thickness, 4 flange thickness, 6 lip (0 for a row without one).
         Public Function getGeometricalData(code As eProfCommonData) As Double
+            If 2 + CInt(code) >= row.Length Then Return 0
             Return Double.Parse(row(2 + CInt(code)), CultureInfo.InvariantCulture)
         End Function
     End Class

@@ -5,12 +5,12 @@ Public Class SideRailAntiSagTests
     Public Sub InsertBuildsStrutsEavesHangerAndBracesAtTheChosenLevels()
         Dim p As List(Of String) = Parts(Insert(Eaves))
         Assert.Equal(8, Count(p, "StraightBeam role=SRS#6"))
-        Assert.Contains(p, Function(s) s.StartsWith("StraightBeam role=SRS#600 section=Talvedex Strut/SRS 70 from (3014.0,30.9,-10.0) to (3014.0,1767.5,-10.0)"))
+        Assert.Contains(p, Function(s) s.StartsWith("StraightBeam role=SRS#600 section=Talvedex Strut/SRS 70 from (3014.0,-0.8,-10.0) to (3014.0,1799.2,-10.0)"))
         Assert.Equal(2, Count(p, "StraightBeam role=SRS#63"))
         Assert.Equal(2, Count(p, "StraightBeam role=Cold_Rolled_Acc#43"))
         Assert.Equal(2, Count(p, "StraightBeam role=Cold_Rolled_Acc#33"))
         Assert.Equal(2, Count(p, "StraightBeam role=Cold_Rolled_Tie#20"))
-        Assert.Contains(p, Function(s) s.StartsWith("StraightBeam role=Cold_Rolled_Tie#200 section=Talvedex Diagonal Brace/DB 50x2 from (2900.0,32.5,35.0) to (50.0,1767.5,35.0)"))
+        Assert.Contains(p, Function(s) s.StartsWith("StraightBeam role=Cold_Rolled_Tie#200 section=Talvedex Diagonal Brace/DB 50x2 from (2900.0,0.8,35.0) to (50.0,1799.2,35.0)"))
         Assert.Equal(2, Count(p, "StraightBeam role=Cold_Rolled_Tie#22"))
         Assert.Equal(4, Count(p, "StraightBeam role=Cold_Rolled_Tie#"))
     End Sub
@@ -64,7 +64,7 @@ Public Class SideRailAntiSagTests
     Public Sub CSectionRailsTakeTheCSectionBranch()
         Dim rule As Object = Insert(TallC)
         Assert.True(rule.IsCSection)
-        Assert.Equal("None", rule.SideRailFlushWeb)
+        Assert.Equal("Bottom", rule.SideRailFlushWeb)
         Assert.Equal("Both", Insert(Eaves).SideRailFlushWeb)
     End Sub
 

@@ -18,8 +18,8 @@ Public Class VRatColumnTests
         Assert.Equal(6, Count(p, "Bolt role=Bolt#1"))
         Assert.Equal(6, Count(p, "Hole role=Hole#11"))
         Assert.Equal(3, Count(p, "Weld role=Weld#9"))
-        Assert.StartsWith("StraightBeam role=HCS#50 section=Talvedex Struts/HCS 50 from (-70.0,1532.5,85.0) to (-70.0,2967.5,85.0)", p(0))
-        Assert.Contains(p, Function(s) s.StartsWith("StraightBeam role=HCS#52 section=Talvedex Struts/HCS 50 from (-70.0,4532.5,85.0) to (-70.0,5760.0,85.0)"))
+        Assert.StartsWith("StraightBeam role=HCS#50 section=Talvedex Struts/HCS 50 from (-70.0,1499.2,85.0) to (-70.0,2999.2,85.0)", p(0))
+        Assert.Contains(p, Function(s) s.StartsWith("StraightBeam role=HCS#52 section=Talvedex Struts/HCS 50 from (-70.0,4499.2,85.0) to (-70.0,5760.0,85.0)"))
     End Sub
 
     <Fact>
@@ -66,7 +66,7 @@ Public Class VRatColumnTests
     Public Sub RailCleatStrutsStandOffTheExistingRailCleatsAndTheEavesStrutIsBoltedToTheEavesBeam()
         Dim p As List(Of String) = Parts(Insert("vratcolumn-railcleat.model"))
         Assert.Equal(3, Count(p, "StraightBeam role=HCS#5"))
-        Assert.Contains("StraightBeam role=Cleat#60 section=Talvedex Cleats/SC 100x6 from (-65.0,1540.5,55.0)", p(0))
+        Assert.Contains("StraightBeam role=Cleat#60 section=Talvedex Cleats/SC 100x6 from (-65.0,1508.8,55.0)", p(0))
         Assert.Equal(1, Count(p, "Bolt role=Bolt#1 8.8 SET d=12 1x2 pitch 0x40 at (-28.0,5760.0,30.0) axis (0.000,1.000,0.000) site connects [Cleat#622,EB]"))
         Assert.Equal(1, Count(p, "Hole role=Hole#11 round d=14 1x2 pitch 0x40 in TEB 17016"))
     End Sub
@@ -75,15 +75,16 @@ Public Class VRatColumnTests
     Public Sub RailCleat3TakesTheBoltOfTheOtherSideWhenOnlyOneIsFoundAtARail()
         Dim p As List(Of String) = Parts(Insert("vratcolumn-nobolts.model", "set VRatColumnChangeHanding True", "set VRatColumnFixingMethod RailCleat3"))
         Assert.Equal(3, Count(p, "StraightBeam role=HCS#5"))
-        Assert.Equal(5, p.Where(Function(s) s.Contains("section=Talvedex Cleats/SC3 114x6")).Count())
-        Assert.StartsWith("StraightBeam role=Cleat#70 section=Talvedex Cleats/SC3 114x6 from (-22.0,1540.5,83.4)", p(0))
+        ' Only the upper rails' ends, where the strut meets the web, pass the flange check that RailCleat3 asks for.
+        Assert.Equal(2, p.Where(Function(s) s.Contains("section=Talvedex Cleats/SC3 114x6")).Count())
+        Assert.StartsWith("StraightBeam role=Cleat#700 section=Talvedex Cleats/SC3 114x6 from (-22.0,2991.2,83.4)", p(1))
     End Sub
 
     <Fact>
     Public Sub ChangedHandingBuildsOnTheRightRails()
         Dim p As List(Of String) = Parts(Insert("vratcolumn-columncleat.model", "set VRatColumnChangeHanding True"))
         Assert.Equal(3, Count(p, "StraightBeam role=HCS#5"))
-        Assert.StartsWith("StraightBeam role=HCS#50 section=Talvedex Struts/HCS 50 from (70.0,2967.5,85.0) to (70.0,1532.5,85.0)", p(0))
+        Assert.StartsWith("StraightBeam role=HCS#50 section=Talvedex Struts/HCS 50 from (70.0,2999.2,85.0) to (70.0,1499.2,85.0)", p(0))
         Assert.Equal(6, Count(p, "StraightBeam role=Cleat#7"))
     End Sub
 
