@@ -18,6 +18,15 @@ Public Class RoofAntiSagTests
     End Sub
 
     <Fact>
+    Public Sub PurlinCleatBoltsLandOnTheWebAndAngleStrutsEndTheirGapClearOfIt()
+        ' P2's web is 2 thick about y 1477.2: the cleat bolt sits on its up-slope face, and the AD strut below is cut
+        ' 10 short of its down-slope face (EndGap 5 + Thickness 2 along the slope, measured from the face the ray meets).
+        Dim p As List(Of String) = Parts(Insert("roof-antisag-diagonals.model"))
+        Assert.Contains(p, Function(s) s.StartsWith("Bolt role=StrutBolts 8.8 HSFG d=12 1x2 pitch 0x100 at (2500.0,1478.2,6260.7) axis (0.000,0.985,0.174) site connects [Cold_Rolled_Acc#48000,P2,"))
+        Assert.Contains(p, Function(s) s.StartsWith("BeamShortening at end of AD 200: plane (2500.0,1466.4,6258.6)"))
+    End Sub
+
+    <Fact>
     Public Sub RestraintPageSagBarTypeNoneRebuildsWithoutStruts()
         Dim rule As Object = Insert("roof-antisag-standard.model", "page 1 SagBarTypeList None")
         Dim p As List(Of String) = Parts(rule)

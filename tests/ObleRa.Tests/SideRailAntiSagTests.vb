@@ -69,6 +69,14 @@ Public Class SideRailAntiSagTests
     End Sub
 
     <Fact>
+    Public Sub CRailsOpenTowardsTheStrutTakePackingPlatesAndCountersunkBolts()
+        ' The bottom rail's lips face the strut above it: a Packer 6 against its web face (y -30.9), bolted countersunk.
+        Dim p As List(Of String) = Parts(Insert(TallC))
+        Assert.Contains(p, Function(s) s.StartsWith("StraightBeam role=Cold_Rolled_Strut#1000 section=Talvedex Cleat/Packer 6 from (7900.0,-27.9,-65.0) to (7900.0,-27.9,65.0)"))
+        Assert.Contains(p, Function(s) s.StartsWith("Bolt role=Bolt#99 8.8 CSK d=12 1x2 pitch 0x70 at (7900.0,-24.9,0.0)") AndAlso s.EndsWith("connects [Cold_Rolled_Tie#200,R1,Cold_Rolled_Strut#1000] changed holes: countersunk,round"))
+    End Sub
+
+    <Fact>
     Public Sub TheDesignRulePicksTheBraceLevelsOnATallWall()
         Assert.Equal("1,5,", Insert(TallC).DiagonalBraceRailLevels)
     End Sub
