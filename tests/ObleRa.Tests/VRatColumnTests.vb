@@ -72,6 +72,11 @@ Public Class VRatColumnTests
     End Sub
 
     <Fact>
+    Public Sub RailsDrawnToTheColumnAxisAndTurnedAboutItStillBuild()
+        Assert.Equal(3, Count(Parts(Insert("vratcolumn-railcleat-turned.model")), "StraightBeam role=PJR#4"))
+    End Sub
+
+    <Fact>
     Public Sub RailCleat3TakesTheBoltOfTheOtherSideWhenOnlyOneIsFoundAtARail()
         Dim p As List(Of String) = Parts(Insert("vratcolumn-nobolts.model", "set VRatColumnChangeHanding True", "set VRatColumnFixingMethod RailCleat3"))
         Assert.Equal(3, Count(p, "StraightBeam role=HCS#5"))
