@@ -6,36 +6,36 @@ Namespace DSCODBCCOMLib
 
     ''' <summary>One table (a CSV file: header line, then rows; column 0 is the row key) with search criteria and a current row.</summary>
     Public Class OdbcTable
-        Private Shared ReadOnly Cache As New Dictionary(Of String, List(Of String()))(StringComparer.OrdinalIgnoreCase)
-        Private ReadOnly _criteria As New Dictionary(Of Integer, Object)
-        Private _rows As New List(Of String())
-        Private _current As Integer = -1
+        Private Shared ReadOnly m_Cache As New Dictionary(Of String, List(Of String()))(StringComparer.OrdinalIgnoreCase)
+        Private ReadOnly m_Criteria As New Dictionary(Of Integer, Object)
+        Private m_Rows As New List(Of String())
+        Private m_Current As Integer = -1
 
         Public Sub SetCurrent(tableName As String)
-            _rows = ReadRows(tableName)
-            _criteria.Clear()
-            _current = -1
+            m_Rows = ReadRows(tableName)
+            m_Criteria.Clear()
+            m_Current = -1
         End Sub
 
         Public Sub AddSearchCriteria(column As Integer, value As Object)
-            _criteria(column) = value
+            m_Criteria(column) = value
         End Sub
 
         ''' <summary>Makes the first row matching every criterion current and returns its index, or -1. The criteria are used up.</summary>
         Public Function Search() As Integer
-            _current = _rows.FindIndex(Function(r) _criteria.All(Function(c) Cell(r, c.Key) IsNot Nothing AndAlso SameValue(Cell(r, c.Key), c.Value)))
-            _criteria.Clear()
-            Return _current
+            m_Current = m_Rows.FindIndex(Function(r) m_Criteria.All(Function(c) Cell(r, c.Key) IsNot Nothing AndAlso SameValue(Cell(r, c.Key), c.Value)))
+            m_Criteria.Clear()
+            Return m_Current
         End Function
 
         Public Function SetCurrentKey(key As Object) As Integer
-            _current = _rows.FindIndex(Function(r) SameValue(Cell(r, 0), key))
-            Return _current
+            m_Current = m_Rows.FindIndex(Function(r) SameValue(Cell(r, 0), key))
+            Return m_Current
         End Function
 
         Public Function GetAt(column As Integer) As String
-            If _current < 0 Then Return ""
-            Return If(Cell(_rows(_current), column), "")
+            If m_Current < 0 Then Return ""
+            Return If(Cell(m_Rows(m_Current), column), "")
         End Function
 
         Private Shared Function Cell(row As String(), column As Integer) As String
@@ -55,23 +55,18 @@ Namespace DSCODBCCOMLib
             Return all.Skip(1).ToList()
         End Function
 
-        ''' <summary>The CSV file of a table: in OBLERA_DATA, else in the Data folder beside this assembly or the application.</summary>
+        ''' <summary>The CSV file of a table: in the Data folder beside this assembly or the application.</summary>
         Public Shared Function TablePath(tableName As String) As String
             Dim name As String = If(tableName, "").Trim()
             Do While name.StartsWith("AstorRules.", StringComparison.OrdinalIgnoreCase)
                 name = name.Substring(11)
             Loop
-            Dim dirs As New List(Of String)
-            If Not String.IsNullOrEmpty(Environment.GetEnvironmentVariable("OBLERA_DATA")) Then dirs.Add(Environment.GetEnvironmentVariable("OBLERA_DATA"))
-            dirs.Add(Path.Combine(AssemblyFolder, "Data"))
-            dirs.Add(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data"))
-            For Each d As String In dirs.Where(Function(x) Directory.Exists(x))
+            Dim dirs() As String = {Path.Combine(AssemblyFolder, "Data"), Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data")}
+            For Each d As String In dirs
                 Dim f As String = Path.Combine(d, name & ".csv")
                 If File.Exists(f) Then Return f
-                f = Directory.GetFiles(d, "*.csv").FirstOrDefault(Function(p) String.Equals(Path.GetFileNameWithoutExtension(p), name, StringComparison.OrdinalIgnoreCase))
-                If f IsNot Nothing Then Return f
             Next
-            Throw New FileNotFoundException("Table " & name & " not found: no " & name & ".csv in " & String.Join(", ", dirs.Distinct()), name & ".csv")
+            Throw New FileNotFoundException("Table " & name & " not found: no " & name & ".csv in " & String.Join(", ", dirs), name & ".csv")
         End Function
 
         Friend Shared ReadOnly Property AssemblyFolder As String
@@ -82,9 +77,9 @@ Namespace DSCODBCCOMLib
 
         ''' <summary>All lines of a CSV file, header included, each split into trimmed fields ("..." may hold commas, "" is a quote).</summary>
         Friend Shared Function ReadFile(fileName As String) As List(Of String())
-            SyncLock Cache
+            SyncLock m_Cache
                 Dim rows As List(Of String()) = Nothing
-                If Cache.TryGetValue(fileName, rows) Then Return rows
+                If m_Cache.TryGetValue(fileName, rows) Then Return rows
                 rows = New List(Of String())
                 For Each line As String In File.ReadAllLines(fileName)
                     If line.Trim() = "" Then Continue For
@@ -93,7 +88,8 @@ Namespace DSCODBCCOMLib
                         Dim ch As Char = line(i)
                         If quoted Then
                             If ch = """"c AndAlso i + 1 < line.Length AndAlso line(i + 1) = """"c Then
-                                sb.Append(ch) : i += 1
+                                sb.Append(ch)
+                                i += 1
                             ElseIf ch = """"c Then
                                 quoted = False
                             Else
@@ -102,7 +98,8 @@ Namespace DSCODBCCOMLib
                         ElseIf ch = """"c Then
                             quoted = True
                         ElseIf ch = ","c Then
-                            fields.Add(sb.ToString().Trim()) : sb.Clear()
+                            fields.Add(sb.ToString().Trim())
+                            sb.Clear()
                         Else
                             sb.Append(ch)
                         End If
@@ -110,7 +107,7 @@ Namespace DSCODBCCOMLib
                     fields.Add(sb.ToString().Trim())
                     rows.Add(fields.ToArray())
                 Next
-                Cache(fileName) = rows
+                m_Cache(fileName) = rows
                 Return rows
             End SyncLock
         End Function
