@@ -9,9 +9,9 @@ Public Class RoofApexTieTests
         Dim p As List(Of String) = Parts(Insert("apex-tie-rods.model"))
         Dim rods = Starting(p, "StraightBeam role=Cold_Rolled_Tie")
         Assert.Single(rods)
-        Assert.Contains("from (3000.0,-200.0,0.0) to (3000.0,200.0,0.0)", rods(0))
+        Assert.Contains("from (3000.0,-209.1,33.8) to (3000.0,209.1,33.8)", rods(0))
         Assert.Equal(2, Count(p, "BeamShortening"))
-        Assert.Equal(2, Starting(p, "Hole").Where(Function(s) s.Contains("in Z 20016")).Count())
+        Assert.Equal(2, Starting(p, "Hole").Where(Function(s) s.Contains("in TZ 20016")).Count())
     End Sub
 
     <Fact>
