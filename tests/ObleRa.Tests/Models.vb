@@ -14,6 +14,14 @@ Friend Module Models
         Return JointHost.Program.Insert(JointHost.Program.LoadModel(file))
     End Function
 
+    ''' <summary>A sample model with its Zed or C members (purlins or rails) of another section, written to a temporary file.</summary>
+    Friend Function WithMembers(modelName As String, className As String, sectionName As String) As String
+        Dim file As String = Path.GetTempFileName()
+        Dim sample As String = IO.File.ReadAllText(Path.Combine(ModelDir, modelName))
+        IO.File.WriteAllText(file, Text.RegularExpressions.Regex.Replace(sample, """Talvedex (Zeds|Cees)"" ""T[ZC] \d+""", """" & className & """ """ & sectionName & """"))
+        Return file
+    End Function
+
     ''' <summary>One line per object the joint created.</summary>
     Friend Function Parts(rule As Object) As List(Of String)
         Dim list As New List(Of String)

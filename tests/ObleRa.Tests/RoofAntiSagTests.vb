@@ -119,4 +119,18 @@ Public Class RoofAntiSagTests
         Assert.Equal(6, Count(p, "Weld"))
     End Sub
 
+    <Theory>
+    <InlineData("Talvedex Zeds", "TZ 17016")>
+    <InlineData("Talvedex Zeds", "TZ 20016")>
+    <InlineData("Talvedex Zeds", "TZ 20020")>
+    <InlineData("Talvedex Cees", "TC 17016")>
+    <InlineData("Talvedex Cees", "TC 20016")>
+    Public Sub EachPurlinOfTheCatalogueTakesStrutsCleatsAndBracesOfItsDepth(className As String, sectionName As String)
+        Dim p As List(Of String) = Parts(Insert(WithMembers("roof-antisag-diagonals.model", className, sectionName)))
+        Dim ofDepth As List(Of String) = p.Where(Function(s) s.Contains(" " & sectionName.Substring(3, 3) & " from")).ToList()
+        Assert.Equal(5, ofDepth.Where(Function(s) s.Contains("section=Talvedex Strut/")).Count())
+        Assert.Equal(9, ofDepth.Where(Function(s) s.Contains("section=Talvedex Purlin Cleat/")).Count())
+        Assert.Equal(4, Count(p, "StraightBeam role=Cold_Rolled_Diag_Tie"))
+    End Sub
+
 End Class

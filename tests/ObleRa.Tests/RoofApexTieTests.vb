@@ -74,4 +74,15 @@ Public Class RoofApexTieTests
         Assert.Equal(0, Count(p, "Bolt"))
     End Sub
 
+    <Theory>
+    <InlineData("Talvedex Zeds", "TZ 17016")>
+    <InlineData("Talvedex Zeds", "TZ 20016")>
+    <InlineData("Talvedex Zeds", "TZ 20020")>
+    <InlineData("Talvedex Cees", "TC 17016")>
+    <InlineData("Talvedex Cees", "TC 20016")>
+    Public Sub EachPurlinOfTheCatalogueTakesRodsAndStruts(className As String, sectionName As String)
+        Assert.Equal(1, Count(Parts(Insert(WithMembers("apex-tie-rods.model", className, sectionName))), "StraightBeam role=Cold_Rolled_Tie"))
+        Assert.Equal(2, Count(Parts(Insert(WithMembers("apex-tie-struts.model", className, sectionName))), "StraightBeam role=Cold_Rolled_Strut"))
+    End Sub
+
 End Class

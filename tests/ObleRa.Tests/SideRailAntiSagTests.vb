@@ -97,4 +97,19 @@ Public Class SideRailAntiSagTests
         Assert.Contains("Support database not found for the selected cold rolled members", JointHost.Program.Messages)
     End Sub
 
+    <Theory>
+    <InlineData("Talvedex Zeds", "TZ 17016")>
+    <InlineData("Talvedex Zeds", "TZ 20016")>
+    <InlineData("Talvedex Zeds", "TZ 20020")>
+    <InlineData("Talvedex Cees", "TC 17016")>
+    <InlineData("Talvedex Cees", "TC 20016")>
+    Public Sub EachRailOfTheCatalogueTakesStrutsOfEachTypeAndBraces(className As String, sectionName As String)
+        Dim p As List(Of String) = Parts(Insert(WithMembers(Eaves, className, sectionName)))
+        Assert.Equal(8, Count(p, "StraightBeam role=SRS#6"))
+        Assert.Equal(4, Count(p, "StraightBeam role=Cold_Rolled_Tie#2"))
+        p = Parts(Insert(WithMembers(Vertical, className, sectionName)))
+        Assert.Equal(2, Count(p, "StraightBeam role=HCS"))
+        Assert.Equal(4, Count(p, "StraightBeam role=PJR"))
+    End Sub
+
 End Class

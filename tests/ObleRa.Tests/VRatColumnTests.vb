@@ -1,14 +1,4 @@
-Imports System.IO
-
 Public Class VRatColumnTests
-
-    ''' <summary>A sample model with the rails' section replaced (written to a temporary file).</summary>
-    Private Shared Function WithRails(modelName As String, className As String, sectionName As String) As String
-        Dim file As String = Path.GetTempFileName()
-        Dim sample As String = Path.Combine(ModelDir, modelName)
-        IO.File.WriteAllText(file, IO.File.ReadAllText(sample).Replace("""Talvedex Zeds"" ""TZ 17016""", """" & className & """ """ & sectionName & """"))
-        Return file
-    End Function
 
     <Fact>
     Public Sub InsertBuildsAStrutBetweenNeighbouringRailsAndToTheEavesBeamOnColumnCleats()
@@ -97,14 +87,22 @@ Public Class VRatColumnTests
 
     <Fact>
     Public Sub RailsWithoutAccessoriesCancelTheRuleNamingTheSection()
-        Assert.Throws(Of ASBaseLibrary.CancelRuleException)(Function() Insert(WithRails("vratcolumn-columncleat.model", "UKB", "UB 203x133x25")))
+        Assert.Throws(Of ASBaseLibrary.CancelRuleException)(Function() Insert(WithMembers("vratcolumn-columncleat.model", "UKB", "UB 203x133x25")))
         Assert.Equal("No cold rolled accessories for the section UB 203x133x25", JointHost.Program.Messages.Last())
     End Sub
 
-    <Fact>
-    Public Sub CSectionRailsAreKnownByTheirStandardKey()
-        Assert.True(Insert(WithRails("vratcolumn-finplate.model", "Talvedex Cees", "TC 17016")).IsCSection)
-        Assert.False(Insert("vratcolumn-finplate.model").IsCSection)
+    <Theory>
+    <InlineData("Talvedex Zeds", "TZ 17016")>
+    <InlineData("Talvedex Zeds", "TZ 20016")>
+    <InlineData("Talvedex Zeds", "TZ 20020")>
+    <InlineData("Talvedex Cees", "TC 17016")>
+    <InlineData("Talvedex Cees", "TC 20016")>
+    Public Sub EachRailOfTheCatalogueTakesStrutsOnBothFacesAndCSectionsAreKnownByTheirStandardKey(className As String, sectionName As String)
+        Dim model As String = WithMembers("vratcolumn-columncleat.model", className, sectionName)
+        Dim rule As Object = Insert(model)
+        Assert.Equal(3, Count(Parts(rule), "StraightBeam role=HCS#5"))
+        Assert.Equal(className = "Talvedex Cees", rule.IsCSection)
+        Assert.Equal(3, Count(Parts(Insert(model, "set VRatColumnFixingFace Wide")), "StraightBeam role=PJR#4"))
     End Sub
 
 End Class
