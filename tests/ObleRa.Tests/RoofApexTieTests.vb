@@ -9,9 +9,9 @@ Public Class RoofApexTieTests
         Dim p As List(Of String) = Parts(Insert("apex-tie-rods.model"))
         Dim rods = Starting(p, "StraightBeam role=Cold_Rolled_Tie")
         Assert.Single(rods)
-        Assert.Contains("from (3000.0,-200.0,0.0) to (3000.0,200.0,0.0)", rods(0))
+        Assert.Contains("from (3000.0,-209.1,33.8) to (3000.0,209.1,33.8)", rods(0))
         Assert.Equal(2, Count(p, "BeamShortening"))
-        Assert.Equal(2, Starting(p, "Hole").Where(Function(s) s.Contains("in Z 20016")).Count())
+        Assert.Equal(2, Starting(p, "Hole").Where(Function(s) s.Contains("in TZ 20016")).Count())
     End Sub
 
     <Fact>
@@ -72,6 +72,17 @@ Public Class RoofApexTieTests
         Assert.Contains("from (4558.0,", struts(1))
         Assert.Equal(4, Starting(p, "Hole").Where(Function(s) s.Contains("in L 80x60x6")).Count())
         Assert.Equal(0, Count(p, "Bolt"))
+    End Sub
+
+    <Theory>
+    <InlineData("Talvedex Zeds", "TZ 17016")>
+    <InlineData("Talvedex Zeds", "TZ 20016")>
+    <InlineData("Talvedex Zeds", "TZ 20020")>
+    <InlineData("Talvedex Cees", "TC 17016")>
+    <InlineData("Talvedex Cees", "TC 20016")>
+    Public Sub EachPurlinOfTheCatalogueTakesRodsAndStruts(className As String, sectionName As String)
+        Assert.Equal(1, Count(Parts(Insert(WithMembers("apex-tie-rods.model", className, sectionName))), "StraightBeam role=Cold_Rolled_Tie"))
+        Assert.Equal(2, Count(Parts(Insert(WithMembers("apex-tie-struts.model", className, sectionName))), "StraightBeam role=Cold_Rolled_Strut"))
     End Sub
 
 End Class
