@@ -877,9 +877,9 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         Me.m_TopChordDirection = New Vector3d
         Me.m_TopChordDirection = tempPnt1.Subtract(tempPnt2)
         Me.m_TopChordDirection.Normalize()
-        ' The top chord direction is flipped when its angle to X, measured about Z, exceeds PI /
-        ' 2, so both chord directions run the same way.
-        If Me.m_SystemCS.XAxis.GetAngleWithReference(Me.m_TopChordDirection, Me.m_SystemCS.ZAxis) > PI / 2 Then
+        ' The top chord direction is flipped when its unsigned angle to X exceeds PI / 2, so both
+        ' chord directions run the same way.
+        If Me.m_SystemCS.XAxis.GetAngle(Me.m_TopChordDirection) > PI / 2 Then
             Me.m_TopChordDirection.Multiply(-1)
         End If
 
@@ -1011,7 +1011,9 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         Dim tempplane As New plane
 
         LacingCS.setFrom(Me.m_SystemCS)
-        If Me.RotateLacings = True Then
+        ' A section's depth lies along its CS's Z, here the plane normal: an unrotated lacing is
+        ' turned about X so its depth lies in the plane, as the set-out in CreateObjects assumes.
+        If Me.RotateLacings = False Then
             LacingCS.RotateCSAroundX(PI / 2)
         End If
 
@@ -1571,12 +1573,13 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
 
             tempCS.setFrom(Me.m_SystemCS)
             tmpVec = tempOuterPnt.Subtract(tempInnerPnt)
-            ' The system CS is turned about Z until X lies along the vertical. Rotating about X
-            ' matches the width-or-depth choice made for this node in CreateObjects.
+            ' The system CS is turned about Z until X lies along the vertical. An unrotated vertical
+            ' is turned about X so its depth lies in the plane, matching the width-or-depth choice
+            ' made for this node in CreateObjects.
             tempAngle1 = tempCS.XAxis.GetAngleWithReference(tmpVec, tempCS.ZAxis)
             tempCS.RotateCSAroundZ(tempAngle1)
 
-            If Me.m_RotateAdditionalLacings(i + 1).Value Then
+            If Not Me.m_RotateAdditionalLacings(i + 1).Value Then
                 tempCS.RotateCSAroundX(PI / 2)
             End If
 
