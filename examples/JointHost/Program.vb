@@ -52,7 +52,8 @@ Public Module Program
     End Function
 
     ''' <summary>Reads a model file: `rule Name`, `beam id "class" "section" x1 y1 z1 x2 y2 z2 [zx zy zz]` (optional: the
-    ''' section's depth direction, else as near the vertical as it goes), the user's picks in order
+    ''' section's depth direction, else as near the vertical as it goes), a beam bent on the shorter arc from its start to
+    ''' its end about a centre: `bent id "class" "section" x1 y1 z1 x2 y2 z2 cx cy cz`, the user's picks in order
     ''' (`pick id [start|end]`, `picks id id ...`, `pick -` for none), `set Property Value` lines and, after the insert,
     ''' the user's edits in the joint dialog (`page n ControlName value`, n counted from 1). An existing bolt group:
     ''' `bolt id diameter x y z ax ay az nx ny dx dy part ...` (centre, bolt axis, nx × ny bolts spaced dx along world X
@@ -66,6 +67,9 @@ Public Module Program
                 Case "rule" : m.RuleName = t(1)
                 Case "beam"
                     m.Objects(t(1)) = New StraightBeam(t(2), t(3), New Role(t(1)), Pt(t, 4), Pt(t, 7), DepthCS(t)) With {.Name = t(1)}
+                    AstSTEELAUTOMATIONLib.Drawing.Add(m.Objects(t(1)))
+                Case "bent"
+                    m.Objects(t(1)) = New BentBeam(t(2), t(3), New Role(t(1)), Pt(t, 4), Pt(t, 7), Pt(t, 10), Nothing) With {.Name = t(1)}
                     AstSTEELAUTOMATIONLib.Drawing.Add(m.Objects(t(1)))
                 Case "bolt"
                     Dim cs As New CS3d With {.Origin = Pt(t, 3), .ZAxis = Vec(t, 6)}

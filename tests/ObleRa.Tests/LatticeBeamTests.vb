@@ -80,6 +80,14 @@ Public Class LatticeBeamTests
     End Sub
 
     <Fact>
+    Public Sub CurvedBottomChordTrimsTheSetOutMembersOnTheArcsFace()
+        Dim rule As Object = Insert("lattice-beam-curved-bottom.model")
+        ' The arc's outer face has radius 20500 + 50 about (4500,-20000): at x 500 it is at sqrt(20550² - 4000²) - 20000.
+        Assert.Contains("from (500.0,156.9,0.0) to (500.0,1450.0,0.0)", rule.Joint.InputObjects(2).ToString())
+        Assert.Contains("from (5000.0,543.9,0.0) to (5000.0,1450.0,0.0)", rule.Joint.InputObjects(5).ToString())
+    End Sub
+
+    <Fact>
     Public Sub SaveAndReopenRebuildsTheSameParts()
         Dim rule As Object = Insert("lattice-beam.model")
         Dim before As List(Of String) = Parts(rule)
