@@ -106,6 +106,7 @@ Public Class SideAntiSagBase2
         For i As Integer = 0 To inputs.Count - If(IsEavesBeam, 2, 1)
             SideRails.Add(CType(inputs(i), StraightBeam))
         Next
+        SideRails.Sort(AddressOf CompareHeights)
         NumberOfRails = SideRails.Count
         EavesBeam = If(IsEavesBeam, CType(inputs(inputs.Count - 1), StraightBeam), Nothing)
 
@@ -135,6 +136,16 @@ Public Class SideAntiSagBase2
         m_RailCount = 0 : m_RowCount = 0 : m_NumberOfRows = 0
         EavesBraceData = New EavesBrace
     End Sub
+
+    ''' <summary>Orders two rails up the wall: by height, and up the drawing's Y where the wall is drawn level (as in the
+    ''' samples).</summary>
+    Private Shared Function CompareHeights(a As StraightBeam, b As StraightBeam) As Integer
+        Dim rise As Vector3d = b.CenterPoint.Subtract(a.CenterPoint)
+        If Math.Abs(rise.z) > 1 Then
+            Return -Math.Sign(rise.z)
+        End If
+        Return -Math.Sign(rise.y)
+    End Function
 
     ''' <summary>The material thickness of a cold-rolled rail's section.</summary>
     Public Shared Function GetRailThickness(rail As StraightBeam, manufacturerName As String) As Double

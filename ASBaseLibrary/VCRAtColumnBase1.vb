@@ -31,10 +31,11 @@ Public Class VCRAtColumnBase1
         End Get
     End Property
 
-    ''' <summary>How the input objects split: rails per side and the eaves beams picked (kept with the joint).</summary>
+    ''' <summary>How the input objects split: rails per side and the eaves beams picked, and the column's end picked (its
+    ''' foot), kept with the joint.</summary>
     Protected Overrides Sub SupplyProperties()
         MyBase.SupplyProperties()
-        For Each key As String In {"VCRLeftRails", "VCRRightRails", "VCRLeftEavesBeam", "VCRRightEavesBeam"}
+        For Each key As String In {"VCRLeftRails", "VCRRightRails", "VCRLeftEavesBeam", "VCRRightEavesBeam", "VCRColumnFoot"}
             JointProperties.Add(key, 0, ePersistency.Primary, ePropertyType.NonRedundant, , False, False)
         Next
     End Sub
@@ -45,6 +46,7 @@ Public Class VCRAtColumnBase1
         Dim column As IBeam = Nothing, leftEaves As IBeam = Nothing, rightEaves As IBeam = Nothing, beamEnd As eBeamEnd
         Dim leftRails As New AstObjectsArr, rightRails As New AstObjectsArr
         SelectSingleBeamWihtEnd(pAstUI, eClassType.classTypeStraightBeam, column, beamEnd, 83977, True)
+        JointProperties("VCRColumnFoot").Value = If(beamEnd = eBeamEnd.beamEnd, 1, 0)
         SelectMultipleObjects(pAstUI, eClassType.classTypeStraightBeam, leftRails, 83978, True)
         SelectMultipleObjects(pAstUI, eClassType.classTypeStraightBeam, rightRails, 83979, False)
         Dim inputs As New AstObjectsArr
@@ -68,7 +70,12 @@ Public Class VCRAtColumnBase1
         Dim inputs As AstObjectsArr = ThisJoint.InputObjects
         Dim nLeft As Integer = CInt(JointProperties("VCRLeftRails").Value), nRight As Integer = CInt(JointProperties("VCRRightRails").Value)
         m_SupportingColumn = inputs(0)
-        Dim up As Vector3d = m_SupportingColumn.EndPoint.Subtract(m_SupportingColumn.StartPoint)
+        Dim colStart As Point3d = m_SupportingColumn.StartPoint, colTop As Point3d = m_SupportingColumn.EndPoint
+        If CInt(JointProperties("VCRColumnFoot").Value) = 1 Then
+            colStart = m_SupportingColumn.EndPoint
+            colTop = m_SupportingColumn.StartPoint
+        End If
+        Dim up As Vector3d = colTop.Subtract(colStart)
         up.Normalize()
         m_LeftSideRails = Upward(inputs, 1, nLeft, up)
         m_RightSideRails = Upward(inputs, 1 + nLeft, nRight, up)
@@ -76,12 +83,14 @@ Public Class VCRAtColumnBase1
         m_LeftEavesBeam = Nothing : m_RightEavesBeam = Nothing
         If CInt(JointProperties("VCRLeftEavesBeam").Value) = 1 Then m_LeftEavesBeam = inputs(index) : index += 1
         If CInt(JointProperties("VCRRightEavesBeam").Value) = 1 Then m_RightEavesBeam = inputs(index)
+        ' A side without an eaves beam of its own takes the other side's.
+        If m_LeftEavesBeam Is Nothing Then m_LeftEavesBeam = m_RightEavesBeam
+        If m_RightEavesBeam Is Nothing Then m_RightEavesBeam = m_LeftEavesBeam
         Dim handed As Boolean = JointProperties.Contains(HandingKey) AndAlso CDbl(JointProperties(HandingKey).Value) = 1
         IsEavesBeam = If(handed, m_RightEavesBeam, m_LeftEavesBeam) IsNot Nothing
 
         Dim firstRail As StraightBeam = If(nLeft > 0, m_LeftSideRails(0), m_RightSideRails(0))
         Dim along As Vector3d = firstRail.EndPoint.Subtract(firstRail.StartPoint)
-        Dim colStart As Point3d = m_SupportingColumn.StartPoint
         Dim outward As Vector3d = along.CrossProduct(up)
         outward.Normalize()
         Dim toRail As Double = firstRail.StartPoint.Subtract(colStart).DotProduct(outward)

@@ -199,6 +199,9 @@ Partial Public Class TalvedexRoofAntiSag
             Dim UpperDist As Double
             Dim LowerDist As Double
             C = IIf(NumberOfLowerEbCleats > NumberOfUpperEbCleats, NumberOfLowerEbCleats, NumberOfUpperEbCleats)
+            If C > 3 Then
+                C = 3
+            End If
             If NumberOfLowerEbCleats > 0 AndAlso NumberOfUpperEbCleats > 0 Then
                 ' Upper and lower spacings must agree once rounded to whole units. Otherwise the
                 ' rule is cancelled.

@@ -101,6 +101,7 @@ Namespace AstSTEELAUTOMATIONLib
         Public Overridable Sub Delete()
             Drawing.Remove(Me)
             For Each o In Links : o.Links.Remove(Me) : Next
+            For Each b In Links.OfType(Of Bolt)() : b.ChangedHoles.RemoveAll(Function(kv) kv.Key Is Me) : Next
             Links.Clear()
             If Owner IsNot Nothing Then Owner.Features.Remove(Me)
         End Sub
@@ -704,6 +705,7 @@ Namespace AstSTEELAUTOMATIONLib
     Public Class IJoint
         Private saved As IFiler
         Private ReadOnly made As New List(Of AstObject)
+        Private building As Boolean
         Public Property Rule As IRule
         Public Property InputObjects As New AstObjectsArr
         Public Property CreatedObjects As New AstObjectsArr
@@ -718,15 +720,22 @@ Namespace AstSTEELAUTOMATIONLib
         Public Sub LoadData(pRule As IRule)
             If saved IsNot Nothing Then pRule.InField(saved.Copy())
         End Sub
-        ''' Removes what the joint created (host-made objects in CreatedObjects stay) and runs the rule's CreateObjects again.
+        ''' Removes what the joint created (host-made objects in CreatedObjects stay) and runs the rule's CreateObjects again;
+        ''' called while the rule is building (as on its first run), it starts no other build.
         Public Sub UpdateDrivenConstruction()
+            If building Then Return
             For Each o As AstObject In CreatedObjects
                 If o IsNot Nothing AndAlso o.ByJoint Then o.Delete()
             Next
             For Each o In made : o.Delete() : Next
             made.Clear()
             CreatedObjects = New AstObjectsArr
-            Rule.CreateObjects()
+            building = True
+            Try
+                Rule.CreateObjects()
+            Finally
+                building = False
+            End Try
         End Sub
         Public Sub FocusToAcad()
         End Sub

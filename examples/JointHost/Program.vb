@@ -108,7 +108,8 @@ Public Module Program
         For Each s As String() In m.Settings
             CallByName(rule, s(0), CallType.Let, s(1))
         Next
-        rule.CreateObjects()
+        ' The joint runs the rule's CreateObjects, so it knows the rule is building.
+        rule.Joint.UpdateDrivenConstruction()
         If m.PageEdits.Count > 0 Then
             Dim pages As New RulePageArray
             rule.GetUserPages(pages, New PropertySheetData)
