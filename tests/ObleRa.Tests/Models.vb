@@ -23,6 +23,27 @@ Friend Module Models
         Return list
     End Function
 
+    ''' <summary>Shows a page of the joint dialog, opens its level list from the list's header and ticks one level as the
+    ''' user does; returns the header's text.</summary>
+    Friend Function TickLevel(rule As Object, page As Integer, listName As String, level As Integer) As String
+        Dim pages As New RulePageArray
+        rule.GetUserPages(pages, New PropertySheetData)
+        Using f As New Form
+            f.Controls.Add(CType(pages(page - 1), Control))
+            f.Show()
+            Dim list As Control = f.Controls.Find(listName, True)(0)
+            Dim header As Button = list.Controls.OfType(Of Button)().Single()
+            Dim levels As CheckedListBox = list.Controls.OfType(Of CheckedListBox)().Single()
+            Assert.True(header.Visible)
+            Assert.False(levels.Visible)
+            header.PerformClick()
+            Assert.True(levels.Visible)
+            levels.SetItemChecked(level - 1, True)
+            Application.DoEvents()
+            Return header.Text
+        End Using
+    End Function
+
     Friend Function Count(parts As List(Of String), prefix As String) As Integer
         Return parts.Where(Function(s) s.StartsWith(prefix)).Count()
     End Function

@@ -80,6 +80,24 @@ Public Class RoofAntiSagTests
     End Sub
 
     <Fact>
+    Public Sub FourCleatsAtTheEavesSetOutThreeRows()
+        Dim rule As Object = Insert("roof-antisag-cleats.model",
+            "beam C5 ""MET"" ""MET EBC170"" 2460 -330 5815 2460 -330 5985", "bolt W5 12 2500 -365 5900 0 1 0 1 1 0 0 EB C5",
+            "beam C6 ""MET"" ""MET EBC170"" 4460 -330 5815 4460 -330 5985", "bolt W6 12 4500 -365 5900 0 1 0 1 1 0 0 EB C6",
+            "picks P1 P2 P3 P4 P5 P6", "pick EB", "pick RB", "picks C1 C2 C5 C6", "pick -")
+        Assert.Equal({1500.0, 1000.0, 1000.0}, {rule.SettingOut1, rule.SettingOut2, rule.SettingOut3})
+        Assert.Equal(15, Beams(Parts(rule), "RL 200").Count)
+    End Sub
+
+    <Fact>
+    Public Sub TheBraceLevelListOpensFromItsHeaderAndATickRebuildsTheBraces()
+        Dim rule As Object = Insert("roof-antisag-diagonals.model")
+        Assert.Equal("Level 1, Level 2, Level 4", TickLevel(rule, 2, "DbPurlinLevelsList", 1))
+        Assert.Equal("1,2,4,", rule.DiagonalBracePurlinLevels)
+        Assert.Equal(6, Beams(Parts(rule), "TDB 50").Count)
+    End Sub
+
+    <Fact>
     Public Sub CleatsAtOtherSetOutsOnTheTwoSidesAreRefused()
         Dim file As String = IO.Path.GetTempFileName()
         IO.File.WriteAllLines(file, IO.File.ReadAllLines(IO.Path.Combine(ModelDir, "roof-antisag-cleats.model")).

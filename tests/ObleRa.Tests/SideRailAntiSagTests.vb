@@ -26,6 +26,28 @@ Public Class SideRailAntiSagTests
     End Sub
 
     <Fact>
+    Public Sub TheBraceLevelListOpensFromItsHeaderAndATickRebuildsTheBraces()
+        Dim rule As Object = Insert(Eaves)
+        Assert.Equal("Level 1, Level 2, Level 3", TickLevel(rule, 4, "DbRailLevelsList", 2))
+        Assert.Equal("1,2,3,", rule.DiagonalBraceRailLevels)
+        Assert.Equal(6, Count(Parts(rule), "StraightBeam role=Cold_Rolled_Tie#"))
+    End Sub
+
+    <Fact>
+    Public Sub RailsPickedOutOfOrderAreTakenUpTheWall()
+        Assert.Equal(Parts(Insert(Eaves)), Parts(Insert(Eaves, "picks R1 R3 R2 R4", "pick EB")))
+    End Sub
+
+    <Fact>
+    Public Sub TheInsertBuildsOnceAndSaysEachMessageOnce()
+        JointHost.Program.Messages.Clear()
+        Insert(TallC)
+        Assert.Equal({"The bay span is over 15000: the struts are set out at half span.",
+                      "No diagonal brace within the angle limits at rail level 1: the brace angle must lie between 27.5 and 47.5 degrees. Change the setting-outs or the brace levels.",
+                      "No diagonal brace within the angle limits at rail level 5: the brace angle must lie between 27.5 and 47.5 degrees. Change the setting-outs or the brace levels."}, JointHost.Program.Messages)
+    End Sub
+
+    <Fact>
     Public Sub SaveAndReopenRebuildsTheSameParts()
         Dim rule As Object = Insert(Vertical)
         Dim before As List(Of String) = Parts(rule)

@@ -47,7 +47,24 @@ Public Class VRatColumnTests
     Public Sub SaveAndReopenRebuildsTheSameParts()
         Dim rule As Object = Insert("vratcolumn-railcleat.model", "set VRatColumnChangeHanding True")
         Dim before As List(Of String) = Parts(rule)
+        Dim bolts As String = String.Join("|", CType(rule.Joint.InputObjects, AstObjectsArr).OfType(Of Bolt)())
         Assert.Equal(before, Parts(JointHost.Program.Reopen(rule)))
+        ' The rail bolts list the slotted holes of this build's cleats only.
+        Assert.Equal(bolts, String.Join("|", CType(rule.Joint.InputObjects, AstObjectsArr).OfType(Of Bolt)()))
+    End Sub
+
+    <Fact>
+    Public Sub OneEavesBeamOnTheLeftServesBothSidesWithRailCleats()
+        Dim expected As List(Of String) = Parts(Insert("vratcolumn-railcleat.model"))
+        Assert.Equal(expected, Parts(Insert("vratcolumn-railcleat.model", "pick COL", "picks L3 L1 L2", "picks R2 R1 R3", "pick EB", "pick -")))
+    End Sub
+
+    <Fact>
+    Public Sub AColumnDrawnTopDownAndPickedAtItsFootBuildsAsOneDrawnBottomUp()
+        Dim file As String = Path.GetTempFileName()
+        IO.File.WriteAllLines(file, IO.File.ReadAllLines(Path.Combine(ModelDir, "vratcolumn-railcleat.model")).
+            Select(Function(l) l.Replace("0 0 -246.7 0 6000 -246.7", "0 6000 -246.7 0 0 -246.7").Replace("pick COL", "pick COL end")))
+        Assert.Equal(Parts(Insert("vratcolumn-railcleat.model")), Parts(Insert(file)))
     End Sub
 
     <Fact>
