@@ -51,8 +51,8 @@ Public Class VRatColumnTests
 
     <Fact>
     Public Sub AColumnDrawnTopDownAndPickedAtItsFootBuildsAsOneDrawnBottomUp()
-        Dim file As String = Path.GetTempFileName()
-        IO.File.WriteAllLines(file, IO.File.ReadAllLines(Path.Combine(ModelDir, "vratcolumn-railcleat.model")).
+        Dim file As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(file, IO.File.ReadAllLines(IO.Path.Combine(ModelDir, "vratcolumn-railcleat.model")).
             Select(Function(l) l.Replace("0 0 -246.7 0 6000 -246.7", "0 6000 -246.7 0 0 -246.7").Replace("pick COL", "pick COL end")))
         Assert.Equal(Parts(Insert("vratcolumn-railcleat.model")), Parts(Insert(file)))
     End Sub
