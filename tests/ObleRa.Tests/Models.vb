@@ -14,6 +14,14 @@ Friend Module Models
         Return JointHost.Program.Insert(JointHost.Program.LoadModel(file))
     End Function
 
+    ''' <summary>A sample model with its Zed or C members (purlins or rails) of another section, written to a temporary file.</summary>
+    Friend Function WithMembers(modelName As String, className As String, sectionName As String) As String
+        Dim file As String = Path.GetTempFileName()
+        Dim sample As String = IO.File.ReadAllText(Path.Combine(ModelDir, modelName))
+        IO.File.WriteAllText(file, Text.RegularExpressions.Regex.Replace(sample, """Talvedex (Zeds|Cees)"" ""T[ZC] \d+""", """" & className & """ """ & sectionName & """"))
+        Return file
+    End Function
+
     ''' <summary>One line per object the joint created.</summary>
     Friend Function Parts(rule As Object) As List(Of String)
         Dim list As New List(Of String)
@@ -21,6 +29,27 @@ Friend Module Models
             list.Add(o.ToString())
         Next
         Return list
+    End Function
+
+    ''' <summary>Shows a page of the joint dialog, opens its level list from the list's header and ticks one level as the
+    ''' user does; returns the header's text.</summary>
+    Friend Function TickLevel(rule As Object, page As Integer, listName As String, level As Integer) As String
+        Dim pages As New RulePageArray
+        rule.GetUserPages(pages, New PropertySheetData)
+        Using f As New Form
+            f.Controls.Add(CType(pages(page - 1), Control))
+            f.Show()
+            Dim list As Control = f.Controls.Find(listName, True)(0)
+            Dim header As Button = list.Controls.OfType(Of Button)().Single()
+            Dim levels As CheckedListBox = list.Controls.OfType(Of CheckedListBox)().Single()
+            Assert.True(header.Visible)
+            Assert.False(levels.Visible)
+            header.PerformClick()
+            Assert.True(levels.Visible)
+            levels.SetItemChecked(level - 1, True)
+            Application.DoEvents()
+            Return header.Text
+        End Using
     End Function
 
     Friend Function Count(parts As List(Of String), prefix As String) As Integer

@@ -89,6 +89,24 @@ Public Class RoofAntiSagTests
     End Sub
 
     <Fact>
+    Public Sub FourCleatsAtTheEavesSetOutThreeRows()
+        Dim rule As Object = Insert("roof-antisag-cleats.model",
+            "beam C5 ""MET"" ""MET EBC170"" 2460 -330 5815 2460 -330 5985", "bolt W5 12 2500 -365 5900 0 1 0 1 1 0 0 EB C5",
+            "beam C6 ""MET"" ""MET EBC170"" 4460 -330 5815 4460 -330 5985", "bolt W6 12 4500 -365 5900 0 1 0 1 1 0 0 EB C6",
+            "picks P1 P2 P3 P4 P5 P6", "pick EB", "pick RB", "picks C1 C2 C5 C6", "pick -")
+        Assert.Equal({1500.0, 1000.0, 1000.0}, {rule.SettingOut1, rule.SettingOut2, rule.SettingOut3})
+        Assert.Equal(15, Beams(Parts(rule), "RL 200").Count)
+    End Sub
+
+    <Fact>
+    Public Sub TheBraceLevelListOpensFromItsHeaderAndATickRebuildsTheBraces()
+        Dim rule As Object = Insert("roof-antisag-diagonals.model")
+        Assert.Equal("Level 1, Level 2, Level 4", TickLevel(rule, 2, "DbPurlinLevelsList", 1))
+        Assert.Equal("1,2,4,", rule.DiagonalBracePurlinLevels)
+        Assert.Equal(6, Beams(Parts(rule), "TDB 50").Count)
+    End Sub
+
+    <Fact>
     Public Sub CleatsAtOtherSetOutsOnTheTwoSidesAreRefused()
         Dim file As String = IO.Path.GetTempFileName()
         IO.File.WriteAllLines(file, IO.File.ReadAllLines(IO.Path.Combine(ModelDir, "roof-antisag-cleats.model")).
@@ -126,6 +144,20 @@ Public Class RoofAntiSagTests
         Assert.Equal(5, Beams(p, "SA 200").Count)
         Assert.Equal(10, p.Where(Function(s) s.StartsWith("StraightBeam role=Cold_Rolled_Acc#28") OrElse s.StartsWith("StraightBeam role=Cold_Rolled_Acc#48")).Count)
         Assert.Equal(6, Count(p, "Weld"))
+    End Sub
+
+    <Theory>
+    <InlineData("Talvedex Zeds", "TZ 17016")>
+    <InlineData("Talvedex Zeds", "TZ 20016")>
+    <InlineData("Talvedex Zeds", "TZ 20020")>
+    <InlineData("Talvedex Cees", "TC 17016")>
+    <InlineData("Talvedex Cees", "TC 20016")>
+    Public Sub EachPurlinOfTheCatalogueTakesStrutsCleatsAndBracesOfItsDepth(className As String, sectionName As String)
+        Dim p As List(Of String) = Parts(Insert(WithMembers("roof-antisag-diagonals.model", className, sectionName)))
+        Dim ofDepth As List(Of String) = p.Where(Function(s) s.Contains(" " & sectionName.Substring(3, 3) & " from")).ToList()
+        Assert.Equal(5, ofDepth.Where(Function(s) s.Contains("section=Talvedex Strut/")).Count())
+        Assert.Equal(9, ofDepth.Where(Function(s) s.Contains("section=Talvedex Purlin Cleat/")).Count())
+        Assert.Equal(4, Count(p, "StraightBeam role=Cold_Rolled_Diag_Tie"))
     End Sub
 
 End Class

@@ -1,14 +1,4 @@
-Imports System.IO
-
 Public Class VRatColumnTests
-
-    ''' <summary>A sample model with the rails' section replaced (written to a temporary file).</summary>
-    Private Shared Function WithRails(modelName As String, className As String, sectionName As String) As String
-        Dim file As String = Path.GetTempFileName()
-        Dim sample As String = Path.Combine(ModelDir, modelName)
-        IO.File.WriteAllText(file, IO.File.ReadAllText(sample).Replace("""Talvedex Zeds"" ""TZ 17016""", """" & className & """ """ & sectionName & """"))
-        Return file
-    End Function
 
     <Fact>
     Public Sub InsertBuildsAStrutBetweenNeighbouringRailsAndToTheEavesBeamOnColumnCleats()
@@ -47,7 +37,24 @@ Public Class VRatColumnTests
     Public Sub SaveAndReopenRebuildsTheSameParts()
         Dim rule As Object = Insert("vratcolumn-railcleat.model", "set VRatColumnChangeHanding True")
         Dim before As List(Of String) = Parts(rule)
+        Dim bolts As String = String.Join("|", CType(rule.Joint.InputObjects, AstObjectsArr).OfType(Of Bolt)())
         Assert.Equal(before, Parts(JointHost.Program.Reopen(rule)))
+        ' The rail bolts list the slotted holes of this build's cleats only.
+        Assert.Equal(bolts, String.Join("|", CType(rule.Joint.InputObjects, AstObjectsArr).OfType(Of Bolt)()))
+    End Sub
+
+    <Fact>
+    Public Sub OneEavesBeamOnTheLeftServesBothSidesWithRailCleats()
+        Dim expected As List(Of String) = Parts(Insert("vratcolumn-railcleat.model"))
+        Assert.Equal(expected, Parts(Insert("vratcolumn-railcleat.model", "pick COL", "picks L3 L1 L2", "picks R2 R1 R3", "pick EB", "pick -")))
+    End Sub
+
+    <Fact>
+    Public Sub AColumnDrawnTopDownAndPickedAtItsFootBuildsAsOneDrawnBottomUp()
+        Dim file As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(file, IO.File.ReadAllLines(IO.Path.Combine(ModelDir, "vratcolumn-railcleat.model")).
+            Select(Function(l) l.Replace("0 0 -246.7 0 6000 -246.7", "0 6000 -246.7 0 0 -246.7").Replace("pick COL", "pick COL end")))
+        Assert.Equal(Parts(Insert("vratcolumn-railcleat.model")), Parts(Insert(file)))
     End Sub
 
     <Fact>
@@ -103,14 +110,22 @@ Public Class VRatColumnTests
 
     <Fact>
     Public Sub RailsWithoutAccessoriesCancelTheRuleNamingTheSection()
-        Assert.Throws(Of ASBaseLibrary.CancelRuleException)(Function() Insert(WithRails("vratcolumn-columncleat.model", "UKB", "UB 203x133x25")))
+        Assert.Throws(Of ASBaseLibrary.CancelRuleException)(Function() Insert(WithMembers("vratcolumn-columncleat.model", "UKB", "UB 203x133x25")))
         Assert.Equal("No cold rolled accessories for the section UB 203x133x25", JointHost.Program.Messages.Last())
     End Sub
 
-    <Fact>
-    Public Sub CSectionRailsAreKnownByTheirStandardKey()
-        Assert.True(Insert(WithRails("vratcolumn-finplate.model", "Talvedex Cees", "TC 17016")).IsCSection)
-        Assert.False(Insert("vratcolumn-finplate.model").IsCSection)
+    <Theory>
+    <InlineData("Talvedex Zeds", "TZ 17016")>
+    <InlineData("Talvedex Zeds", "TZ 20016")>
+    <InlineData("Talvedex Zeds", "TZ 20020")>
+    <InlineData("Talvedex Cees", "TC 17016")>
+    <InlineData("Talvedex Cees", "TC 20016")>
+    Public Sub EachRailOfTheCatalogueTakesStrutsOnBothFacesAndCSectionsAreKnownByTheirStandardKey(className As String, sectionName As String)
+        Dim model As String = WithMembers("vratcolumn-columncleat.model", className, sectionName)
+        Dim rule As Object = Insert(model)
+        Assert.Equal(3, Count(Parts(rule), "StraightBeam role=HCS#5"))
+        Assert.Equal(className = "Talvedex Cees", rule.IsCSection)
+        Assert.Equal(3, Count(Parts(Insert(model, "set VRatColumnFixingFace Wide")), "StraightBeam role=PJR#4"))
     End Sub
 
 End Class
