@@ -95,6 +95,13 @@ Public Class LatticeBeamTests
     End Sub
 
     <Fact>
+    Public Sub ExportGivesTheDefaultsAndTemplateTables()
+        Dim filer As New IRuleExportFiler
+        Insert("lattice-beam.model").GetExportData(filer)
+        Assert.Equal({"UK1_DFT_TalvedexLatticeBeam", "UK1_TPT_TalvedexLatticeBeam"}, filer.Items.Select(Function(kv) CStr(kv.Key)))
+    End Sub
+
+    <Fact>
     Public Sub SetOutMemberOfAnotherSectionIsRefusedWithTheRulesMessage()
         JointHost.Program.Messages.Clear()
         Assert.Throws(Of ASBaseLibrary.CancelRuleException)(Function() Insert("lattice-beam-wrong-setout.model"))

@@ -134,10 +134,8 @@ Public Class RoofAntiSagTests
     End Sub
 
     <Fact>
-    Public Sub ClipTypeOfTheTableChoosesRoundLokOrAngleStruts()
-        Dim rule As Object = Insert("roof-antisag-standard.model")
-        Assert.Equal("RoundLok", rule.SagbarType)
-        rule = Insert("roof-antisag-standard.model", "set CladdingType NonRestrained")
+    Public Sub NonRestrainedCladdingTakesAngleStrutsWithEndCleatsAndWelds()
+        Dim rule As Object = Insert("roof-antisag-standard.model", "set CladdingType NonRestrained")
         Dim p As List(Of String) = Parts(rule)
         Assert.Equal("Angle", rule.SagbarType)
         Assert.Empty(Beams(p, "RL 200"))

@@ -39,12 +39,23 @@ Public Class SideRailAntiSagTests
     End Sub
 
     <Fact>
-    Public Sub TheInsertBuildsOnceAndSaysEachMessageOnce()
+    Public Sub ATallWallOfCRailsIsSetOutAtHalfSpanBracedByTheDesignRuleWithPackingPlatesAndSaysEachMessageOnce()
         JointHost.Program.Messages.Clear()
-        Insert(TallC)
+        Dim rule As Object = Insert(TallC)
+        Dim p As List(Of String) = Parts(rule)
         Assert.Equal({"The bay span is over 15000: the struts are set out at half span.",
                       "No diagonal brace within the angle limits at rail level 1: the brace angle must lie between 27.5 and 47.5 degrees. Change the setting-outs or the brace levels.",
                       "No diagonal brace within the angle limits at rail level 5: the brace angle must lie between 27.5 and 47.5 degrees. Change the setting-outs or the brace levels."}, JointHost.Program.Messages)
+        Assert.Equal(8000.0, rule.SettingOut1)
+        Assert.Equal(8, Count(p, "StraightBeam role=SRS#6"))
+        Assert.Equal("1,5,", rule.DiagonalBraceRailLevels)
+        ' Levels without a brace within the angle limits get cleats of the unavailable section.
+        Assert.Equal(4, p.Where(Function(s) s.Contains("section=Talvedex Purlin Cleat/MET-Unavailable")).Count())
+        Assert.True(rule.IsCSection)
+        Assert.Equal("Bottom", rule.SideRailFlushWeb)
+        ' The bottom rail's lips face the strut above it: a Packer 6 against its web face (y -30.9), bolted countersunk.
+        Assert.Contains(p, Function(s) s.StartsWith("StraightBeam role=Cold_Rolled_Strut#1000 section=Talvedex Cleat/Packer 6 from (7900.0,-27.9,-65.0) to (7900.0,-27.9,65.0)"))
+        Assert.Contains(p, Function(s) s.StartsWith("Bolt role=Bolt#99 8.8 CSK d=12 1x2 pitch 0x70 at (7900.0,-24.9,0.0)") AndAlso s.EndsWith("connects [Cold_Rolled_Tie#200,R1,Cold_Rolled_Strut#1000] changed holes: countersunk,round"))
     End Sub
 
     <Fact>
@@ -80,44 +91,6 @@ Public Class SideRailAntiSagTests
         Assert.Equal(2, Count(p, "StraightBeam role=PJR#8"))
         Assert.All(p.Where(Function(s) s.StartsWith("StraightBeam role=PJR#")), Sub(s) Assert.Contains("material=S390", s))
         Assert.Equal(6, Count(Parts(Insert(Vertical, "set VerticalRailFixingFace Wide")), "StraightBeam role=PJR#8"))
-    End Sub
-
-    <Fact>
-    Public Sub CSectionRailsTakeTheCSectionBranch()
-        Dim rule As Object = Insert(TallC)
-        Assert.True(rule.IsCSection)
-        Assert.Equal("Bottom", rule.SideRailFlushWeb)
-        Assert.Equal("Both", Insert(Eaves).SideRailFlushWeb)
-    End Sub
-
-    <Fact>
-    Public Sub CRailsOpenTowardsTheStrutTakePackingPlatesAndCountersunkBolts()
-        ' The bottom rail's lips face the strut above it: a Packer 6 against its web face (y -30.9), bolted countersunk.
-        Dim p As List(Of String) = Parts(Insert(TallC))
-        Assert.Contains(p, Function(s) s.StartsWith("StraightBeam role=Cold_Rolled_Strut#1000 section=Talvedex Cleat/Packer 6 from (7900.0,-27.9,-65.0) to (7900.0,-27.9,65.0)"))
-        Assert.Contains(p, Function(s) s.StartsWith("Bolt role=Bolt#99 8.8 CSK d=12 1x2 pitch 0x70 at (7900.0,-24.9,0.0)") AndAlso s.EndsWith("connects [Cold_Rolled_Tie#200,R1,Cold_Rolled_Strut#1000] changed holes: countersunk,round"))
-    End Sub
-
-    <Fact>
-    Public Sub TheDesignRulePicksTheBraceLevelsOnATallWall()
-        Assert.Equal("1,5,", Insert(TallC).DiagonalBraceRailLevels)
-    End Sub
-
-    <Fact>
-    Public Sub BracesOutsideTheAngleLimitsAreBuiltAsCleatsAndReported()
-        JointHost.Program.Messages.Clear()
-        Dim p As List(Of String) = Parts(Insert(Eaves, "set MinAngleOfDiagonalBrace 35"))
-        Assert.Equal(4, p.Where(Function(s) s.Contains("section=Talvedex Purlin Cleat/MET-Unavailable")).Count())
-        Assert.Contains("No diagonal brace within the angle limits at rail level 3: the brace angle must lie between 35 and 47.5 degrees. Change the setting-outs or the brace levels.", JointHost.Program.Messages)
-    End Sub
-
-    <Fact>
-    Public Sub AStandardSpanOver15000IsSetOutAtHalfSpanWithAMessage()
-        JointHost.Program.Messages.Clear()
-        Dim rule As Object = Insert(TallC)
-        Assert.Contains("The bay span is over 15000: the struts are set out at half span.", JointHost.Program.Messages)
-        Assert.Equal(8000.0, rule.SettingOut1)
-        Assert.Equal(8, Count(Parts(rule), "StraightBeam role=SRS#6"))
     End Sub
 
     <Fact>

@@ -102,6 +102,7 @@ Public Class VRatColumnTests
 
     <Fact>
     Public Sub MissingRailBoltsFallBackToFinPlatesWithTheRulesMessage()
+        JointHost.Program.Messages.Clear()
         Dim rule As Object = Insert("vratcolumn-nobolts.model")
         Assert.StartsWith("Existing Rail Cleat bolts are not found", JointHost.Program.Messages.Last())
         Assert.Equal("FinPlate", rule.VRatColumnFixingMethod)
@@ -110,6 +111,7 @@ Public Class VRatColumnTests
 
     <Fact>
     Public Sub RailsWithoutAccessoriesCancelTheRuleNamingTheSection()
+        JointHost.Program.Messages.Clear()
         Assert.Throws(Of ASBaseLibrary.CancelRuleException)(Function() Insert(WithMembers("vratcolumn-columncleat.model", "UKB", "UB 203x133x25")))
         Assert.Equal("No cold rolled accessories for the section UB 203x133x25", JointHost.Program.Messages.Last())
     End Sub
