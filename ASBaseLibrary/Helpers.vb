@@ -272,12 +272,12 @@ Public Class Axis
         Dim best As Double = Double.PositiveInfinity
         If a < 0.000000001 Then Return False
         For Each radius As Double In {r0.Length - inPlane, r0.Length + inPlane}
-            Dim disc As Double = b * b - a * (oxy.DotProduct(oxy) - radius * radius)
+            Dim disc As Double = b * b - a * (oxy.DotProduct(oxy) - (radius + Tolerance) * (radius + Tolerance))
             If disc < 0 Then Continue For
             For Each sign As Double In {-1.0, 1.0}
                 Dim t As Double = (-b + sign * Math.Sqrt(disc)) / a
                 Dim p As Vector3d = ConstructVector3d(oxy.x + t * dxy.x, oxy.y + t * dxy.y, oxy.z + t * dxy.z)
-                If Math.Abs(oz + t * dz) > across OrElse r0.GetAngle(p) > sweep OrElse r1.GetAngle(p) > sweep Then Continue For
+                If Math.Abs(oz + t * dz) > across + Tolerance OrElse r0.GetAngle(p) > sweep + Tolerance / radius OrElse r1.GetAngle(p) > sweep + Tolerance / radius Then Continue For
                 If Math.Abs(t) < Math.Abs(best) Then best = t
             Next
         Next

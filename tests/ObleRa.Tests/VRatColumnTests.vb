@@ -80,7 +80,28 @@ Public Class VRatColumnTests
 
     <Fact>
     Public Sub RailsDrawnToTheColumnAxisAndTurnedAboutItStillBuild()
-        Assert.Equal(3, Count(Parts(Insert("vratcolumn-railcleat-turned.model")), "StraightBeam role=PJR#4"))
+        Dim p As List(Of String) = Parts(Insert("vratcolumn-railcleat-turned.model"))
+        Assert.Equal(3, Count(p, "StraightBeam role=PJR#4"))
+        ' The unturned strut at (-24, 85) turned 30 degrees about the column axis at (0, -246.7).
+        Assert.StartsWith("StraightBeam role=PJR#40 section=Talvedex Struts/PJR 60 from (145.1,1500.8,52.6) to (145.1,2999.2,52.6)", p(2))
+    End Sub
+
+    <Fact>
+    Public Sub FinPlateStrutsAreCrankedPastAFlangeTurnedTowardThemAndNotchedAtAnInnerFlangeTurnedTowardThem()
+        ' Rails drawn toward the column: the lower rail's outer flange turns up, so the strut's start drops to the web's
+        ' underside (1499.2) and is cut flange 33.3 + web 1.6 + gap 10 above it; the upper rail's inner flange turns
+        ' down, so the end is notched.
+        Dim p As List(Of String) = Parts(Insert("vratcolumn-finplate.model"))
+        Assert.StartsWith("StraightBeam role=HCS#50 section=Talvedex Struts/HCS 50 from (-32.0,1499.2,85.0) to (-32.0,2999.2,85.0)", p(0))
+        Assert.Equal("BeamShortening at start of HCS 50: plane (-32.0,1544.1,85.0) normal (0.000,1.000,0.000)", p(1))
+        Assert.Equal("BeamMultiContourNotch role=Not_Visible at end of HCS 50: 5 vertices from (-32.0,2999.2,35.0)", p(3))
+        ' Rails drawn from the column outward lie the other way round: the crank moves to the upper rail, whose lip
+        ' underside is at 2967.5, and the notch to the lower rail.
+        p = Parts(Insert("vratcolumn-finplate-rails-outward.model"))
+        Assert.StartsWith("StraightBeam role=HCS#50 section=Talvedex Struts/HCS 50 from (-32.0,1500.8,85.0) to (-32.0,3000.8,85.0)", p(0))
+        Assert.Equal("BeamShortening at end of HCS 50: plane (-32.0,2955.9,85.0) normal (0.000,1.000,0.000)", p(2))
+        Assert.Equal("BeamMultiContourNotch role=Not_Visible at start of HCS 50: 5 vertices from (-32.0,1500.8,35.0)", p(3))
+        Assert.Equal(3, Count(p, "BeamMultiContourNotch role=Not_Visible at start"))
     End Sub
 
     <Fact>
