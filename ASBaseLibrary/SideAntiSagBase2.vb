@@ -151,12 +151,4 @@ Public Class SideAntiSagBase2
     Public Shared Function GetRailThickness(rail As StraightBeam, manufacturerName As String) As Double
         Return rail.getProfType().getGeometricalData(eProfCommonData.eWebThickness)
     End Function
-
-    Protected Shared Sub EnableBeamAttributes(role As Role)
-        RoofAntiSagBase1.EnableBeamAttributes(role)
-    End Sub
-
-    Protected Shared Sub EnableBoltAttributes(role As Role)
-        RoofAntiSagBase1.EnableBoltAttributes(role)
-    End Sub
 End Class
