@@ -91,6 +91,21 @@ Public Module GeometryHelpers
         p.Add(v)
         Return p
     End Function
+
+    ''' <summary>Sorts items by their keys (keys(i) is the key of items(i) and moves with it); items of equal keys keep
+    ''' their order.</summary>
+    Public Sub SortByKeys(items As IList, keys As List(Of Double))
+        For i As Integer = 1 To items.Count - 1
+            Dim item As Object = items(i), key As Double = keys(i), j As Integer = i
+            While j > 0 AndAlso keys(j - 1).CompareTo(key) > 0
+                items(j) = items(j - 1)
+                keys(j) = keys(j - 1)
+                j -= 1
+            End While
+            items(j) = item
+            keys(j) = key
+        Next
+    End Sub
 End Module
 
 ''' <summary>An infinite line through Origin along Direction.</summary>

@@ -202,8 +202,11 @@ Public Class RoofAntiSagBase1
         Dim picked As New AstObjectsArr, lower As New AstObjectsArr, upper As New AstObjectsArr
         Dim eaves As IBeam = Nothing, ridge As IBeam = Nothing, beamEnd As eBeamEnd
         SelectMultipleObjects(pAstUI, eClassType.classTypeStraightBeam, picked, Enumerations.Prompts.SelectPurlins, True)
-        Dim sections = picked.Cast(Of IBeam).Select(Function(b) b.getProfType().getSectionName()).Distinct().Count()
-        If picked.Count < 2 OrElse (sections > 1 AndAlso Not AllowSelectingMixedSections) Then
+        Dim mixed As Boolean = False
+        For Each b As IBeam In picked
+            If b.getProfType().getSectionName() <> CType(picked(0), IBeam).getProfType().getSectionName() Then mixed = True
+        Next
+        If picked.Count < 2 OrElse (mixed AndAlso Not AllowSelectingMixedSections) Then
             Throw New CancelRuleException(DatabaseUtilities.GetGUIString(Enumerations.Prompts.PurlinsOfOneSection))
         End If
         SelectSingleBeamWihtEnd(pAstUI, eClassType.classTypeStraightBeam, eaves, beamEnd, Enumerations.Prompts.SelectEavesBeam, False)
@@ -211,8 +214,10 @@ Public Class RoofAntiSagBase1
         If eaves IsNot Nothing AndAlso IsLowerEavesStiffenerSelectionRequired Then SelectCleats(pAstUI, lower, Enumerations.Prompts.SelectEavesCleats)
         If ridge IsNot Nothing AndAlso IsUpperEavesStiffenerSelectionRequired Then SelectCleats(pAstUI, upper, Enumerations.Prompts.SelectRidgeCleats)
         Dim input As New AstObjectsArr
-        For Each o As AstObject In picked.Cast(Of AstObject).Concat({eaves, ridge}).Concat(lower.Cast(Of AstObject)).Concat(upper.Cast(Of AstObject))
-            If o IsNot Nothing Then input.Add(o)
+        For Each objects As IEnumerable In New IEnumerable() {picked, New AstObject() {eaves, ridge}, lower, upper}
+            For Each o As AstObject In objects
+                If o IsNot Nothing Then input.Add(o)
+            Next
         Next
         ThisJoint.InputObjects = input
         Item("InputLayout").Value = String.Join(",", picked.Count, If(eaves Is Nothing, 0, 1), If(ridge Is Nothing, 0, 1), lower.Count, upper.Count)
@@ -224,22 +229,45 @@ Public Class RoofAntiSagBase1
         Dim picked As New AstObjectsArr
         SelectMultipleObjects(pAstUI, eClassType.classTypeStraightBeam, picked, prompt, False)
         For Each o As IBeam In picked
-            If m_EavesBraceCleats.Contains(o.getProfType().getSectionName(), StringComparer.OrdinalIgnoreCase) Then cleats.Add(o)
+            For Each section As String In m_EavesBraceCleats
+                If String.Equals(section, o.getProfType().getSectionName(), StringComparison.OrdinalIgnoreCase) Then
+                    cleats.Add(o)
+                    Exit For
+                End If
+            Next
         Next
     End Sub
 
     ''' <summary>Derives the rule's state from the input objects and the settings (the host rebuilds without Query).</summary>
     Public Overrides Sub CreateObjects()
         MyBase.CreateObjects()
-        Dim n As Integer() = CStr(Item("InputLayout").Value).Split(","c).Select(Function(s) CInt(s)).ToArray()
-        Dim inp As List(Of StraightBeam) = ThisJoint.InputObjects.Cast(Of StraightBeam).ToList()
-        Purlins.Clear() : LowerEavesBraceCleats.Clear() : UpperEavesBraceCleats.Clear()
+        Dim counts As String() = CStr(Item("InputLayout").Value).Split(","c)
+        Dim n(counts.Length - 1) As Integer
+        For i As Integer = 0 To counts.Length - 1
+            n(i) = CInt(counts(i))
+        Next
+        Dim inp As New List(Of StraightBeam)
+        For Each b As StraightBeam In ThisJoint.InputObjects
+            inp.Add(b)
+        Next
+        Purlins.Clear()
+        LowerEavesBraceCleats.Clear()
+        UpperEavesBraceCleats.Clear()
+        Dim heights As New List(Of Double)
+        For i As Integer = 0 To inp.Count - 1
+            If i < n(0) Then
+                Purlins.Add(inp(i))
+                heights.Add(CrossSectionCentre(inp(i)).z + CrossSectionCentre(inp(i), eBeamEnd.beamEnd).z)
+            ElseIf i >= n(0) + n(1) + n(2) + n(3) Then
+                UpperEavesBraceCleats.Add(inp(i))
+            ElseIf i >= n(0) + n(1) + n(2) Then
+                LowerEavesBraceCleats.Add(inp(i))
+            End If
+        Next
         ' Eaves to ridge: rising height (the pick order where the roof is flat).
-        Purlins.AddRange(inp.Take(n(0)).OrderBy(Function(b) CrossSectionCentre(b).z + CrossSectionCentre(b, eBeamEnd.beamEnd).z))
+        SortByKeys(Purlins, heights)
         EavesBeam = If(n(1) > 0, inp(n(0)), Nothing)
         RidgeEavesBeam = If(n(2) > 0, inp(n(0) + n(1)), Nothing)
-        LowerEavesBraceCleats.AddRange(inp.Skip(n(0) + n(1) + n(2)).Take(n(3)))
-        UpperEavesBraceCleats.AddRange(inp.Skip(n(0) + n(1) + n(2) + n(3)))
 
         Dim first As StraightBeam = Purlins(0), prof As ProfType = first.getProfType()
         Dim x As Vector3d = first.EndPoint.Subtract(first.StartPoint), y As Vector3d = CrossSectionCentre(Purlins(NumberOfPurlins - 1)).Subtract(CrossSectionCentre(first))
@@ -250,7 +278,9 @@ Public Class RoofAntiSagBase1
         y.Normalize()
         Dim origin As Point3d = first.StartPoint, z As Vector3d = x.CrossProduct(y)
         If z.z < 0 Then
-            x.Multiply(-1) : z.Multiply(-1) : origin = first.EndPoint
+            x.Multiply(-1)
+            z.Multiply(-1)
+            origin = first.EndPoint
         End If
         Dim down As Vector3d = ConstructVector3d(z.x, z.y, z.z)
         down.Multiply(-prof.getGeometricalData(eProfCommonData.profDepth) / 2)
@@ -258,23 +288,34 @@ Public Class RoofAntiSagBase1
         SystemCS = New CS3d With {.Origin = origin, .XAxis = x, .YAxis = y, .ZAxis = z}
         ' Row by row along the bay, as the setting-outs are.
         For Each cleats As List(Of StraightBeam) In {LowerEavesBraceCleats, UpperEavesBraceCleats}
-            Dim ordered = cleats.OrderBy(Function(c) c.getSysCSMid().Origin.Subtract(SystemCS.Origin).DotProduct(SystemCS.XAxis)).ToList()
-            cleats.Clear() : cleats.AddRange(ordered)
+            Dim positions As New List(Of Double)
+            For Each c As StraightBeam In cleats
+                positions.Add(c.getSysCSMid().Origin.Subtract(SystemCS.Origin).DotProduct(SystemCS.XAxis))
+            Next
+            SortByKeys(cleats, positions)
         Next
         RoofSlope = Math.Asin(Math.Min(1, Math.Abs(y.z))) * 180 / Math.PI
         RoofBaySpan = first.StartPoint.DistanceTo(first.EndPoint)
 
         PurlinData = MemberSectionData.ForSection(prof)
         ' Hot-rolled: a ridge beam that is not one of the cold-rolled sections of the accessory tables.
-        IsRidgeHotRolled = IsRidgeEavesBeam AndAlso Not DSCODBCCOMLib.OdbcTable.ReadRows("UK_SPT_CR_Accessories").Any(Function(r) String.Equals(r(0), RidgeEavesBeam.getProfType().getSectionName(), StringComparison.OrdinalIgnoreCase))
+        IsRidgeHotRolled = IsRidgeEavesBeam
+        If IsRidgeEavesBeam Then
+            For Each r As String() In DSCODBCCOMLib.OdbcTable.ReadRows("UK_SPT_CR_Accessories")
+                If String.Equals(r(0), RidgeEavesBeam.getProfType().getSectionName(), StringComparison.OrdinalIgnoreCase) Then IsRidgeHotRolled = False
+            Next
+        End If
 
         If IsCantilever Then
             SettingOut1 = If(CantileverPosition = "Right", RoofBaySpan - CantileverOffset, CantileverOffset)
             SettingOut2 = RoofBaySpan - SettingOut1
-            SettingOut3 = 0 : SettingOut4 = 0
+            SettingOut3 = 0
+            SettingOut4 = 0
         ElseIf RoofSystemType = "MidSpan" Then
-            SettingOut1 = RoofBaySpan / 2 : SettingOut2 = RoofBaySpan / 2
-            SettingOut3 = 0 : SettingOut4 = 0
+            SettingOut1 = RoofBaySpan / 2
+            SettingOut2 = RoofBaySpan / 2
+            SettingOut3 = 0
+            SettingOut4 = 0
         End If
         m_SettingOut = New Double(3) {}
         m_StrutFixingBolts = New Bolt(3, NumberOfPurlins) {}
@@ -288,12 +329,20 @@ Public Class RoofAntiSagBase1
             EnableBoltAttributes(r)
         Next
 
-        BoltType = Item("BoltType").Value : BoltGrade = Item("BoltGrade").Value : BoltAssembly = Item("BoltAssembly").Value
-        WeldText = Item("WeldText").Value : WeldContinuous = Item("WeldContinuous").Value : WeldSingleLength = Item("WeldSingleLength").Value
-        UpperWeldType = Item("UpperWeldType").Value : UpperWeldShape = Item("UpperWeldShape").Value
-        UpperWeldPreparation = Item("UpperWeldPreparation").Value : UpperWeldSize = Item("UpperWeldSize").Value
-        LowerWeldType = Item("LowerWeldType").Value : LowerWeldShape = Item("LowerWeldShape").Value
-        LowerWeldPreparation = Item("LowerWeldPreparation").Value : LowerWeldSize = Item("LowerWeldSize").Value
+        BoltType = Item("BoltType").Value
+        BoltGrade = Item("BoltGrade").Value
+        BoltAssembly = Item("BoltAssembly").Value
+        WeldText = Item("WeldText").Value
+        WeldContinuous = Item("WeldContinuous").Value
+        WeldSingleLength = Item("WeldSingleLength").Value
+        UpperWeldType = Item("UpperWeldType").Value
+        UpperWeldShape = Item("UpperWeldShape").Value
+        UpperWeldPreparation = Item("UpperWeldPreparation").Value
+        UpperWeldSize = Item("UpperWeldSize").Value
+        LowerWeldType = Item("LowerWeldType").Value
+        LowerWeldShape = Item("LowerWeldShape").Value
+        LowerWeldPreparation = Item("LowerWeldPreparation").Value
+        LowerWeldSize = Item("LowerWeldSize").Value
         LowerWeldUpperDist = Item("LowerWeldUpperDist").Value
     End Sub
 
