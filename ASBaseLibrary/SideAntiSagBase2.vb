@@ -129,11 +129,15 @@ Public Class SideAntiSagBase2
         origin.Add(toFace)
         SystemCS = New CS3d
         SystemCS.Origin = origin
-        SystemCS.XAxis = x : SystemCS.YAxis = y : SystemCS.ZAxis = z
+        SystemCS.XAxis = x
+        SystemCS.YAxis = y
+        SystemCS.ZAxis = z
 
         ReDim m_StrutFixingBolts(3, NumberOfRails)
         ReDim m_SettingOut(3)
-        m_RailCount = 0 : m_RowCount = 0 : m_NumberOfRows = 0
+        m_RailCount = 0
+        m_RowCount = 0
+        m_NumberOfRows = 0
         EavesBraceData = New EavesBrace
     End Sub
 

@@ -51,8 +51,12 @@ Public Class VCRAtColumnBase1
         SelectMultipleObjects(pAstUI, eClassType.classTypeStraightBeam, rightRails, 83979, False)
         Dim inputs As New AstObjectsArr
         inputs.Add(column)
-        For Each rail As AstObject In leftRails : inputs.Add(rail) : Next
-        For Each rail As AstObject In rightRails : inputs.Add(rail) : Next
+        For Each rail As AstObject In leftRails
+            inputs.Add(rail)
+        Next
+        For Each rail As AstObject In rightRails
+            inputs.Add(rail)
+        Next
         If SelectSingleBeamWihtEnd(pAstUI, eClassType.classTypeStraightBeam, leftEaves, beamEnd, 83980, False) Then inputs.Add(leftEaves)
         If SelectSingleBeamWihtEnd(pAstUI, eClassType.classTypeStraightBeam, rightEaves, beamEnd, 83981, False) Then inputs.Add(rightEaves)
         JointProperties("VCRLeftRails").Value = leftRails.Count
@@ -80,8 +84,12 @@ Public Class VCRAtColumnBase1
         m_LeftSideRails = Upward(inputs, 1, nLeft, up)
         m_RightSideRails = Upward(inputs, 1 + nLeft, nRight, up)
         Dim index As Integer = 1 + nLeft + nRight
-        m_LeftEavesBeam = Nothing : m_RightEavesBeam = Nothing
-        If CInt(JointProperties("VCRLeftEavesBeam").Value) = 1 Then m_LeftEavesBeam = inputs(index) : index += 1
+        m_LeftEavesBeam = Nothing
+        m_RightEavesBeam = Nothing
+        If CInt(JointProperties("VCRLeftEavesBeam").Value) = 1 Then
+            m_LeftEavesBeam = inputs(index)
+            index += 1
+        End If
         If CInt(JointProperties("VCRRightEavesBeam").Value) = 1 Then m_RightEavesBeam = inputs(index)
         ' A side without an eaves beam of its own takes the other side's.
         If m_LeftEavesBeam Is Nothing Then m_LeftEavesBeam = m_RightEavesBeam
@@ -94,7 +102,10 @@ Public Class VCRAtColumnBase1
         Dim outward As Vector3d = along.CrossProduct(up)
         outward.Normalize()
         Dim toRail As Double = firstRail.StartPoint.Subtract(colStart).DotProduct(outward)
-        If toRail < 0 Then outward.Multiply(-1) : toRail = -toRail
+        If toRail < 0 Then
+            outward.Multiply(-1)
+            toRail = -toRail
+        End If
         m_SystemCS = New CS3d
         m_SystemCS.YAxis = up
         m_SystemCS.ZAxis = outward
@@ -113,18 +124,23 @@ Public Class VCRAtColumnBase1
         table.AddSearchCriteria(3, m_ManufacturerName)
         If table.Search() >= 0 Then
             m_RailData.StandardKEY = table.GetAt(4)
-            m_RailData.Height = Val(table.GetAt(5)) : m_RailData.GaugeLine1 = Val(table.GetAt(6))
-            m_RailData.GaugeLine2 = Val(table.GetAt(7)) : m_RailData.Thickness = Val(table.GetAt(8))
+            m_RailData.Height = Val(table.GetAt(5))
+            m_RailData.GaugeLine1 = Val(table.GetAt(6))
+            m_RailData.GaugeLine2 = Val(table.GetAt(7))
+            m_RailData.Thickness = Val(table.GetAt(8))
         End If
     End Sub
 
     Private Shared Function Upward(inputs As AstObjectsArr, first As Integer, count As Integer, up As Vector3d) As AstObjectsArr
-        Dim rails As New List(Of StraightBeam)
+        Dim rails As New List(Of StraightBeam), heights As New List(Of Double)
         For i As Integer = first To first + count - 1
-            rails.Add(inputs(i))
+            Dim rail As StraightBeam = inputs(i)
+            rails.Add(rail)
+            heights.Add(rail.CenterPoint.Subtract(New Point3d).DotProduct(up))
         Next
+        SortByKeys(rails, heights)
         Dim ordered As New AstObjectsArr
-        For Each rail As StraightBeam In rails.OrderBy(Function(r) r.CenterPoint.Subtract(New Point3d).DotProduct(up))
+        For Each rail As StraightBeam In rails
             ordered.Add(rail)
         Next
         Return ordered
@@ -134,20 +150,30 @@ Public Class VCRAtColumnBase1
     ''' nearest pt. Returns its thickness (0 when there is none); isCleat tells whether there is one, isSlot whether the
     ''' bolt has a slotted hole in it, cleatThickness the thickness again.</summary>
     Protected Function GetRailCleatThickness(bolt As Bolt, pt As Point3d, ByRef isSlot As Boolean, ByRef isCleat As Boolean, ByRef cleatThickness As Double) As Double
-        isSlot = False : isCleat = False : cleatThickness = 0
+        isSlot = False
+        isCleat = False
+        cleatThickness = 0
         Dim members As New List(Of Object) From {m_SupportingColumn, m_LeftEavesBeam, m_RightEavesBeam}
-        members.AddRange(m_LeftSideRails.Cast(Of Object)) : members.AddRange(m_RightSideRails.Cast(Of Object))
-        members.AddRange(m_ResultObjects.Cast(Of Object))
+        For Each objects As AstObjectsArr In {m_LeftSideRails, m_RightSideRails, m_ResultObjects}
+            For Each o As Object In objects
+                members.Add(o)
+            Next
+        Next
         Dim cleat As AstPart = Nothing, best As Double = Double.MaxValue
         For Each part As Object In bolt.GetConnectedObjects()
             If Not TypeOf part Is AstPart OrElse members.Contains(part) Then Continue For
             Dim d As Double = pt.DistanceTo(If(TypeOf part Is Plate, CType(part, Plate).CS.Origin, CType(part, IBeam).CenterPoint))
-            If d < best Then best = d : cleat = part
+            If d < best Then
+                best = d
+                cleat = part
+            End If
         Next
         If cleat Is Nothing Then Return 0
         isCleat = True
         cleatThickness = If(TypeOf cleat Is Plate, CType(cleat, Plate).Thickness, CType(cleat, IBeam).getProfType().getGeometricalData(eProfCommonData.eWebThickness))
-        isSlot = bolt.ChangedHoles.Any(Function(h) h.Key Is cleat AndAlso h.Value.HoleType = eHoleType.eSlottedHole)
+        For Each h As KeyValuePair(Of AstObject, BoltHoleDefinition) In bolt.ChangedHoles
+            If h.Key Is cleat AndAlso h.Value.HoleType = eHoleType.eSlottedHole Then isSlot = True
+        Next
         Return cleatThickness
     End Function
 End Class
