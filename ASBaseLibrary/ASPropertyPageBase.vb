@@ -43,13 +43,16 @@ Public Class ASMessageBox
         For i As Integer = 0 To captions.Length - 1
             If captions(i) = "" Then Continue For
             Dim b As New Button With {.Text = captions(i), .Location = New Point(x, 112), .Size = New Size(120, 26), .Tag = i + 1}
-            AddHandler b.Click, Sub(s, e)
-                                    m_Result = CType(CInt(CType(s, Button).Tag), ASMessageBoxResults)
-                                    Close()
-                                End Sub
+            AddHandler b.Click, AddressOf Button_Click
             Controls.Add(b)
             x += 132
         Next
+    End Sub
+
+    ''' <summary>Closes the box with the clicked button's result.</summary>
+    Private Sub Button_Click(sender As Object, e As EventArgs)
+        m_Result = CType(CInt(CType(sender, Button).Tag), ASMessageBoxResults)
+        Close()
     End Sub
 
     Public Overloads Shared Function Show(text As String, title As String, icon As MessageBoxIcon, button1 As String, button2 As String, button3 As String) As ASMessageBoxResults

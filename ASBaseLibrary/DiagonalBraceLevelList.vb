@@ -15,7 +15,12 @@ Public Class DiagonalBraceLevelList
     Public Sub New()
         Controls.Add(m_List)
         Controls.Add(m_Header)
-        AddHandler m_List.ItemCheck, Sub(s, e) If Not m_Setting Then BeginInvokeChange()
+        AddHandler m_List.ItemCheck, AddressOf m_List_ItemCheck
+    End Sub
+
+    ''' <summary>Reports a check the user changes (Levels reports its own once it has set them).</summary>
+    Private Sub m_List_ItemCheck(sender As Object, e As ItemCheckEventArgs)
+        If Not m_Setting Then BeginInvokeChange()
     End Sub
 
     Public Sub AddItems(text As String)

@@ -221,7 +221,7 @@ Public Class RoofApexTieBase1
         Dim items As New AstObjectsArr
         If TypeOf picked Is AstObjectsArr Then items = picked Else If picked IsNot Nothing Then items.Add(picked)
         For Each item As Object In items
-            If TypeOf item Is StraightBeam AndAlso m_RestrainedNames.Contains(item.getProfType().getSectionName()) Then inputs.Add(item)
+            If TypeOf item Is StraightBeam AndAlso Array.IndexOf(m_RestrainedNames, item.getProfType().getSectionName()) >= 0 Then inputs.Add(item)
         Next
         ThisJoint.InputObjects = inputs
     End Sub
