@@ -20,17 +20,6 @@ Namespace AstSTEELAUTOMATIONLib
         Function GetFeatureName(ByRef FeatureName As String) As Boolean
     End Interface
 
-    ''' The stand-in drawing: every model object the host or a joint has made.
-    Public NotInheritable Class Drawing
-        Public Shared ReadOnly Property Objects As New List(Of AstObject)
-        Public Shared Sub Add(obj As AstObject)
-            If Not Objects.Contains(obj) Then Objects.Add(obj)
-        End Sub
-        Public Shared Sub Remove(obj As AstObject)
-            Objects.Remove(obj)
-        End Sub
-    End Class
-
     Friend Module Fmt
         Function V(vec As Vector3d) As String
             Return String.Format(CultureInfo.InvariantCulture, "({0:0.000},{1:0.000},{2:0.000})", vec.x, vec.y, vec.z)
@@ -97,9 +86,8 @@ Namespace AstSTEELAUTOMATIONLib
             For Each o In Links : r.Add(o) : Next
             Return r
         End Function
-        ''' Takes the object out of the drawing, its connections and its owner beam.
+        ''' Takes the object out of its connections and its owner beam.
         Public Overridable Sub Delete()
-            Drawing.Remove(Me)
             For Each o In Links : o.Links.Remove(Me) : Next
             For Each b In Links.OfType(Of Bolt)() : b.ChangedHoles.RemoveAll(Function(kv) kv.Key Is Me) : Next
             Links.Clear()
@@ -272,7 +260,6 @@ Namespace AstSTEELAUTOMATIONLib
         Private Function AddFeature(Of T As AstObject)(ft As T) As T
             ft.Owner = Me : ft.ByJoint = True
             Features.Add(ft)
-            Drawing.Add(ft)
             Return ft
         End Function
         Public Function addBeamShortening(atEnd As eBeamEnd, pl As plane) As BeamShortening
@@ -757,7 +744,6 @@ Namespace AstSTEELAUTOMATIONLib
         End Function
         Private Function Keep(Of T As AstObject)(o As T) As T
             made.Add(o) : o.ByJoint = True
-            Drawing.Add(o)
             Return o
         End Function
         Public Function CreateStraightBeam(className As String, sectionName As String, role As Role, p1 As Point3d, p2 As Point3d, cs As CS3d) As StraightBeam

@@ -67,10 +67,8 @@ Public Module Program
                 Case "rule" : m.RuleName = t(1)
                 Case "beam"
                     m.Objects(t(1)) = New StraightBeam(t(2), t(3), New Role(t(1)), Pt(t, 4), Pt(t, 7), DepthCS(t)) With {.Name = t(1)}
-                    AstSTEELAUTOMATIONLib.Drawing.Add(m.Objects(t(1)))
                 Case "bent"
                     m.Objects(t(1)) = New BentBeam(t(2), t(3), New Role(t(1)), Pt(t, 4), Pt(t, 7), Pt(t, 10), Nothing) With {.Name = t(1)}
-                    AstSTEELAUTOMATIONLib.Drawing.Add(m.Objects(t(1)))
                 Case "bolt"
                     Dim cs As New CS3d With {.Origin = Pt(t, 3), .ZAxis = Vec(t, 6)}
                     cs.XAxis = If(cs.ZAxis.IsParallelTo(Vec({"1", "0", "0"}, 0)), Vec({"0", "1", "0"}, 0), Vec({"1", "0", "0"}, 0))
@@ -82,7 +80,6 @@ Public Module Program
                     Next
                     bolt.Connect(parts, eAssembleLocation.eOnSiteAssembly)
                     m.Objects(t(1)) = bolt
-                    AstSTEELAUTOMATIONLib.Drawing.Add(bolt)
                 Case "pick"
                     If t(1) = "-" Then
                         m.UI.AddPick(Nothing)
