@@ -64,7 +64,8 @@ Public Module Program
             Dim t As String() = Tokens(line)
             If t.Length = 0 OrElse t(0).StartsWith("#") Then Continue For
             Select Case t(0).ToLowerInvariant()
-                Case "rule" : m.RuleName = t(1)
+                Case "rule"
+                    m.RuleName = t(1)
                 Case "beam"
                     m.Objects(t(1)) = New StraightBeam(t(2), t(3), New Role(t(1)), Pt(t, 4), Pt(t, 7), DepthCS(t)) With {.Name = t(1)}
                 Case "bent"
@@ -93,9 +94,12 @@ Public Module Program
                         arr.Add(m.Objects(t(i)))
                     Next
                     m.UI.AddPick(arr)
-                Case "set" : m.Settings.Add({t(1), String.Join(" ", t, 2, t.Length - 2)})
-                Case "page" : m.PageEdits.Add({t(1), t(2), String.Join(" ", t, 3, t.Length - 3)})
-                Case Else : Throw New InvalidDataException("unknown model line: " & line)
+                Case "set"
+                    m.Settings.Add({t(1), String.Join(" ", t, 2, t.Length - 2)})
+                Case "page"
+                    m.PageEdits.Add({t(1), t(2), String.Join(" ", t, 3, t.Length - 3)})
+                Case Else
+                    Throw New InvalidDataException("unknown model line: " & line)
             End Select
         Next
         Return m
@@ -124,14 +128,19 @@ Public Module Program
     ''' <summary>Changes a page control's value as the user would; the control raises its change event.</summary>
     Public Sub EditControl(ctl As Object, value As String)
         Select Case TypeName(ctl)
-            Case "AxAstCheckBoxControl" : ctl.Value = CBool(value)
-            Case "AxAstUnitControl" : ctl.DoubleValue = Val(value)
-            Case "AxAstComboTableControl" : ctl.stringKey = value
+            Case "AxAstCheckBoxControl"
+                ctl.Value = CBool(value)
+            Case "AxAstUnitControl"
+                ctl.DoubleValue = Val(value)
+            Case "AxAstComboTableControl"
+                ctl.stringKey = value
             Case "AxAstComboProfile"
                 ctl.CurrentClass = value.Split("|"c)(0)
                 ctl.CurrentSection = value.Split("|"c)(1)
-            Case "NumericUpDown" : ctl.Value = CDec(value)
-            Case Else : ctl.Levels = value
+            Case "NumericUpDown"
+                ctl.Value = CDec(value)
+            Case Else
+                ctl.Levels = value
         End Select
     End Sub
 
