@@ -14,12 +14,27 @@ Friend Module Models
         Return JointHost.Program.Insert(JointHost.Program.LoadModel(file))
     End Function
 
-    ''' <summary>A sample model with its Zed or C members (purlins or rails) of another section, written to a temporary file.</summary>
-    Friend Function WithMembers(modelName As String, className As String, sectionName As String) As String
+    ''' <summary>A sample model with each match of a pattern replaced (pattern, replacement, ...), written to a temporary file.</summary>
+    Friend Function Rewritten(modelName As String, ParamArray replacements As String()) As String
         Dim file As String = Path.GetTempFileName()
-        Dim sample As String = IO.File.ReadAllText(Path.Combine(ModelDir, modelName))
-        IO.File.WriteAllText(file, Text.RegularExpressions.Regex.Replace(sample, """Talvedex (Zeds|Cees)"" ""T[ZC] \d+""", """" & className & """ """ & sectionName & """"))
+        Dim model As String = IO.File.ReadAllText(Path.Combine(ModelDir, modelName))
+        For i As Integer = 0 To replacements.Length - 2 Step 2
+            model = Text.RegularExpressions.Regex.Replace(model, replacements(i), replacements(i + 1))
+        Next
+        IO.File.WriteAllText(file, model)
         Return file
+    End Function
+
+    ''' <summary>A sample model with its Zed or C members (purlins or rails) of another section.</summary>
+    Friend Function WithMembers(modelName As String, className As String, sectionName As String) As String
+        Return Rewritten(modelName, """Talvedex (Zeds|Cees)"" ""T[ZC] \d+""", """" & className & """ """ & sectionName & """")
+    End Function
+
+    ''' <summary>The member catalogue's members (class, section) whose flag column ("Purlin" or "SideRail") is 1.</summary>
+    Public Function CatalogueMembers(flag As String) As List(Of Object())
+        Dim lines As String() = IO.File.ReadAllLines(DSCODBCCOMLib.OdbcTable.TablePath("UK_SPT_CR_Accessories"))
+        Dim column As Integer = Array.IndexOf(lines(0).Split(","c), flag)
+        Return lines.Skip(1).Select(Function(l) l.Split(","c)).Where(Function(f) f(column) = "1").Select(Function(f) New Object() {f(1), f(2)}).ToList()
     End Function
 
     ''' <summary>One line per object the joint created.</summary>

@@ -108,9 +108,7 @@ Public Class RoofAntiSagTests
 
     <Fact>
     Public Sub CleatsAtOtherSetOutsOnTheTwoSidesAreRefused()
-        Dim file As String = IO.Path.GetTempFileName()
-        IO.File.WriteAllLines(file, IO.File.ReadAllLines(IO.Path.Combine(ModelDir, "roof-antisag-cleats.model")).
-            Select(Function(l) l.Replace("3460 7716", "3560 7716").Replace("3500 7751", "3600 7751")))
+        Dim file As String = Rewritten("roof-antisag-cleats.model", "3460 7716", "3560 7716", "3500 7751", "3600 7751")
         JointHost.Program.Messages.Clear()
         Assert.Throws(Of ASBaseLibrary.CancelRuleException)(Sub() Insert(file))
         Assert.Contains(ASBaseLibrary.GeneralHelpers.DatabaseUtilities.GetGUIString(83586), JointHost.Program.Messages)
@@ -145,11 +143,7 @@ Public Class RoofAntiSagTests
     End Sub
 
     <Theory>
-    <InlineData("Talvedex Zeds", "TZ 17016")>
-    <InlineData("Talvedex Zeds", "TZ 20016")>
-    <InlineData("Talvedex Zeds", "TZ 20020")>
-    <InlineData("Talvedex Cees", "TC 17016")>
-    <InlineData("Talvedex Cees", "TC 20016")>
+    <MemberData(NameOf(CatalogueMembers), "Purlin", MemberType:=GetType(Models))>
     Public Sub EachPurlinOfTheCatalogueTakesStrutsCleatsAndBracesOfItsDepth(className As String, sectionName As String)
         Dim p As List(Of String) = Parts(Insert(WithMembers("roof-antisag-diagonals.model", className, sectionName)))
         Dim ofDepth As List(Of String) = p.Where(Function(s) s.Contains(" " & sectionName.Substring(3, 3) & " from")).ToList()

@@ -75,11 +75,7 @@ Public Class RoofApexTieTests
     End Sub
 
     <Theory>
-    <InlineData("Talvedex Zeds", "TZ 17016")>
-    <InlineData("Talvedex Zeds", "TZ 20016")>
-    <InlineData("Talvedex Zeds", "TZ 20020")>
-    <InlineData("Talvedex Cees", "TC 17016")>
-    <InlineData("Talvedex Cees", "TC 20016")>
+    <MemberData(NameOf(CatalogueMembers), "Purlin", MemberType:=GetType(Models))>
     Public Sub EachPurlinOfTheCatalogueTakesRodsAndStruts(className As String, sectionName As String)
         Assert.Equal(1, Count(Parts(Insert(WithMembers("apex-tie-rods.model", className, sectionName))), "StraightBeam role=Cold_Rolled_Tie"))
         Assert.Equal(2, Count(Parts(Insert(WithMembers("apex-tie-struts.model", className, sectionName))), "StraightBeam role=Cold_Rolled_Strut"))

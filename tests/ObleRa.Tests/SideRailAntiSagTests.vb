@@ -101,11 +101,7 @@ Public Class SideRailAntiSagTests
     End Sub
 
     <Theory>
-    <InlineData("Talvedex Zeds", "TZ 17016")>
-    <InlineData("Talvedex Zeds", "TZ 20016")>
-    <InlineData("Talvedex Zeds", "TZ 20020")>
-    <InlineData("Talvedex Cees", "TC 17016")>
-    <InlineData("Talvedex Cees", "TC 20016")>
+    <MemberData(NameOf(CatalogueMembers), "SideRail", MemberType:=GetType(Models))>
     Public Sub EachRailOfTheCatalogueTakesStrutsOfEachTypeAndBraces(className As String, sectionName As String)
         Dim p As List(Of String) = Parts(Insert(WithMembers(Eaves, className, sectionName)))
         Assert.Equal(8, Count(p, "StraightBeam role=SRS#6"))

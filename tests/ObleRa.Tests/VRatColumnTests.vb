@@ -51,9 +51,7 @@ Public Class VRatColumnTests
 
     <Fact>
     Public Sub AColumnDrawnTopDownAndPickedAtItsFootBuildsAsOneDrawnBottomUp()
-        Dim file As String = IO.Path.GetTempFileName()
-        IO.File.WriteAllLines(file, IO.File.ReadAllLines(IO.Path.Combine(ModelDir, "vratcolumn-railcleat.model")).
-            Select(Function(l) l.Replace("0 0 -246.7 0 6000 -246.7", "0 6000 -246.7 0 0 -246.7").Replace("pick COL", "pick COL end")))
+        Dim file As String = Rewritten("vratcolumn-railcleat.model", "0 0 -246.7 0 6000 -246.7", "0 6000 -246.7 0 0 -246.7", "pick COL", "pick COL end")
         Assert.Equal(Parts(Insert("vratcolumn-railcleat.model")), Parts(Insert(file)))
     End Sub
 
@@ -138,11 +136,7 @@ Public Class VRatColumnTests
     End Sub
 
     <Theory>
-    <InlineData("Talvedex Zeds", "TZ 17016")>
-    <InlineData("Talvedex Zeds", "TZ 20016")>
-    <InlineData("Talvedex Zeds", "TZ 20020")>
-    <InlineData("Talvedex Cees", "TC 17016")>
-    <InlineData("Talvedex Cees", "TC 20016")>
+    <MemberData(NameOf(CatalogueMembers), "SideRail", MemberType:=GetType(Models))>
     Public Sub EachRailOfTheCatalogueTakesStrutsOnBothFacesAndCSectionsAreKnownByTheirStandardKey(className As String, sectionName As String)
         Dim model As String = WithMembers("vratcolumn-columncleat.model", className, sectionName)
         Dim rule As Object = Insert(model)
