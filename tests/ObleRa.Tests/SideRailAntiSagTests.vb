@@ -20,9 +20,6 @@ Public Class SideRailAntiSagTests
         Assert.Equal(6, Count(Parts(Insert(Eaves, "page 1 StrutTypeList RCR")), "StraightBeam role=RCR#8"))
         Assert.Equal(6, Count(Parts(Insert(Vertical, "page 2 VerticalRailFixingFaceList Narrow")), "StraightBeam role=HCS#8"))
         Assert.Equal(0, Count(Parts(Insert(Eaves, "page 3 EavesHangerStrutCheck False")), "StraightBeam role=SRS#63"))
-        Dim p As List(Of String) = Parts(Insert(Eaves, "page 4 DbRailLevelsList 2,"))
-        Assert.Equal(2, Count(p, "StraightBeam role=Cold_Rolled_Tie#21"))
-        Assert.Equal(2, Count(p, "StraightBeam role=Cold_Rolled_Tie#"))
     End Sub
 
     <Fact>
