@@ -103,10 +103,17 @@ Public Class SideAntiSagBase2
         MyBase.CreateObjects()
         Dim inputs As AstObjectsArr = ThisJoint.InputObjects
         SideRails.Clear()
+        Dim heights As New List(Of Double), lowest As Double = Double.MaxValue, highest As Double = Double.MinValue
         For i As Integer = 0 To inputs.Count - If(IsEavesBeam, 2, 1)
             SideRails.Add(CType(inputs(i), StraightBeam))
+            lowest = Math.Min(lowest, SideRails(i).CenterPoint.z)
+            highest = Math.Max(highest, SideRails(i).CenterPoint.z)
         Next
-        SideRails.Sort(AddressOf CompareHeights)
+        ' Up the wall: by height, or up the drawing's Y where the wall is drawn level (as in the samples).
+        For Each rail As StraightBeam In SideRails
+            heights.Add(If(highest - lowest > 1, rail.CenterPoint.z, rail.CenterPoint.y))
+        Next
+        SortByKeys(SideRails, heights)
         NumberOfRails = SideRails.Count
         EavesBeam = If(IsEavesBeam, CType(inputs(inputs.Count - 1), StraightBeam), Nothing)
 
@@ -140,16 +147,6 @@ Public Class SideAntiSagBase2
         m_NumberOfRows = 0
         EavesBraceData = New EavesBrace
     End Sub
-
-    ''' <summary>Orders two rails up the wall: by height, and up the drawing's Y where the wall is drawn level (as in the
-    ''' samples).</summary>
-    Private Shared Function CompareHeights(a As StraightBeam, b As StraightBeam) As Integer
-        Dim rise As Vector3d = b.CenterPoint.Subtract(a.CenterPoint)
-        If Math.Abs(rise.z) > 1 Then
-            Return -Math.Sign(rise.z)
-        End If
-        Return -Math.Sign(rise.y)
-    End Function
 
     ''' <summary>The material thickness of a cold-rolled rail's section.</summary>
     Public Shared Function GetRailThickness(rail As StraightBeam, manufacturerName As String) As Double
