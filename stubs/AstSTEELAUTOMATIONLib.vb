@@ -627,6 +627,7 @@ Namespace AstSTEELAUTOMATIONLib
 
     ''' <summary>Section data read from Sections.csv beside this assembly (lines starting with # and the header row are skipped).</summary>
     Public Class IProfType
+        Private Shared m_Rows As List(Of String())
         Private Shared m_Table As Dictionary(Of String, String())
         Private m_Row As String()
         Public ReadOnly Property ClassName As String
@@ -650,13 +651,23 @@ Namespace AstSTEELAUTOMATIONLib
                 Return If(m_Row.Length > 7, m_Row(7).ToUpperInvariant(), "")
             End Get
         End Property
+        ''' <summary>The rows of Sections.csv (class, section, key, dimensions, shape, lip), its comments and header left out.</summary>
+        Friend Shared Function SectionRows() As List(Of String())
+            If m_Rows Is Nothing Then
+                Dim rows As New List(Of String())
+                For Each f As String() In DSCODBCCOMLib.OdbcTable.ReadFile(IO.Path.Combine(DSCODBCCOMLib.OdbcTable.AssemblyFolder, "Sections.csv"))
+                    If f.Length >= 7 AndAlso Not f(0).StartsWith("#") Then rows.Add(f)
+                Next
+                rows.RemoveAt(0)
+                m_Rows = rows
+            End If
+            Return m_Rows
+        End Function
         Private Shared Function Rows() As Dictionary(Of String, String())
             If m_Table Is Nothing Then
                 Dim t As New Dictionary(Of String, String())(StringComparer.OrdinalIgnoreCase)
-                Dim path = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(IProfType).Assembly.Location), "Sections.csv")
-                For Each line In File.ReadAllLines(path).Where(Function(l) Not l.StartsWith("#")).Skip(1)
-                    Dim f = line.Split(","c).Select(Function(x) x.Trim()).ToArray()
-                    If f.Length >= 7 Then t(f(0) & "|" & f(1)) = f
+                For Each f As String() In SectionRows()
+                    t(f(0) & "|" & f(1)) = f
                 Next
                 m_Table = t
             End If

@@ -265,21 +265,11 @@ Namespace AxASTCONTROLSLib
             End Set
         End Property
 
-        ''' <summary>Rows (class, section) of the section table, read by the header names ClassName and SectionName.</summary>
-        Private Shared Function Sections() As List(Of String())
-            Dim f As String = IO.Path.Combine(DSCODBCCOMLib.OdbcTable.AssemblyFolder, "Sections.csv")
-            If Not IO.File.Exists(f) Then Return New List(Of String())
-            Dim all As List(Of String()) = DSCODBCCOMLib.OdbcTable.ReadFile(f).Where(Function(r) Not r(0).StartsWith("#")).ToList()
-            Dim c As Integer = Math.Max(0, Array.FindIndex(all(0), Function(h) h.Equals("ClassName", StringComparison.OrdinalIgnoreCase)))
-            Dim s As Integer = Math.Max(0, Array.FindIndex(all(0), Function(h) h.Equals("SectionName", StringComparison.OrdinalIgnoreCase)))
-            Return all.Skip(1).Where(Function(r) r.Length > Math.Max(c, s)).Select(Function(r) New String() {r(c), r(s)}).ToList()
-        End Function
-
         ''' <summary>A section that is not in the new class falls back to the class's first section.</summary>
         Private Sub SetProfile(className As String, sectionName As String)
             className = If(className, "")
             sectionName = If(sectionName, "")
-            Dim inClass As List(Of String) = Sections().Where(Function(r) r(0).Equals(className, StringComparison.OrdinalIgnoreCase)).Select(Function(r) r(1)).ToList()
+            Dim inClass As List(Of String) = AstSTEELAUTOMATIONLib.IProfType.SectionRows().Where(Function(r) r(0).Equals(className, StringComparison.OrdinalIgnoreCase)).Select(Function(r) r(1)).ToList()
             If inClass.Count > 0 AndAlso Not inClass.Contains(sectionName, StringComparer.OrdinalIgnoreCase) Then sectionName = inClass(0)
             Dim changed As Boolean = className <> m_Class OrElse sectionName <> m_Section
             m_Class = className
@@ -289,7 +279,7 @@ Namespace AxASTCONTROLSLib
         End Sub
 
         Private Sub Fill()
-            Dim rows As List(Of String()) = Sections()
+            Dim rows As List(Of String()) = AstSTEELAUTOMATIONLib.IProfType.SectionRows()
             m_Filling = True
             ClassList.Items.Clear()
             ClassList.Items.AddRange(rows.Select(Function(r) r(0)).Distinct(StringComparer.OrdinalIgnoreCase).Where(Function(c) Not m_UseFilter OrElse m_Accepted.Contains(c, StringComparer.OrdinalIgnoreCase)).ToArray())
