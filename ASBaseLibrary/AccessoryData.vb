@@ -65,23 +65,18 @@ End Class
 Friend Module AccessoryTables
     ''' <summary>Fills the fields of data named by the table's header (Cleat.X for the cleat) from the row whose key is key.</summary>
     Friend Sub FillFromTable(data As Object, tableName As String, key As String)
-        Dim header As String() = IO.File.ReadAllLines(DSCODBCCOMLib.OdbcTable.TablePath(tableName))(0).Split(","c)
-        Dim row As String() = Nothing
-        For Each r As String() In DSCODBCCOMLib.OdbcTable.ReadRows(tableName)
-            If String.Equals(r(0), key, StringComparison.OrdinalIgnoreCase) Then
-                row = r
-                Exit For
-            End If
-        Next
-        If row Is Nothing Then Throw New CancelRuleException("No accessory data for " & key & " in " & tableName)
-        For i As Integer = 1 To Math.Min(header.Length, row.Length) - 1
-            Dim target As Object = data, name As String = header(i).Trim()
+        Dim header As String() = DSCODBCCOMLib.OdbcTable.ReadFile(DSCODBCCOMLib.OdbcTable.TablePath(tableName))(0)
+        Dim table As New DSCODBCCOMLib.OdbcTable
+        table.SetCurrent(tableName)
+        If table.SetCurrentKey(key) < 0 Then Throw New CancelRuleException("No accessory data for " & key & " in " & tableName)
+        For i As Integer = 1 To header.Length - 1
+            Dim target As Object = data, name As String = header(i), value As String = table.GetAt(i)
             If name.StartsWith("Cleat.") Then
                 target = CallByName(data, "Cleat", CallType.Get)
                 name = name.Substring(6)
             End If
             Dim f As Reflection.FieldInfo = target.GetType().GetField(name)
-            If f IsNot Nothing AndAlso row(i) <> "" Then f.SetValue(target, Convert.ChangeType(row(i), f.FieldType, Globalization.CultureInfo.InvariantCulture))
+            If f IsNot Nothing AndAlso value <> "" Then f.SetValue(target, Convert.ChangeType(value, f.FieldType, Globalization.CultureInfo.InvariantCulture))
         Next
     End Sub
 End Module

@@ -13,10 +13,10 @@ Public Module GeneralHelpers
         End Function
 
         Private Shared Function Lookup(table As String, id As Integer) As String
-            For Each row As String() In DSCODBCCOMLib.OdbcTable.ReadRows(table)
-                If row(0) = CStr(id) Then Return row(1)
-            Next
-            Return CStr(id)
+            Dim strings As New DSCODBCCOMLib.OdbcTable
+            strings.SetCurrent(table)
+            If strings.SetCurrentKey(id) < 0 Then Return CStr(id)
+            Return strings.GetAt(1)
         End Function
     End Class
 

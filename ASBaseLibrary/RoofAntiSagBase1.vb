@@ -299,12 +299,9 @@ Public Class RoofAntiSagBase1
 
         PurlinData = MemberSectionData.ForSection(prof)
         ' Hot-rolled: a ridge beam that is not one of the cold-rolled sections of the accessory tables.
-        IsRidgeHotRolled = IsRidgeEavesBeam
-        If IsRidgeEavesBeam Then
-            For Each r As String() In DSCODBCCOMLib.OdbcTable.ReadRows("UK_SPT_CR_Accessories")
-                If String.Equals(r(0), RidgeEavesBeam.getProfType().getSectionName(), StringComparison.OrdinalIgnoreCase) Then IsRidgeHotRolled = False
-            Next
-        End If
+        Dim accessories As New DSCODBCCOMLib.OdbcTable
+        accessories.SetCurrent("UK_SPT_CR_Accessories")
+        IsRidgeHotRolled = IsRidgeEavesBeam AndAlso accessories.SetCurrentKey(RidgeEavesBeam.getProfType().getSectionName()) < 0
 
         If IsCantilever Then
             SettingOut1 = If(CantileverPosition = "Right", RoofBaySpan - CantileverOffset, CantileverOffset)

@@ -76,7 +76,7 @@ Namespace DSCODBCCOMLib
         End Property
 
         ''' <summary>All lines of a CSV file, header included, each split into trimmed fields ("..." may hold commas, "" is a quote).</summary>
-        Friend Shared Function ReadFile(fileName As String) As List(Of String())
+        Public Shared Function ReadFile(fileName As String) As List(Of String())
             SyncLock m_Cache
                 Dim rows As List(Of String()) = Nothing
                 If m_Cache.TryGetValue(fileName, rows) Then Return rows
