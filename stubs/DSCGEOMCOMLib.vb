@@ -48,11 +48,9 @@ Namespace DSCGEOMCOMLib
         End Sub
         ''' <summary>Moves the point along dir onto the plane; unchanged when dir is parallel to the plane.</summary>
         Public Sub Project(pl As plane, dir As Vector3d)
-            Dim n = pl.Normal, dn = dir.DotProduct(n)
-            If Math.Abs(dn) < 1.0E-12 * dir.Length Then Return
-            Dim d = dir.Clone()
-            d.Multiply(pl.Origin.Subtract(Me).DotProduct(n) / dn)
-            Add(d)
+            Dim r As Vector3d = Subtract(pl.Origin).ProjectByDir(pl, dir)
+            setFrom(pl.Origin)
+            Add(r)
         End Sub
         Friend Function Clone() As Point3d
             Dim p As New Point3d
