@@ -8,7 +8,11 @@ Public Class SideAntiSagBase2
     Public Property ManufacturerName As String = ""
     ''' <summary>The rails from bottom to top.</summary>
     Public ReadOnly Property SideRails As New List(Of StraightBeam)
-    Public Property NumberOfRails As Integer
+    Public ReadOnly Property NumberOfRails As Integer
+        Get
+            Return SideRails.Count
+        End Get
+    End Property
     Public Property EavesBeam As StraightBeam
     ''' <summary>Bay system: origin at the bottom rail's start on its face, X along the rails, Y up the wall,
     ''' Z across the rail depth (0 to RailData.Height).</summary>
@@ -114,7 +118,6 @@ Public Class SideAntiSagBase2
             heights.Add(If(highest - lowest > 1, rail.CenterPoint.z, rail.CenterPoint.y))
         Next
         SortByKeys(SideRails, heights)
-        NumberOfRails = SideRails.Count
         EavesBeam = If(IsEavesBeam, CType(inputs(inputs.Count - 1), StraightBeam), Nothing)
 
         Dim bottom As StraightBeam = SideRails(0), top As StraightBeam = SideRails(NumberOfRails - 1)
