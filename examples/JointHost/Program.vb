@@ -72,7 +72,7 @@ Public Module Program
                     m.Objects(t(1)) = New BentBeam(t(2), t(3), New Role(t(1)), Pt(t, 4), Pt(t, 7), Pt(t, 10), Nothing) With {.Name = t(1)}
                 Case "bolt"
                     Dim cs As New CS3d With {.Origin = Pt(t, 3), .ZAxis = Vec(t, 6)}
-                    cs.XAxis = If(cs.ZAxis.IsParallelTo(Vec({"1", "0", "0"}, 0)), Vec({"0", "1", "0"}, 0), Vec({"1", "0", "0"}, 0))
+                    cs.XAxis = If(cs.ZAxis.IsParallelTo(ASBaseLibrary.ConstructVector3d(1, 0, 0)), ASBaseLibrary.ConstructVector3d(0, 1, 0), ASBaseLibrary.ConstructVector3d(1, 0, 0))
                     cs.YAxis = cs.ZAxis.CrossProduct(cs.XAxis)
                     Dim bolt As New Bolt(New Role(t(1)), "8.8", "SET", Val(t(11)), Val(t(12)), CInt(t(9)), CInt(t(10)), Val(t(2)), cs)
                     Dim parts As New AstObjectsArr
