@@ -1,7 +1,7 @@
 Public Class LatticeBeamTests
 
     Private Shared Function Lacings(rule As Object) As List(Of String)
-        Return Parts(rule).Where(Function(s) s.StartsWith("StraightBeam role=Lacing")).ToList()
+        Return Starting(Parts(rule), "StraightBeam role=Lacing")
     End Function
 
     Private Shared Function Vertical(p As List(Of String)) As String

@@ -11,7 +11,9 @@ Friend Module Models
         Dim sample As IEnumerable(Of String) = IO.File.ReadAllLines(Path.Combine(ModelDir, modelName))
         If extraLines.Any(Function(l) l.StartsWith("pick")) Then sample = sample.Where(Function(l) Not l.StartsWith("pick") AndAlso Not l.StartsWith("page"))
         IO.File.WriteAllLines(file, sample.Concat(extraLines))
-        Return JointHost.Program.Insert(JointHost.Program.LoadModel(file))
+        Dim model As JointHost.Program.Model = JointHost.Program.LoadModel(file)
+        IO.File.Delete(file)
+        Return JointHost.Program.Insert(model)
     End Function
 
     ''' <summary>A sample model with each match of a pattern replaced (pattern, replacement, ...), written to a temporary file.</summary>
@@ -67,7 +69,12 @@ Friend Module Models
         End Using
     End Function
 
+    ''' <summary>The parts' lines that start with prefix.</summary>
+    Friend Function Starting(parts As List(Of String), prefix As String) As List(Of String)
+        Return parts.Where(Function(s) s.StartsWith(prefix)).ToList()
+    End Function
+
     Friend Function Count(parts As List(Of String), prefix As String) As Integer
-        Return parts.Where(Function(s) s.StartsWith(prefix)).Count()
+        Return Starting(parts, prefix).Count
     End Function
 End Module

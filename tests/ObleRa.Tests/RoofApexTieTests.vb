@@ -1,9 +1,5 @@
 Public Class RoofApexTieTests
 
-    Private Shared Function Starting(parts As List(Of String), prefix As String) As List(Of String)
-        Return parts.Where(Function(s) s.StartsWith(prefix)).ToList()
-    End Function
-
     <Fact>
     Public Sub InsertOnA15DegreeRoofTiesWithARoundLokRodAtMidSpan()
         Dim p As List(Of String) = Parts(Insert("apex-tie-rods.model"))
