@@ -3,7 +3,7 @@
 Public Class DiagonalBraceLevelList
     Inherits UserControl
 
-    Private Const HeaderHeight As Integer = 21, DropDownHeight As Integer = 150
+    Private Const HeaderHeight As Integer = 24, DropDownHeight As Integer = 150
 
     Private WithEvents m_Header As New Button With {.Dock = DockStyle.Top, .Height = HeaderHeight, .TextAlign = ContentAlignment.MiddleLeft}
     Private ReadOnly m_List As New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True, .Visible = False}

@@ -60,6 +60,7 @@ Friend Module Models
             Dim header As Button = list.Controls.OfType(Of Button)().Single()
             Dim levels As CheckedListBox = list.Controls.OfType(Of CheckedListBox)().Single()
             Assert.True(header.Visible)
+            Assert.True(Drawn(header))
             Assert.False(levels.Visible)
             header.PerformClick()
             Assert.True(levels.Visible)
@@ -67,6 +68,19 @@ Friend Module Models
             Application.DoEvents()
             Return header.Text
         End Using
+    End Function
+
+    ''' <summary>Whether the header draws its text: a dark pixel inside its border.</summary>
+    Private Function Drawn(header As Button) As Boolean
+        Using shot As New System.Drawing.Bitmap(header.Width, header.Height)
+            header.DrawToBitmap(shot, header.ClientRectangle)
+            For x As Integer = 5 To shot.Width - 6
+                For y As Integer = 3 To shot.Height - 4
+                    If shot.GetPixel(x, y).GetBrightness() < 0.3 Then Return True
+                Next
+            Next
+        End Using
+        Return False
     End Function
 
     ''' <summary>The parts' lines that start with prefix.</summary>
