@@ -5,7 +5,7 @@ Friend Module Models
     Friend ReadOnly ModelDir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "examples", "models")
 
     ''' <summary>Inserts the joint of a sample model, with extra model lines appended; extra picks replace the sample's
-    ''' picks and page edits.</summary>
+    ''' picks and page edits. A rewritten model (a full path) is deleted once read.</summary>
     Friend Function Insert(modelName As String, ParamArray extraLines As String()) As Object
         Dim file As String = Path.GetTempFileName()
         Dim sample As IEnumerable(Of String) = IO.File.ReadAllLines(Path.Combine(ModelDir, modelName))
@@ -13,6 +13,7 @@ Friend Module Models
         IO.File.WriteAllLines(file, sample.Concat(extraLines))
         Dim model As JointHost.Program.Model = JointHost.Program.LoadModel(file)
         IO.File.Delete(file)
+        If Path.IsPathRooted(modelName) Then IO.File.Delete(modelName)
         Return JointHost.Program.Insert(model)
     End Function
 

@@ -138,11 +138,10 @@ Public Class VRatColumnTests
     <Theory>
     <MemberData(NameOf(CatalogueMembers), "SideRail", MemberType:=GetType(Models))>
     Public Sub EachRailOfTheCatalogueTakesStrutsOnBothFacesAndCSectionsAreKnownByTheirStandardKey(className As String, sectionName As String)
-        Dim model As String = WithMembers("vratcolumn-columncleat.model", className, sectionName)
-        Dim rule As Object = Insert(model)
+        Dim rule As Object = Insert(WithMembers("vratcolumn-columncleat.model", className, sectionName))
         Assert.Equal(3, Count(Parts(rule), "StraightBeam role=HCS#5"))
         Assert.Equal(className = "Talvedex Cees", rule.IsCSection)
-        Assert.Equal(3, Count(Parts(Insert(model, "set VRatColumnFixingFace Wide")), "StraightBeam role=PJR#4"))
+        Assert.Equal(3, Count(Parts(Insert(WithMembers("vratcolumn-columncleat.model", className, sectionName), "set VRatColumnFixingFace Wide")), "StraightBeam role=PJR#4"))
     End Sub
 
 End Class
