@@ -1487,8 +1487,6 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         Dim inverse As Boolean
         Dim tempAxis As New ASBaseLibrary.Axis
         Dim tempDirection As New Vector3d
-        tempDirection.setFrom(Me.m_SystemCS.yAxis)
-        tempDirection.Normalize()
         Dim tempCenter As New Point3d
         Dim tmpVec As New Vector3d
         Me.m_VerticalLacings = Me.ThisJoint.CreateObjectsArray()
@@ -1516,6 +1514,9 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
             End If
 
             tempInnerPnt.setFrom(Me.m_InnerNodes(i))
+            ' Each node starts from the system Y axis, so an earlier node's turn is not carried over.
+            tempDirection.setFrom(Me.m_SystemCS.yAxis)
+            tempDirection.Normalize()
 
             ' On a bent bottom chord the vertical runs radially from the arc centre instead of
             ' along the system Y axis.
