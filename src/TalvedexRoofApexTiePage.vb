@@ -46,6 +46,8 @@ Partial Public Class TalvedexRoofApexTiePage
         Me.SettingOut4Edit.DoubleValue = m_ThisRule.SettingOut4
         Me.CladdingTypeList.stringKey = m_ThisRule.CladdingType
         Me.MirrorApexTieCheck.Value = m_ThisRule.MirrorApexTie
+        ' Setting-out 4 is the rest of the span, worked out from the other three on each build, so it is shown only.
+        Me.SettingOut4Edit.Enabled = False
 
         ' Setting-out 1 to 3 can only be edited for the "UserDefined" system.
         If (RestraintTypeList.stringKey = "UserDefined") Then

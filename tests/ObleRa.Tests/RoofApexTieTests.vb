@@ -20,6 +20,8 @@ Public Class RoofApexTieTests
         Dim page As TalvedexRoofApexTiePage = JointHost.Program.ShowDialog(rule, Nothing).Item(0)
         Assert.Equal("UserDefined", page.RestraintTypeList.stringKey)
         Assert.Equal(3000.0, page.SettingOut4Edit.DoubleValue)
+        ' Setting-out 4 is the rest of the span, so it is shown only.
+        Assert.False(page.SettingOut4Edit.Enabled)
         Assert.True(page.MirrorApexTieCheck.Enabled)
     End Sub
 
