@@ -54,7 +54,8 @@ Partial Public Class TalvedexSideRailAntiSag
         Dim facePoint0 As New Point3d
         Dim ax As New Axis
         ax = New Axis(thisCS.YAxis, refPoint)
-        ax.IntersectWithBeam(thisRail, facePoint, eBodyContext.kNormal, True, False)
+        ' A cast that misses the rail finds no face there, so there is no matching face.
+        If Not ax.IntersectWithBeam(thisRail, facePoint, eBodyContext.kNormal, True, False) Then Return False
 
         Dim distance0 As Double = refPoint.DistanceTo(facePoint)
         facePoint0.setFrom(refPoint)
@@ -63,7 +64,7 @@ Partial Public Class TalvedexSideRailAntiSag
         Z.Multiply(dist)
         facePoint0.Add(Z)
         ax = New Axis(thisCS.YAxis, facePoint0)
-        ax.IntersectWithBeam(thisRail, facePoint, eBodyContext.kNormal, True, False)
+        If Not ax.IntersectWithBeam(thisRail, facePoint, eBodyContext.kNormal, True, False) Then Return False
         distance = facePoint0.DistanceTo(facePoint)
         ' Distances of 40 and 42 with the default EPS of 3 count as the same face.
         If (Math.Abs(distance0 - distance) < EPS) Then

@@ -46,7 +46,7 @@ Partial Public Class TalvedexSideRailAntiSag
         Dim RailAxis As Axis
         ' Only the Z value sets the strut level. The Y value just slides the point along the
         ' direction of the axis built from it.
-        RailPositionLeft.Create(0, 999999, RailData.Height - strutData.CSRotation - RailData.GaugeLine2 / 2)
+        RailPositionLeft.Create(0, 999999, RailData.Height - RailData.GaugeLine1 - RailData.GaugeLine2 / 2)
         RailPositionLeft.TransformBy(pCurrentCs3d.Matrix3d)
         RailAxis = New Axis(pCurrentCs3d.YAxis, RailPositionLeft)
         ' SideRails needs an entry at m_RailCount + 1, because the strut spans this rail and the

@@ -18,6 +18,8 @@ Public Class SideRailAntiSagTests
     <Fact>
     Public Sub AnEditOnEachPageRebuildsTheJoint()
         Assert.Equal(6, Count(Parts(Insert(Eaves, "page 1 StrutTypeList RCR")), "StraightBeam role=RCR#8"))
+        ' TZ 20020's gauge lines lie 50 and 150 from its top, so each RCR bolt pair is centred at mid-depth (z 0).
+        Assert.Contains(Parts(Insert(WithMembers(Eaves, "Talvedex Zeds", "TZ 20020"), "page 1 StrutTypeList RCR")), Function(s) s.StartsWith("Bolt role=Bolt#1 8.8 SET d=12 1x2 pitch 0x100 at (3000.0,1.0,0.0)"))
         Assert.Equal(6, Count(Parts(Insert(Vertical, "page 2 VerticalRailFixingFaceList Narrow")), "StraightBeam role=HCS#8"))
         Assert.Equal(0, Count(Parts(Insert(Eaves, "page 3 EavesHangerStrutCheck False")), "StraightBeam role=SRS#63"))
     End Sub
