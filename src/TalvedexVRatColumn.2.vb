@@ -156,6 +156,8 @@ Partial Public Class TalvedexVRatColumn : Inherits VCRAtColumnBase1
                 If (m_StrutFixingBolts(m_RailCount) Is Nothing) Then
                     MsgBox("Existing Rail Cleat bolts are not found or not in STANDARD position. Macro is forced to create Fin Plate fixing method.", MsgBoxStyle.Information, ApplicationTitle)
                     Me.VRatColumnFixingMethod = "FinPlate"
+                    ' The fin plates use none of the bolts found on the earlier rails, so none becomes an input.
+                    Array.Clear(m_StrutFixingBolts, 0, m_StrutFixingBolts.Length)
                     Exit For
                 End If
             Next

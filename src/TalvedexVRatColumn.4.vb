@@ -301,7 +301,7 @@ Partial Public Class TalvedexVRatColumn
             m_ResultObjects.Add(trimTo)
 
             ' Notch for CS exist
-            If IsCSection = False Then
+            If IsCSection = False AndAlso VRatColumnFixingFace = "Narrow" Then
                 ' NOTCH / SQUARE
                 Dim notchDepthRight As Double
                 Dim notchOffsetRight As Double

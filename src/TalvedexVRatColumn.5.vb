@@ -212,9 +212,6 @@ Partial Public Class TalvedexVRatColumn
                 lPoint.setFrom(lRightStrutEndCleat.EndPoint)
                 lPoint.Add(lVector)
                 lRightStrutEndCleat.EndPoint = lPoint
-                lConnectObjs = ThisJoint.CreateObjectsArray
-                lConnectObjs.Add(lRightStrutEndCleat)
-                Call If(lFixingBolt2, lFixingBolt1).Connect(lConnectObjs, eAssembleLocation.eOnSiteAssembly)
             End If
             If Not lFixingBolt2 Is Nothing Then
                 lConnectObjs = ThisJoint.CreateObjectsArray

@@ -109,8 +109,8 @@ Partial Public Class TalvedexVRatColumn
 
 
     ''' <summary>
-    ''' True when the distances along Y to the rail, taken at refPoint and at a point dist further
-    ''' along Z, differ by less than EPS. For example, 50 and 52 pass with the default of 3.
+    ''' True when the casts along Y, at refPoint and at a point dist further along Z, both meet the
+    ''' rail and their distances differ by less than EPS. For example, 50 and 52 pass with the default of 3.
     ''' </summary>
     Private Function CheckRailFlange(ByVal thisCS As CS3d, ByVal thisRail As StraightBeam, ByVal refPoint As Point3d, ByVal dist As Double, Optional ByVal EPS As Double = 3) As Boolean
         Dim DistInit As Double
@@ -123,7 +123,8 @@ Partial Public Class TalvedexVRatColumn
 
 
         tempAxis = New Axis(thisCS.YAxis, refPoint)
-        tempAxis.IntersectWithBeam(thisRail, intersectionPoint)
+        ' A cast that misses the rail finds no face there, so there is no matching face.
+        If Not tempAxis.IntersectWithBeam(thisRail, intersectionPoint) Then Return False
 
         DistInit = refPoint.DistanceTo(intersectionPoint)
 
@@ -134,7 +135,7 @@ Partial Public Class TalvedexVRatColumn
         ptemp2.Add(tvect)
 
         tempAxis = New Axis(thisCS.YAxis, ptemp2)
-        tempAxis.IntersectWithBeam(thisRail, intersectionPoint)
+        If Not tempAxis.IntersectWithBeam(thisRail, intersectionPoint) Then Return False
 
         DistDead = ptemp2.DistanceTo(intersectionPoint)
 

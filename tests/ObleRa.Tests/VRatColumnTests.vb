@@ -80,8 +80,9 @@ Public Class VRatColumnTests
     Public Sub RailsDrawnToTheColumnAxisAndTurnedAboutItStillBuild()
         Dim p As List(Of String) = Parts(Insert("vratcolumn-railcleat-turned.model"))
         Assert.Equal(3, Count(p, "StraightBeam role=PJR#4"))
-        ' The unturned strut at (-24, 85) turned 30 degrees about the column axis at (0, -246.7).
-        Assert.StartsWith("StraightBeam role=PJR#40 section=Talvedex Struts/PJR 60 from (145.1,1500.8,52.6) to (145.1,2999.2,52.6)", p(2))
+        ' The unturned strut at (-24, 85) turned 30 degrees about the column axis at (0, -246.7). The flange checks'
+        ' far points lie above the rails, meet no face and so fail: the strut runs to the webs' far faces.
+        Assert.StartsWith("StraightBeam role=PJR#40 section=Talvedex Struts/PJR 60 from (145.1,1499.2,52.6) to (145.1,3000.8,52.6)", p(2))
     End Sub
 
     <Fact>
@@ -100,6 +101,8 @@ Public Class VRatColumnTests
         Assert.Equal("BeamShortening at end of HCS 50: plane (-32.0,2955.9,85.0) normal (0.000,1.000,0.000)", p(2))
         Assert.Equal("BeamMultiContourNotch role=Not_Visible at start of HCS 50: 5 vertices from (-32.0,1500.8,35.0)", p(3))
         Assert.Equal(3, Count(p, "BeamMultiContourNotch role=Not_Visible at start"))
+        ' Wide-face struts are not notched, whichever the handing.
+        Assert.Equal(0, Count(Parts(Insert("vratcolumn-finplate.model", "set VRatColumnChangeHanding True", "set VRatColumnFixingFace Wide")), "BeamMultiContourNotch"))
     End Sub
 
     <Fact>
