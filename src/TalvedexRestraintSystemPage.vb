@@ -60,6 +60,9 @@ Public Class TalvedexRestraintSystemPage
             If m_ThisRule.NumberOfLowerEbCleats > 0 OrElse m_ThisRule.NumberOfUpperEbCleats > 0 Then
                 TypeList.Enabled = False
                 EavesBraceCSKboltCheck.Enabled = False
+            Else
+                TypeList.Enabled = True
+                EavesBraceCSKboltCheck.Enabled = True
             End If
         End If
 

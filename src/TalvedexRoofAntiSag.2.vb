@@ -440,9 +440,10 @@ Partial Public Class TalvedexRoofAntiSag
             dSpacing = 0
             For m_PurlinCount = 0 To NumberOfPurlins - 2
                 If m_PurlinCount < NumberOfPurlins - 2 Then
-                    ' For the last gap this is not reassigned, so it keeps the value from the
-                    ' previous gap.
                     IsDiagonalBrace = m_IsDiagonalBrace(m_PurlinCount + 1, nRows)
+                Else
+                    ' The last gap has no next gap, so no braced gap follows it.
+                    IsDiagonalBrace = False
                 End If
                 If m_PurlinCount > 0 Then
                     dValue = m_IsDiagonalBrace(m_PurlinCount - 1, nRows)
