@@ -170,7 +170,9 @@ Partial Public Class TalvedexVRatColumn
             lFixingBolt1 = Nothing
             ' The search looks across the left and right rails at this index and can return one
             ' bolt and the other through its last argument. Either may be Nothing.
-            lFixingBolt2 = GetNearestBolt(Me.m_LeftSideRails(Me.m_RailCount), strutData.HolesPitch_X / 2, Nothing, True, Me.m_RightSideRails(Me.m_RailCount), lFixingBolt1)
+            ' Where a side has no rail at this index, the strut's own rail stands in for the left one and
+            ' the right one is left out.
+            lFixingBolt2 = GetNearestBolt(If(Me.m_RailCount < Me.NumberOfLeftRails, Me.m_LeftSideRails(Me.m_RailCount), lMemberSelPlane), strutData.HolesPitch_X / 2, Nothing, True, If(Me.m_RailCount < Me.NumberOfRightRails, Me.m_RightSideRails(Me.m_RailCount), Nothing), lFixingBolt1)
             If Not lFixingBolt2 Is Nothing OrElse Not lFixingBolt1 Is Nothing Then
                 Dim IsSlot As Boolean
                 Dim IsCleat As Boolean
@@ -520,7 +522,7 @@ Partial Public Class TalvedexVRatColumn
                 lLeftStrutEndCleat.ItemNumber = StrutEndCleatCommodity
             End If
             lFixingBolt4 = Nothing
-            lFixingBolt3 = GetNearestBolt(Me.m_LeftSideRails(Me.m_RailCount + 1), strutData.HolesPitch_X / 2, Nothing, True, Me.m_RightSideRails(Me.m_RailCount + 1), lFixingBolt4)
+            lFixingBolt3 = GetNearestBolt(If(Me.m_RailCount + 1 < Me.NumberOfLeftRails, Me.m_LeftSideRails(Me.m_RailCount + 1), lMemberSelSecondPlane), strutData.HolesPitch_X / 2, Nothing, True, If(Me.m_RailCount + 1 < Me.NumberOfRightRails, Me.m_RightSideRails(Me.m_RailCount + 1), Nothing), lFixingBolt4)
             If Not lFixingBolt3 Is Nothing OrElse Not lFixingBolt4 Is Nothing Then
                 Dim IsSlot As Boolean
                 Dim IsCleat As Boolean

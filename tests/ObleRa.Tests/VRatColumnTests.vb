@@ -112,6 +112,8 @@ Public Class VRatColumnTests
         ' Only the upper rails' ends, where the strut meets the web, pass the flange check that RailCleat3 asks for.
         Assert.Equal(2, p.Where(Function(s) s.Contains("section=Talvedex Cleats/SC3 114x6")).Count())
         Assert.StartsWith("StraightBeam role=Cleat#700 section=Talvedex Cleats/SC3 114x6 from (-22.0,2991.2,83.4)", p(1))
+        ' A column with rails on one side only: the search has no rail on the other side to look at.
+        Assert.Equal(3, Count(Parts(Insert(Rewritten("vratcolumn-railcleat.model", "picks R2 R1 R3", "pick -"), "set VRatColumnFixingMethod RailCleat3")), "StraightBeam role=HCS#5"))
     End Sub
 
     <Fact>
