@@ -511,9 +511,9 @@ Partial Public Class TalvedexRoofAntiSag
                     End If
                     ' A hot-rolled ridge is given no cleat.
                     If IsRidgeHotRolled Then
-                        CreateTalvedexEavesBrace(dSpacing, m_RidgeEaves, True, True, Nothing, "")
+                        CreateTalvedexEavesBrace(dSpacing, m_RidgeEaves, True, True, Nothing, ClipType)
                     Else
-                        CreateTalvedexEavesBrace(dSpacing, m_RidgeEaves, True, False, EavesBrace1, "")
+                        CreateTalvedexEavesBrace(dSpacing, m_RidgeEaves, True, False, EavesBrace1, ClipType)
                     End If
                 Next m_RowCount
             End If

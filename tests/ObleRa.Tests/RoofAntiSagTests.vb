@@ -140,6 +140,8 @@ Public Class RoofAntiSagTests
         Assert.Equal(5, Beams(p, "SA 200").Count)
         Assert.Equal(10, p.Where(Function(s) s.StartsWith("StraightBeam role=Cold_Rolled_Acc#28") OrElse s.StartsWith("StraightBeam role=Cold_Rolled_Acc#48")).Count)
         Assert.Equal(6, Count(p, "Weld"))
+        ' At the ridge too the cleat runs its full length, centred on the angle strut's two bolts at (1500, 7387.1, 7302.6).
+        Assert.Contains(Parts(Insert("roof-antisag-cleats.model", "set CladdingType NonRestrained")), Function(s) s.StartsWith("StraightBeam role=Cold_Rolled_Acc#750 section=Talvedex Purlin Cleat/PC 200 from (1467.0,7373.2,7381.4) to (1467.0,7401.0,7223.8)"))
     End Sub
 
     <Theory>
