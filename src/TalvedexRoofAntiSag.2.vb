@@ -509,7 +509,7 @@ Partial Public Class TalvedexRoofAntiSag
                     If NumberOfUpperEbCleats > m_RowCount Then
                         EavesBrace1 = UpperEavesBraceCleats(m_RowCount)
                     End If
-                    ' A hot-rolled ridge is given no cleat.
+                    ' A hot-rolled ridge reuses no existing eaves-brace cleat.
                     If IsRidgeHotRolled Then
                         CreateTalvedexEavesBrace(dSpacing, m_RidgeEaves, True, True, Nothing, ClipType)
                     Else
