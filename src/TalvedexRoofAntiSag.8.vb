@@ -1,6 +1,0 @@
-Imports ASBaseLibrary
-
-Partial Public Class TalvedexRoofAntiSag
-    Inherits RoofAntiSagBase1
-
-End Class
