@@ -1232,26 +1232,26 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         Dim tempCS As New CS3d
         Dim ForCounter As Integer
         Dim tempFaceEnd As eBeamEnd
-        Dim carpim As Integer = 0
+        Dim firstIndex As Integer = 0
 
         If Me.SwapLacingSlopeDirection Then
-            carpim = 1
+            firstIndex = 1
         End If
         Dim TBeam As StraightBeam
 
         Dim tempPlane As New plane
         Dim tempBentBeam As BentBeam
-        Dim tmprIsChrdMtdCrvd As Boolean = False
+        Dim isBottomChordCurved As Boolean = False
 
         If Me.m_BottomChord.Type = eClassType.classTypeCoolProfCircularBent Then
-            tmprIsChrdMtdCrvd = True
+            isBottomChordCurved = True
             tempBentBeam = CType(Me.m_BottomChord, BentBeam)
         End If
 
         ' This loop handles the nodes lying on the top chord: even indices, or odd ones when the
         ' slope is swapped. The loop at the bottom covers the rest, so every index gets both gap
         ' points.
-        For ForCounter = carpim To Me.NumberOfNodes - 1 Step 2
+        For ForCounter = firstIndex To Me.NumberOfNodes - 1 Step 2
             TBeam = Me.m_NodeLines(ForCounter)
             TBeam.getCutOuterCS(True, Me.m_TopChord, -1, tempCS, tempFaceEnd, True)
 
@@ -1263,7 +1263,7 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
             tempDirection.Normalize()
             If Me.m_LacingInserted(ForCounter + 1).Value = True Then
                 If Abs(Me.m_FreeEdnDistances(ForCounter + 1).Value) > 0.0 Then
-                    Me.CalculateFreeEndOffset(ForCounter, tempPlane, tempDirection, tmprIsChrdMtdCrvd, tempBentBeam)
+                    Me.CalculateFreeEndOffset(ForCounter, tempPlane, tempDirection, isBottomChordCurved, tempBentBeam)
                 Else
                     ' With a vertical at this node, the lacings stand off by half its width plus
                     ' the full gap. For example, gap 10 and width 40 put the gap points 30 either
@@ -1289,11 +1289,11 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
             Me.m_LeftGapPoints(ForCounter) = tempPoint
         Next
 
-        carpim = 1
+        firstIndex = 1
         If Me.SwapLacingSlopeDirection Then
-            carpim = 0
+            firstIndex = 0
         End If
-        For ForCounter = carpim To Me.NumberOfNodes - 1 Step 2
+        For ForCounter = firstIndex To Me.NumberOfNodes - 1 Step 2
             TBeam = Me.m_NodeLines(ForCounter)
             TBeam.getCutOuterCS(True, Me.m_BottomChord, -1, tempCS, tempFaceEnd, True)
 
@@ -1303,7 +1303,7 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
             tempDirection.Normalize()
             If Me.m_LacingInserted(ForCounter + 1).Value = True Then
                 If Abs(Me.m_FreeEdnDistances(ForCounter + 1).Value) > 0.0 Then
-                    Me.CalculateFreeEndOffset(ForCounter, tempPlane, tempDirection, tmprIsChrdMtdCrvd, tempBentBeam)
+                    Me.CalculateFreeEndOffset(ForCounter, tempPlane, tempDirection, isBottomChordCurved, tempBentBeam)
                 Else
                     tempDirection.Multiply((Me.GapBetweenLacings + Me.m_AdditionalLacingWidths(ForCounter + 1).Value / 2))
                 End If
@@ -1331,14 +1331,14 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         ' the new unset point is returned.
         Dim tempPoint As New Point3d
         Dim resultpoint As New Point3d
-        Dim Teklif As Double = 0.0#
+        Dim maxY As Double = 0.0#
         Dim counterVar As Integer
         For counterVar = 0 To pnts.Count - 1
             tempPoint.setFrom(pnts(counterVar))
             tempPoint.TransformBy(Me.m_SystemCS.Matrix3d.Inverse)
-            If tempPoint.y > Teklif Then
+            If tempPoint.y > maxY Then
                 resultpoint.setFrom(pnts(counterVar))
-                Teklif = tempPoint.y
+                maxY = tempPoint.y
             End If
         Next
         Return resultpoint
@@ -1348,14 +1348,14 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         Dim resultpoint As New Point3d
         ' Any point can win because the search starts from Double.MaxValue. An empty array returns
         ' the new unset point.
-        Dim Teklif As Double = Double.MaxValue
+        Dim minY As Double = Double.MaxValue
         Dim counterVar As Integer
         For counterVar = 0 To pnts.Count - 1
             tempPoint.setFrom(pnts(counterVar))
             tempPoint.TransformBy(Me.m_SystemCS.Matrix3d.Inverse)
-            If tempPoint.y < Teklif Then
+            If tempPoint.y < minY Then
                 resultpoint.setFrom(pnts(counterVar))
-                Teklif = tempPoint.y
+                minY = tempPoint.y
             End If
         Next
         Return resultpoint
@@ -1476,9 +1476,9 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
     End Function
     Private Sub CreateVerticalLacings()
         Dim tempBentBeam As BentBeam
-        Dim tmprIsChrdMtdCrvd As Boolean = False
+        Dim isBottomChordCurved As Boolean = False
         If Me.m_BottomChord.Type = eClassType.classTypeCoolProfCircularBent Then
-            tmprIsChrdMtdCrvd = True
+            isBottomChordCurved = True
             tempBentBeam = CType(Me.m_BottomChord, BentBeam)
         End If
 
@@ -1520,7 +1520,7 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
 
             ' On a bent bottom chord the vertical runs radially from the arc centre instead of
             ' along the system Y axis.
-            If tmprIsChrdMtdCrvd Then
+            If isBottomChordCurved Then
                 tempCenter.setFrom(tempBentBeam.ArcCenter(True))
                 tempDirection = tempInnerPnt.Subtract(tempCenter)
                 tempDirection.Normalize()
