@@ -704,10 +704,10 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         Try
             Dim IndexV As Integer
             Dim strchk As String
-            Dim upprflC As ProfType
-            Dim lowrprflC As ProfType
-            Dim uppweld As Weld
-            Dim topObjects As AstObjectsArr
+            Dim lacingProfType As ProfType
+            Dim verticalProfType As ProfType
+            Dim shopWeld As Weld
+            Dim weldedObjects As AstObjectsArr
             Dim tBeam As StraightBeam
             Dim resultObj As IAstObject
             'Call base rules
@@ -754,28 +754,28 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
             Me.TrimmingNodeLines()
             Me.CalculateNodesOnChords()
 
-            upprflC = New ProfType
-            lowrprflC = New ProfType
+            lacingProfType = New ProfType
+            verticalProfType = New ProfType
 
-            upprflC.createProfType(Me.LacingProfileClassName, Me.LacingProfileSectionName)
+            lacingProfType.createProfType(Me.LacingProfileClassName, Me.LacingProfileSectionName)
 
             ' The lacing width is the profile dimension lying in the beam plane: width when the
             ' lacing is rotated 90°, depth otherwise. It is the tangent circle radius in
             ' CreateLacings.
             If Me.RotateLacings = True Then
-                Me.m_LacingWidth = upprflC.getGeometricalData(eProfCommonData.profWidth)
+                Me.m_LacingWidth = lacingProfType.getGeometricalData(eProfCommonData.profWidth)
             Else
-                Me.m_LacingWidth = upprflC.getGeometricalData(eProfCommonData.profDepth)
+                Me.m_LacingWidth = lacingProfType.getGeometricalData(eProfCommonData.profDepth)
             End If
 
             ' Per-node lists are read from entry 1, one entry per node. Widths must be filled
             ' before CalculateGapPoints uses them.
             For IndexV = 1 To Me.NumberOfNodes
-                lowrprflC.createProfType(Me.m_AdditionalLaceClassNames(IndexV).Value, Me.m_AdditionalLaceSectionNames(IndexV).Value)
+                verticalProfType.createProfType(Me.m_AdditionalLaceClassNames(IndexV).Value, Me.m_AdditionalLaceSectionNames(IndexV).Value)
                 If Me.m_RotateAdditionalLacings(IndexV).Value Then
-                    Me.m_AdditionalLacingWidths(IndexV).Value = lowrprflC.getGeometricalData(eProfCommonData.profWidth)
+                    Me.m_AdditionalLacingWidths(IndexV).Value = verticalProfType.getGeometricalData(eProfCommonData.profWidth)
                 Else
-                    Me.m_AdditionalLacingWidths(IndexV).Value = lowrprflC.getGeometricalData(eProfCommonData.profDepth)
+                    Me.m_AdditionalLacingWidths(IndexV).Value = verticalProfType.getGeometricalData(eProfCommonData.profDepth)
                 End If
             Next
 
@@ -787,32 +787,32 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
             Me.CreateLacings()
             Me.CreateVerticalLacings()
 
-            topObjects = Me.ThisJoint.CreateObjectsArray()
-            topObjects.Add(Me.m_TopChord)
-            topObjects.Add(Me.m_BottomChord)
+            weldedObjects = Me.ThisJoint.CreateObjectsArray()
+            weldedObjects.Add(Me.m_TopChord)
+            weldedObjects.Add(Me.m_BottomChord)
 
             ' The weld joins the chords, every lacing, every vertical and every set-out member in
             ' one shop weld.
             For Each tBeam In Me.m_Lacings
-                topObjects.Add(tBeam)
+                weldedObjects.Add(tBeam)
             Next
             For Each tBeam In Me.m_VerticalLacings
-                topObjects.Add(tBeam)
+                weldedObjects.Add(tBeam)
             Next
 
             For Each tBeam In Me.m_NodeLines
-                topObjects.Add(tBeam)
+                weldedObjects.Add(tBeam)
             Next
 
-            uppweld = Me.ThisJoint.CreateWeld(Me.m_WeldRole, CType(Me.UpperWeldType, eWeldType), CDbl(Me.UpperWeldSize), CType(Me.m_WeldPoint, IPoint3d), CType(Me.m_SystemCS, ICS3d))
-            uppweld.AssemblyLocation = eAssembleLocation.assembleLocShop
+            shopWeld = Me.ThisJoint.CreateWeld(Me.m_WeldRole, CType(Me.UpperWeldType, eWeldType), CDbl(Me.UpperWeldSize), CType(Me.m_WeldPoint, IPoint3d), CType(Me.m_SystemCS, ICS3d))
+            shopWeld.AssemblyLocation = eAssembleLocation.assembleLocShop
             ' Seam 0 is the upper seam and seam 1 the lower seam. Both receive
             ' LowerWeldDistanceFromUpper.
-            uppweld.ChangeSeamType(0, CType(Me.UpperWeldType, eWeldType), CType(Me.UpperWeldSurfaceShape, eWeldSurface), CType(Me.UpperWeldPreparation, eWeldSeamExecType), Me.UpperWeldSize, CDbl(Me.LowerWeldDistanceFromUpper))
-            uppweld.ChangeSeamType(1, CType(Me.LowerWeldType, eWeldType), CType(Me.LowerWeldSurfaceShape, eWeldSurface), CInt(Me.LowerWeldPreparation), Me.LowerWeldSize, CDbl(Me.LowerWeldDistanceFromUpper))
-            uppweld.ChangeWeldInfos(Me.WeldSingleLength, Me.WeldContinuous, Me.WeldText)
-            uppweld.Connect(topObjects, eAssembleLocation.assembleLocShop)
-            Me.m_ResultObjects.Add(uppweld)
+            shopWeld.ChangeSeamType(0, CType(Me.UpperWeldType, eWeldType), CType(Me.UpperWeldSurfaceShape, eWeldSurface), CType(Me.UpperWeldPreparation, eWeldSeamExecType), Me.UpperWeldSize, CDbl(Me.LowerWeldDistanceFromUpper))
+            shopWeld.ChangeSeamType(1, CType(Me.LowerWeldType, eWeldType), CType(Me.LowerWeldSurfaceShape, eWeldSurface), CInt(Me.LowerWeldPreparation), Me.LowerWeldSize, CDbl(Me.LowerWeldDistanceFromUpper))
+            shopWeld.ChangeWeldInfos(Me.WeldSingleLength, Me.WeldContinuous, Me.WeldText)
+            shopWeld.Connect(weldedObjects, eAssembleLocation.assembleLocShop)
+            Me.m_ResultObjects.Add(shopWeld)
             ' Shortenings, verticals and the weld are appended to m_Lacings, so the
             ' created-objects list holds everything this joint made.
             For Each resultObj In Me.m_ResultObjects
