@@ -861,13 +861,13 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         Me.m_SystemCS.YAxis = tempAxisOfY
         Me.m_SystemCS.ZAxis = tempAxisOfZ
 
-        Dim newOriginPoint As New Point3d
-        newOriginPoint = Me.m_TopChord.getSysCSAt(Me.TopChordEnd).Origin()
+        Dim topChordEndPoint As New Point3d
+        topChordEndPoint = Me.m_TopChord.getSysCSAt(Me.TopChordEnd).Origin()
 
         ' The origin goes to the bottom chord end nearer the top chord end picked in Query.
         ' Rotating π about Y reverses X and Z, so X still points away from the origin along the
         ' bottom chord.
-        If (tempPnt.DistanceTo(newOriginPoint) < tempPnt0.DistanceTo(newOriginPoint)) Then
+        If (tempPnt.DistanceTo(topChordEndPoint) < tempPnt0.DistanceTo(topChordEndPoint)) Then
             Me.m_SystemCS.Origin = tempPnt
         Else
             Me.m_SystemCS.Origin = tempPnt0
@@ -933,10 +933,10 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         Dim tempDirection As New Vector3d
         Dim tBeam As StraightBeam
         Dim indexV As Integer
-        Dim BottomChordRole As Role = ASBaseLibrary.ConstructionHelpers.ConstructRole(Me.SetOutMemberBottomModelRoleName, eClassType.classTypeStraightBeam, False)
-        Dim TopChordRole As Role = ASBaseLibrary.ConstructionHelpers.ConstructRole(Me.SetOutMemberTopModelRoleName, eClassType.classTypeStraightBeam, False)
-        CType(BottomChordRole, IRole).Attribute(eAttributeCodes.AttribJointOverlapBeam) = 0
-        CType(TopChordRole, IRole).Attribute(eAttributeCodes.AttribJointOverlapBeam) = 0
+        Dim bottomSetOutRole As Role = ASBaseLibrary.ConstructionHelpers.ConstructRole(Me.SetOutMemberBottomModelRoleName, eClassType.classTypeStraightBeam, False)
+        Dim topSetOutRole As Role = ASBaseLibrary.ConstructionHelpers.ConstructRole(Me.SetOutMemberTopModelRoleName, eClassType.classTypeStraightBeam, False)
+        CType(bottomSetOutRole, IRole).Attribute(eAttributeCodes.AttribJointOverlapBeam) = 0
+        CType(topSetOutRole, IRole).Attribute(eAttributeCodes.AttribJointOverlapBeam) = 0
 
         For indexV = 0 To Me.NumberOfNodes - 1
             tBeam = Me.m_NodeLines(indexV)
@@ -960,15 +960,15 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
             ' the swap flag reverses the pairing.
             If Me.SwapLacingSlopeDirection Then
                 If indexV Mod 2 = 0 Then
-                    tBeam.RoleObject = BottomChordRole
+                    tBeam.RoleObject = bottomSetOutRole
                 Else
-                    tBeam.RoleObject = TopChordRole
+                    tBeam.RoleObject = topSetOutRole
                 End If
             Else
                 If indexV Mod 2 = 0 Then
-                    tBeam.RoleObject = TopChordRole
+                    tBeam.RoleObject = topSetOutRole
                 Else
-                    tBeam.RoleObject = BottomChordRole
+                    tBeam.RoleObject = bottomSetOutRole
                 End If
             End If
         Next
@@ -1400,13 +1400,13 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         tempPnt2.Add(tVect)
         tVect.Multiply(-1.0)
         tempPnt1.Add(tVect)
-        Dim tempCurve As New plane
+        Dim beamPlane As New plane
         ' Both points are dropped onto the beam plane through the system origin, so the chord arcs
         ' and planes are met in 2D.
-        tempCurve.CreateFromPointAndNormal(Me.m_SystemCS.Origin(), Me.m_SystemCS.ZAxis)
+        beamPlane.CreateFromPointAndNormal(Me.m_SystemCS.Origin(), Me.m_SystemCS.ZAxis)
 
-        tempPnt1.orthoProject(tempCurve)
-        tempPnt2.orthoProject(tempCurve)
+        tempPnt1.orthoProject(beamPlane)
+        tempPnt2.orthoProject(beamPlane)
 
         extLine.CreateFromPoints(tempPnt1, tempPnt2)
 
@@ -1748,9 +1748,9 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         tempOuterPoint.Add(tempVector)
 
         If tempChord.IsKindOf(eClassType.classTypeCoolProfCircularBent) Then
-            Dim mychrd As BentBeam = CType(tempChord, BentBeam)
+            Dim bentChord As BentBeam = CType(tempChord, BentBeam)
             Dim pc As New Point3d
-            pc = mychrd.ArcCenter(True)
+            pc = bentChord.ArcCenter(True)
             Dim r As Double = pc.DistanceTo(tempOuterPoint)
             Dim pis As New Point3dArray
             ' The rotation angle makes the straight-line distance between the old and new outer
@@ -1800,26 +1800,26 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
     ''' Every set-out member must use the "MET Setout0.1" section. The first one that does not is
     ''' reported by name. An empty array passes.
     ''' </summary>
-    Private Function ValidateNodeLines(ByVal nodeLines As AstObjectsArr, ByRef noSectionName As String) As Boolean
-        For Each ncode As StraightBeam In nodeLines
-            If Not ncode.getProfType.getSectionName = "MET Setout0.1" Then
-                noSectionName = ncode.Name
+    Private Function ValidateNodeLines(ByVal nodeLines As AstObjectsArr, ByRef invalidMemberName As String) As Boolean
+        For Each nodeLine As StraightBeam In nodeLines
+            If Not nodeLine.getProfType.getSectionName = "MET Setout0.1" Then
+                invalidMemberName = nodeLine.Name
                 Return False
             End If
         Next
         Return True
     End Function
     Private Sub calculateInnerChordLines()
-        Dim tempInner1Point As New Point3d
-        Dim tempInner2Point As New Point3d
-        tempInner1Point = CType(Me.m_TopChord.getSysCSMid.Origin, Point3d)
-        tempInner2Point = CType(Me.m_BottomChord.getSysCSMid.Origin, Point3d)
+        Dim topMidPoint As New Point3d
+        Dim bottomMidPoint As New Point3d
+        topMidPoint = CType(Me.m_TopChord.getSysCSMid.Origin, Point3d)
+        bottomMidPoint = CType(Me.m_BottomChord.getSysCSMid.Origin, Point3d)
         Dim tempPlane As New plane
         tempPlane.CreateFromPointAndNormal(Me.m_SystemCS.Origin, Me.m_SystemCS.ZAxis)
         Dim tempPnt As New Point3d
-        tempPnt = ASBaseLibrary.GeometryHelpers.RelativePoint(tempInner1Point, tempInner2Point, 0.5)
+        tempPnt = ASBaseLibrary.GeometryHelpers.RelativePoint(topMidPoint, bottomMidPoint, 0.5)
         Dim tempDir As New Vector3d
-        tempDir = tempInner1Point.Subtract(tempInner2Point)
+        tempDir = topMidPoint.Subtract(bottomMidPoint)
         ' The axis starts midway between the chord mid points, between the two chords, and points
         ' from bottom to top.
         Dim tempAxis As New ASBaseLibrary.Axis(tempDir, tempPnt)
