@@ -804,7 +804,7 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
                 weldedObjects.Add(tBeam)
             Next
 
-            shopWeld = Me.ThisJoint.CreateWeld(Me.m_WeldRole, CType(Me.UpperWeldType, eWeldType), CDbl(Me.UpperWeldSize), CType(Me.m_WeldPoint, IPoint3d), CType(Me.m_SystemCS, ICS3d))
+            shopWeld = Me.ThisJoint.CreateWeld(Me.m_WeldRole, CType(Me.UpperWeldType, eWeldType), Me.UpperWeldSize, CType(Me.m_WeldPoint, IPoint3d), CType(Me.m_SystemCS, ICS3d))
             shopWeld.AssemblyLocation = eAssembleLocation.assembleLocShop
             ' Seam 0 is the upper seam and seam 1 the lower seam. Both receive
             ' LowerWeldDistanceFromUpper.
@@ -1812,8 +1812,8 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
     Private Sub calculateInnerChordLines()
         Dim topMidPoint As New Point3d
         Dim bottomMidPoint As New Point3d
-        topMidPoint = CType(Me.m_TopChord.getSysCSMid.Origin, Point3d)
-        bottomMidPoint = CType(Me.m_BottomChord.getSysCSMid.Origin, Point3d)
+        topMidPoint = Me.m_TopChord.getSysCSMid.Origin
+        bottomMidPoint = Me.m_BottomChord.getSysCSMid.Origin
         Dim tempPlane As New plane
         tempPlane.CreateFromPointAndNormal(Me.m_SystemCS.Origin, Me.m_SystemCS.ZAxis)
         Dim tempPnt As New Point3d
@@ -1848,7 +1848,7 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         ' The inner chord faces are stored twice, as faces and shifted FabricationTolerance toward
         ' the other chord. IntersectWithChords chooses between them with FabTolRequired.
         If Me.m_TopChord.IsKindOf(eClassType.classTypeCoolProfCircularBent) Then
-            tmPnt = CType(CType(Me.m_TopChord, BentBeam).ArcCenter(True), Point3d)
+            tmPnt = CType(Me.m_TopChord, BentBeam).ArcCenter(True)
             tmPnt.orthoProject(tempPlane)
             Dim rad As Double = tmPnt.DistanceTo(tempPnttop)
             ' With the arc centre below the beam, subtracting the tolerance here and adding it for
@@ -1876,7 +1876,7 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
             Me.m_TopChordPlane.CreateFromPointAndNormal(tempPnttop, tmpChordDir)
         End If
         If Me.m_BottomChord.IsKindOf(eClassType.classTypeCoolProfCircularBent) Then
-            tmPnt = CType(CType(Me.m_BottomChord, BentBeam).ArcCenter(True), Point3d)
+            tmPnt = CType(Me.m_BottomChord, BentBeam).ArcCenter(True)
             tmPnt.orthoProject(tempPlane)
             Dim rad1 As Double = tmPnt.DistanceTo(tempPntbutom)
             Me.m_BtmChordInnerArc.CreateFromPointAndNormal(tmPnt, Me.m_SystemCS.ZAxis, rad1 + Me.FabricationTolerance)
