@@ -640,10 +640,6 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
             ' and input positions.
             Me.NumberOfNodes = CType(Me.m_NodeLines, IAstObjectsArr).Count()
 
-            Dim Teklif1 As New Vector3d
-            Dim Teklif2 As New Vector3d
-            Teklif1.setFrom(Me.m_BottomChord.getSysCSMid.XAxis)
-            Teklif2.setFrom(Me.m_TopChord.getSysCSMid.XAxis)
             Dim StartObjects As AstObjectsArr = Me.ThisJoint.CreateObjectsArray()
             StartObjects.Add(Me.m_BottomChord)
             StartObjects.Add(Me.m_TopChord)
@@ -833,12 +829,10 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         Dim tempAxisOfZ As New Vector3d
         Dim tempAxisOfX As New Vector3d
         Dim tempAxisOfY As New Vector3d
-        Dim tempSupp As New Vector3d
         Dim tempPnt0 As New Point3d
         Dim tempPnt As New Point3d
         Dim tempPnt1 As New Point3d
         Dim tempPnt2 As New Point3d
-        Dim tempPnt3 As New Point3d
 
         Dim tempPlane As New plane
         tempPnt = ASBaseLibrary.GeometryHelpers.CrossSectionCentre(Me.m_BottomChord, eBeamEnd.beamStart)
@@ -929,8 +923,6 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
     Private Sub TrimmingNodeLines()
         Dim tempTopPoint As New Point3d
         Dim tempBottomPoint As New Point3d
-        Dim tempPoint As New Point3d
-        Dim tempDirection As New Vector3d
         Dim tBeam As StraightBeam
         Dim indexV As Integer
         Dim bottomSetOutRole As Role = ASBaseLibrary.ConstructionHelpers.ConstructRole(Me.SetOutMemberBottomModelRoleName, eClassType.classTypeStraightBeam, False)
@@ -1121,7 +1113,6 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
 
         'lengthening
         Dim tLine As Line3d
-        Dim tPnts As Point3dArray
         Dim tempPoint1 As Point3d
         Dim tempPoint2 As Point3d
         Dim tBS1 As BeamShortening
@@ -1137,7 +1128,6 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
             tBeam1 = Me.m_Lacings(Me.m_Count)
             tLine = New Line3d
             tLine.CreateFromVectorAndPoint(tBeam1.StartPoint, tBeam1.getSysCSStart.XAxis)
-            tPnts = New Point3dArray
             tempPoint1 = New Point3d
             tempPoint2 = New Point3d
 
@@ -1176,7 +1166,6 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
                 tBeam1.EndPoint = tempPoint1
             End If
 
-            Dim tempCS As New CS3d
             If Me.SwapLacingSlopeDirection Then
                 If Me.m_Count Mod 2 = 0 Then
                     tBeam1.getCutOuterCS(True, Me.m_TopChord, -1, LacingCS, tempFaceEnd, True)
@@ -1496,7 +1485,6 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         Dim tempLine0 As New Line3d
         Dim tempLine1 As New Line3d
         Dim tempLine2 As New Line3d
-        Dim tempPnts1 As New Point3dArray
         Dim tempBeam1 As StraightBeam
         Dim tempBeam2 As StraightBeam
         Dim tempPnt1 As New Point3d
@@ -1752,7 +1740,6 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
             Dim pc As New Point3d
             pc = bentChord.ArcCenter(True)
             Dim r As Double = pc.DistanceTo(tempOuterPoint)
-            Dim pis As New Point3dArray
             ' The rotation angle makes the straight-line distance between the old and new outer
             ' points equal to the free-end distance d: chord length = 2·r·sin(|alpha| / 2). For
             ' example, r = 1000 and d = 100 give asin(0.05) ≈ 0.05002 and alpha ≈ -0.10004 rad.
