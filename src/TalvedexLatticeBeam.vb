@@ -827,12 +827,12 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
     ''''''''''''''Functions'''''''''''''''''''
     Private Sub CalculateCS()
         Dim tempAxisOfZ As New Vector3d
-        Dim tempAxisOfX As New Vector3d
-        Dim tempAxisOfY As New Vector3d
-        Dim tempPnt0 As New Point3d
-        Dim tempPnt As New Point3d
-        Dim tempPnt1 As New Point3d
-        Dim tempPnt2 As New Point3d
+        Dim tempAxisOfX As Vector3d
+        Dim tempAxisOfY As Vector3d
+        Dim tempPnt0 As Point3d
+        Dim tempPnt As Point3d
+        Dim tempPnt1 As Point3d
+        Dim tempPnt2 As Point3d
 
         Dim tempPlane As New plane
         tempPnt = ASBaseLibrary.GeometryHelpers.CrossSectionCentre(Me.m_BottomChord, eBeamEnd.beamStart)
@@ -855,8 +855,7 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         Me.m_SystemCS.YAxis = tempAxisOfY
         Me.m_SystemCS.ZAxis = tempAxisOfZ
 
-        Dim topChordEndPoint As New Point3d
-        topChordEndPoint = Me.m_TopChord.getSysCSAt(Me.TopChordEnd).Origin()
+        Dim topChordEndPoint As Point3d = Me.m_TopChord.getSysCSAt(Me.TopChordEnd).Origin()
 
         ' The origin goes to the bottom chord end nearer the top chord end picked in Query.
         ' Rotating π about Y reverses X and Z, so X still points away from the origin along the
@@ -868,7 +867,6 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
             Me.m_SystemCS.RotateCSAroundY(PI)
         End If
 
-        Me.m_TopChordDirection = New Vector3d
         Me.m_TopChordDirection = tempPnt1.Subtract(tempPnt2)
         Me.m_TopChordDirection.Normalize()
         ' The top chord direction is flipped when its unsigned angle to X exceeds PI / 2, so both
@@ -888,7 +886,7 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         ' The plane normal is Y, so projecting removes the height above the bottom chord. Node
         ' lines then sort by distance from the origin along the chord, nearest first.
         tPlane.CreateFromPointAndNormal(Me.m_SystemCS.Origin, Me.m_SystemCS.YAxis)
-        Dim tDvector As New Vector3d
+        Dim tDvector As Vector3d
         Dim RefPoint As New Point3d
         RefPoint.setFrom(Me.m_SystemCS.Origin)
         For indexV = 0 To Me.NumberOfNodes - 1
@@ -997,8 +995,8 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
     Private Sub CreateLacings()
         Me.m_Lacings = Me.ThisJoint.CreateObjectsArray()
 
-        Dim StartPoint As New Point3d
-        Dim EndPoint As New Point3d
+        Dim StartPoint As Point3d
+        Dim EndPoint As Point3d
         Dim LacingCS As New CS3d
         Dim tempplane As New plane
 
@@ -1033,13 +1031,9 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
             tempArc1.CreateFromPointAndNormal(tempLeftPoint, Me.m_SystemCS.ZAxis, Me.m_LacingWidth)
             tempArc2.CreateFromPointAndNormal(tempRightPoint, Me.m_SystemCS.ZAxis, Me.m_LacingWidth)
 
-            tPnts1 = New Point3dArray
-            tPnts2 = New Point3dArray
             tPnts1 = tempArc1.GetTanIntersections(tempRightPoint, True)
             tPnts2 = tempArc2.GetTanIntersections(tempLeftPoint, True)
 
-            tempPnt1 = New Point3d
-            tempPnt2 = New Point3d
             ' Upper and lower tangent points alternate with the lacing index so that consecutive
             ' lacings slope opposite ways. The swap flag shifts the pattern by one node.
             If Me.SwapLacingSlopeDirection Then
@@ -1128,8 +1122,6 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
             tBeam1 = Me.m_Lacings(Me.m_Count)
             tLine = New Line3d
             tLine.CreateFromVectorAndPoint(tBeam1.StartPoint, tBeam1.getSysCSStart.XAxis)
-            tempPoint1 = New Point3d
-            tempPoint2 = New Point3d
 
             If Me.TrimSystemLinesToChordFace = True Then
                 IntersectWithChords(Me.m_TopChord, tBeam1, tempPoint1)
@@ -1353,9 +1345,9 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
     ''' A tie goes to the start.
     ''' </summary>
     Private Function getNearestEnd(ByVal tBeam As StraightBeam, ByVal refPoint As Point3d) As eBeamEnd
-        Dim tempVector As New Vector3d
+        Dim tempVector As Vector3d
         Dim tempResult As eBeamEnd
-        Dim tempVector2 As New Vector3d
+        Dim tempVector2 As Vector3d
 
         tempVector = refPoint.Subtract(tBeam.StartPoint)
         tempVector2 = refPoint.Subtract(tBeam.EndPoint)
@@ -1379,7 +1371,7 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         Dim tPnt As Point3d = New Point3d
         tPnt.setFrom(tempPnt1)
         Dim ttPoint As Point3d = New Point3d
-        Dim tVect As New Vector3d
+        Dim tVect As Vector3d
 
         tVect = tempPnt2.Subtract(tempPnt1)
         tVect.Normalize()
@@ -1451,7 +1443,6 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
 
         Dim refinnerPoint As New Point3d
         Dim minimum As Double = Double.MaxValue
-        ttPoint = New Point3d
         ' When the arc is hit twice, the hit nearest the member's own centre point wins.
         For Each ttPoint In intersectionResult
             If minimum > ttPoint.DistanceTo(tPnt) Then
@@ -1474,10 +1465,10 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         Dim i As Integer
         Dim tempchrd As IBeam
         Dim inverse As Boolean
-        Dim tempAxis As New ASBaseLibrary.Axis
+        Dim tempAxis As ASBaseLibrary.Axis
         Dim tempDirection As New Vector3d
         Dim tempCenter As New Point3d
-        Dim tmpVec As New Vector3d
+        Dim tmpVec As Vector3d
         Me.m_VerticalLacings = Me.ThisJoint.CreateObjectsArray()
         Dim tempInnerPnt As New Point3d
         Dim tempOuterPnt As New Point3d
@@ -1487,8 +1478,8 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         Dim tempLine2 As New Line3d
         Dim tempBeam1 As StraightBeam
         Dim tempBeam2 As StraightBeam
-        Dim tempPnt1 As New Point3d
-        Dim tempPnt2 As New Point3d
+        Dim tempPnt1 As Point3d
+        Dim tempPnt2 As Point3d
         Dim tempAngle1 As Double
         Dim tempRole As Role
         Dim tempBeam0 As StraightBeam
@@ -1685,12 +1676,12 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
 
     End Sub
     Private Sub CalculateFreeEndOffset(ByVal i As Integer, ByVal tempPlane As plane, ByRef offsetVec As Vector3d, ByVal IsBotChordCurved As Boolean, ByVal curveBotChord As BentBeam)
-        Dim tempVector As New Vector3d
+        Dim tempVector As Vector3d
         Dim tempChord As IBeam
         Dim tempDirection As New Vector3d
         Dim tempInnerPoint As New Point3d
         Dim tempOuterPoint As New Point3d
-        Dim tempAxis As New ASBaseLibrary.Axis
+        Dim tempAxis As ASBaseLibrary.Axis
         Dim tempNormalVector As New Vector3d
         tempInnerPoint.setFrom(Me.m_InnerNodes(i))
         ' The direction runs from the node across the beam depth toward the opposite chord: Y or
@@ -1737,8 +1728,7 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
 
         If tempChord.IsKindOf(eClassType.classTypeCoolProfCircularBent) Then
             Dim bentChord As BentBeam = CType(tempChord, BentBeam)
-            Dim pc As New Point3d
-            pc = bentChord.ArcCenter(True)
+            Dim pc As Point3d = bentChord.ArcCenter(True)
             Dim r As Double = pc.DistanceTo(tempOuterPoint)
             ' The rotation angle makes the straight-line distance between the old and new outer
             ' points equal to the free-end distance d: chord length = 2·r·sin(|alpha| / 2). For
@@ -1797,16 +1787,12 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
         Return True
     End Function
     Private Sub calculateInnerChordLines()
-        Dim topMidPoint As New Point3d
-        Dim bottomMidPoint As New Point3d
-        topMidPoint = Me.m_TopChord.getSysCSMid.Origin
-        bottomMidPoint = Me.m_BottomChord.getSysCSMid.Origin
+        Dim topMidPoint As Point3d = Me.m_TopChord.getSysCSMid.Origin
+        Dim bottomMidPoint As Point3d = Me.m_BottomChord.getSysCSMid.Origin
         Dim tempPlane As New plane
         tempPlane.CreateFromPointAndNormal(Me.m_SystemCS.Origin, Me.m_SystemCS.ZAxis)
-        Dim tempPnt As New Point3d
-        tempPnt = ASBaseLibrary.GeometryHelpers.RelativePoint(topMidPoint, bottomMidPoint, 0.5)
-        Dim tempDir As New Vector3d
-        tempDir = topMidPoint.Subtract(bottomMidPoint)
+        Dim tempPnt As Point3d = ASBaseLibrary.GeometryHelpers.RelativePoint(topMidPoint, bottomMidPoint, 0.5)
+        Dim tempDir As Vector3d = topMidPoint.Subtract(bottomMidPoint)
         ' The axis starts midway between the chord mid points, between the two chords, and points
         ' from bottom to top.
         Dim tempAxis As New ASBaseLibrary.Axis(tempDir, tempPnt)
