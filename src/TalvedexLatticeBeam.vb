@@ -615,7 +615,7 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
             MyBase.Query(pAstUI)
 
             'objects selection
-            Dim strchk As String = ""
+            Dim invalidMemberName As String = ""
             ' The node-line array is created before selection because SelectMultipleObjects fills
             ' it.
             Me.m_NodeLines = CType(Me.ThisJoint, IJoint).CreateObjectsArray()
@@ -624,11 +624,11 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
             Global.ASBaseLibrary.GeneralHelpers.SelectSingleBeamWihtEnd(pAstUI, eClassType.classTypeBeam, m_BottomChord, bottomChordEnd, 91701, True)
             Do
                 Global.ASBaseLibrary.GeneralHelpers.SelectMultipleObjects(pAstUI, eClassType.classTypeStraightBeam, m_NodeLines, 91703, True)
-                strchk = ""
+                invalidMemberName = ""
                 ' Every picked member must pass ValidateNodeLines. The first button restarts the
                 ' pick, and any other answer cancels.
-                If Not Me.ValidateNodeLines(Me.m_NodeLines, strchk) Then
-                    If ASMessageBox.Show(String.Format(DatabaseUtilities.GetGUIString(91704), strchk, System.Environment.NewLine), ApplicationTitle, Windows.Forms.MessageBoxIcon.Exclamation, DatabaseUtilities.GetGUIString(83567), DatabaseUtilities.GetGUIString(83568), "") = ASMessageBoxResults.Button1 Then
+                If Not Me.ValidateNodeLines(Me.m_NodeLines, invalidMemberName) Then
+                    If ASMessageBox.Show(String.Format(DatabaseUtilities.GetGUIString(91704), invalidMemberName, System.Environment.NewLine), ApplicationTitle, Windows.Forms.MessageBoxIcon.Exclamation, DatabaseUtilities.GetGUIString(83567), DatabaseUtilities.GetGUIString(83568), "") = ASMessageBoxResults.Button1 Then
                         Continue Do
                     End If
                     Throw New Global.ASBaseLibrary.CancelRuleException
@@ -699,7 +699,7 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
     Public Overrides Sub CreateObjects()
         Try
             Dim IndexV As Integer
-            Dim strchk As String
+            Dim invalidMemberName As String
             Dim lacingProfType As ProfType
             Dim verticalProfType As ProfType
             Dim shopWeld As Weld
@@ -722,8 +722,8 @@ Public Class TalvedexLatticeBeam : Inherits ASRuleBase
                 Me.m_NodeLines.Add(CType(Me.ThisJoint, IJoint).InputObjects(IndexV))
             Next
 
-            If Not Me.ValidateNodeLines(Me.m_NodeLines, strchk) Then
-                Throw New CancelRuleException(String.Format(DatabaseUtilities.GetGUIString(91704), strchk, System.Environment.NewLine))
+            If Not Me.ValidateNodeLines(Me.m_NodeLines, invalidMemberName) Then
+                Throw New CancelRuleException(String.Format(DatabaseUtilities.GetGUIString(91704), invalidMemberName, System.Environment.NewLine))
             End If
 
             Me.BottomChord = Me.m_BottomChord.getProfType.getKey()
