@@ -897,22 +897,22 @@ Public Class TalvedexRoofApexTie
         m_RoundLokApexTieRole = ConstructRole(RoundLokApexTieRoleName & "#1" & m_RowCount, CType(203, eClassType), False)
         EnableBeamAttributes(m_RoundLokApexTieRole)
 
-        Dim oApexTieRole As StraightBeam
+        Dim oRoundLokApexTie As StraightBeam
         ' The rod is built directly in SystemCS1, with no rotation as the cleats have.
-        oApexTieRole = ThisJoint.CreateStraightBeam(m_StrutData.ClassName, m_StrutData.SectionName, m_RoundLokApexTieRole, oPt1, oPt2, Me.SystemCS1)
+        oRoundLokApexTie = ThisJoint.CreateStraightBeam(m_StrutData.ClassName, m_StrutData.SectionName, m_RoundLokApexTieRole, oPt1, oPt2, Me.SystemCS1)
 
-        oApexTieRole.Material = RoundLokApexTieMaterial
-        oApexTieRole.Coating = RoundLokApexTieCoating
-        oApexTieRole.Denotation = RoundLokApexTieName
-        oApexTieRole.Note = RoundLokApexTieOthers
+        oRoundLokApexTie.Material = RoundLokApexTieMaterial
+        oRoundLokApexTie.Coating = RoundLokApexTieCoating
+        oRoundLokApexTie.Denotation = RoundLokApexTieName
+        oRoundLokApexTie.Note = RoundLokApexTieOthers
         If RoundLokApexTieCommodity <> "" Then
-            oApexTieRole.ItemNumber = RoundLokApexTieCommodity
+            oRoundLokApexTie.ItemNumber = RoundLokApexTieCommodity
         End If
-        oApexTieRole.IsMainPart = True
-        oApexTieRole.MainPartPrefix = RoundLokApexTiePrefix
-        oApexTieRole.Assembly = LotOrPhase
+        oRoundLokApexTie.IsMainPart = True
+        oRoundLokApexTie.MainPartPrefix = RoundLokApexTiePrefix
+        oRoundLokApexTie.Assembly = LotOrPhase
 
-        ResultObjects.Add(oApexTieRole)
+        ResultObjects.Add(oRoundLokApexTie)
 
         ' Trim Beam at both end with its width
         Dim oCS As New CS3d, oPlaneLimit As New plane
@@ -920,7 +920,7 @@ Public Class TalvedexRoofApexTie
         Dim EndEnd As BeamShortening
 
         'CS (for start limit)
-        oCS.setFrom(oApexTieRole.getSysCSStart)
+        oCS.setFrom(oRoundLokApexTie.getSysCSStart)
         oPt.setFrom(oPt1)
 
         oVector.setFrom(oCS.XAxis)
@@ -931,7 +931,7 @@ Public Class TalvedexRoofApexTie
         oPlaneLimit.CreateFromPointAndNormal(oPt, oCS.XAxis)
         ' Each shortening is added to the results so that it belongs to the joint along with the
         ' rod.
-        EndStart = oApexTieRole.addBeamShortening(eBeamEnd.eEndStart, oPlaneLimit)
+        EndStart = oRoundLokApexTie.addBeamShortening(eBeamEnd.eEndStart, oPlaneLimit)
         ResultObjects.Add(EndStart)
 
         ' CS (for end limit)
@@ -945,7 +945,7 @@ Public Class TalvedexRoofApexTie
         oPt.Add(oVector)
 
         oPlaneLimit.CreateFromPointAndNormal(oPt, oCS.XAxis)
-        EndEnd = oApexTieRole.addBeamShortening(eBeamEnd.eEndEnd, oPlaneLimit)
+        EndEnd = oRoundLokApexTie.addBeamShortening(eBeamEnd.eEndEnd, oPlaneLimit)
         ResultObjects.Add(EndEnd)
 
         ' Purlin holes for the rod are cut only for a new layout. Reused purlins get no new holes.
