@@ -736,11 +736,11 @@ Public Class TalvedexRoofApexTie
             oAccSys.RotateCSAroundX(Math.PI / 2)
 
             ' Create Hole pattern on Cleat
-            Dim Hole1stCleat As Hole
-            Hole1stCleat = oApexTieCleat2.CreateHolePattern(ThisJoint.CreateRole("Hole#1"), eHoleType.eRound, ePatternArranger.eRectangular, m_StrutData.BoltDiameter + 2, eBeamEnd.eEndNotDefined, oAccSys)
-            Hole1stCleat.SetRectangularArrangerInfo(m_StrutData.HolesPitch_X, Me.PurlinData.GaugeLine2, m_StrutData.HolesIn_X, m_StrutData.HolesIn_Y)
+            Dim Hole2ndCleat As Hole
+            Hole2ndCleat = oApexTieCleat2.CreateHolePattern(ThisJoint.CreateRole("Hole#1"), eHoleType.eRound, ePatternArranger.eRectangular, m_StrutData.BoltDiameter + 2, eBeamEnd.eEndNotDefined, oAccSys)
+            Hole2ndCleat.SetRectangularArrangerInfo(m_StrutData.HolesPitch_X, Me.PurlinData.GaugeLine2, m_StrutData.HolesIn_X, m_StrutData.HolesIn_Y)
 
-            ResultObjects.Add(Hole1stCleat)
+            ResultObjects.Add(Hole2ndCleat)
         Else
 
             oAccSys.setFrom(Me.SystemCS2)
@@ -967,13 +967,13 @@ Public Class TalvedexRoofApexTie
             oCS.Origin = oPt
             oCS.RotateCSAroundX(Math.PI / 2)
 
-            Dim Hole1stCleat As Hole
+            Dim Hole1stPurlin As Hole
             ' The same hole role is used for the patterns in both purlins.
             Dim oHoleRole As Role = ThisJoint.CreateRole("Hole#1")
-            Hole1stCleat = Purlin1.CreateHolePattern(oHoleRole, eHoleType.eRound, ePatternArranger.eRectangular, m_StrutData.BoltDiameter + 2, eBeamEnd.eEndNotDefined, oCS)
-            Hole1stCleat.SetRectangularArrangerInfo(m_StrutData.HolesPitch_X, Me.PurlinData.GaugeLine2, m_StrutData.HolesIn_X, m_StrutData.HolesIn_Y)
+            Hole1stPurlin = Purlin1.CreateHolePattern(oHoleRole, eHoleType.eRound, ePatternArranger.eRectangular, m_StrutData.BoltDiameter + 2, eBeamEnd.eEndNotDefined, oCS)
+            Hole1stPurlin.SetRectangularArrangerInfo(m_StrutData.HolesPitch_X, Me.PurlinData.GaugeLine2, m_StrutData.HolesIn_X, m_StrutData.HolesIn_Y)
 
-            ResultObjects.Add(Hole1stCleat)
+            ResultObjects.Add(Hole1stPurlin)
 
             'Side 2
             oCS.setFrom(Me.SystemCS2)
@@ -989,11 +989,11 @@ Public Class TalvedexRoofApexTie
             oCS.Origin = oPt
             oCS.RotateCSAroundX(Math.PI / 2)
 
-            Dim Hole2ndCleat As Hole
-            Hole2ndCleat = Purlin2.CreateHolePattern(oHoleRole, eHoleType.eRound, ePatternArranger.eRectangular, m_StrutData.BoltDiameter + 2, eBeamEnd.eEndNotDefined, oCS)
-            Hole2ndCleat.SetRectangularArrangerInfo(m_StrutData.HolesPitch_X, Me.PurlinData.GaugeLine2, m_StrutData.HolesIn_X, m_StrutData.HolesIn_Y)
+            Dim Hole2ndPurlin As Hole
+            Hole2ndPurlin = Purlin2.CreateHolePattern(oHoleRole, eHoleType.eRound, ePatternArranger.eRectangular, m_StrutData.BoltDiameter + 2, eBeamEnd.eEndNotDefined, oCS)
+            Hole2ndPurlin.SetRectangularArrangerInfo(m_StrutData.HolesPitch_X, Me.PurlinData.GaugeLine2, m_StrutData.HolesIn_X, m_StrutData.HolesIn_Y)
 
-            ResultObjects.Add(Hole2ndCleat)
+            ResultObjects.Add(Hole2ndPurlin)
         End If
 
     End Sub
