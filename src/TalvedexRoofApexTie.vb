@@ -850,7 +850,7 @@ Public Class TalvedexRoofApexTie
 
         ' The single weld is placed at the tie's trimmed start and joins both cleats and the tie
         ' in the fabrication assembly.
-        oSplice = ThisJoint.CreateWeld(m_WeldRole, CType(UpperWeldType, eWeldType), CType(UpperWeldSize, Double), oPoint, oAccSys)
+        oSplice = ThisJoint.CreateWeld(m_WeldRole, CType(UpperWeldType, eWeldType), UpperWeldSize, oPoint, oAccSys)
         oSplice.AssemblyLocation = eAssembleLocation.eFab
 
         oSplice.ChangeSeamType(eWeldSeam.eUpperSeam, CType(UpperWeldType, eWeldType), CType(UpperWeldShape, eWeldSurface), CType(UpperWeldPreparation, eWeldSeamExecType), UpperWeldSize, LowerWeldUpperDist)
