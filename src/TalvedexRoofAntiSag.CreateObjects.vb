@@ -16,8 +16,8 @@ Partial Public Class TalvedexRoofAntiSag
             Dim DefaultDiagonalBracePurlinLevels As String = ""
             Dim DefaultMaxSpacingEaves As Double = 0
             Dim lVer As Integer
-            Dim EavesPoint As New DSCGEOMCOMLib.Point3d
-            Dim RidgeEaPoint As New DSCGEOMCOMLib.Point3d
+            Dim EavesPoint As DSCGEOMCOMLib.Point3d
+            Dim RidgeEaPoint As DSCGEOMCOMLib.Point3d
             Dim PRHeight As Double
             Dim ERHeight As Double
             Dim dEavesDist As Double
@@ -195,7 +195,6 @@ Partial Public Class TalvedexRoofAntiSag
             Next
 
             Dim ThisCS As DSCGEOMCOMLib.CS3d
-            ThisCS = New DSCGEOMCOMLib.CS3dClass
             Dim UpperDist As Double
             Dim LowerDist As Double
             C = IIf(NumberOfLowerEbCleats > NumberOfUpperEbCleats, NumberOfLowerEbCleats, NumberOfUpperEbCleats)
@@ -289,8 +288,8 @@ Partial Public Class TalvedexRoofAntiSag
             nRows = nRows - 1
             m_NumberOfRows = nRows
 
-            Dim strRoofCondition As Object = New Object
-            Dim strRoofCladding As Object = New Object
+            Dim strRoofCondition As Object
+            Dim strRoofCladding As Object
             Dim strSagBarType As String
             Dim nElement As Integer
 

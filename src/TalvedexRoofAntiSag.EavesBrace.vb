@@ -65,8 +65,7 @@ Partial Public Class TalvedexRoofAntiSag
         ' projected onto the plane normal to that Z, and Z is rebuilt as X × Y so the frame
         ' stays right-handed.
         Dim EavesBracePlane As Plane = New Plane()
-        Dim eaveBraceCS As CS3d = New CS3d()
-        eaveBraceCS = verticalBeam.getSysCSStart()
+        Dim eaveBraceCS As CS3d = verticalBeam.getSysCSStart()
         BracePoint.setFrom(SYAR.Origin)
         eaveBraceCS.Origin = BracePoint
         BraceVector.setFrom(SYAR.XAxis)
@@ -501,7 +500,6 @@ Partial Public Class TalvedexRoofAntiSag
 
         m_EavesBraceRole = ConstructionHelpers.ConstructRole(EavesBraceRoleName & "#3" & CStr(m_PurlinCount) & CStr(m_RowCount), eClassType.BEAM_MIDDLE_PART, False)
         RoofAntiSagBase1.EnableBeamAttributes(m_EavesBraceRole)
-        Dim Rolebrace As Role = m_EavesBraceRole
         If IsRidge Then
             ' At the ridge the section takes a quarter turn back for RoundLok sagbars when
             ' m_IsDiagonalBrace is false at NumberOfPurlins - 2, and half a turn otherwise. At
@@ -516,7 +514,7 @@ Partial Public Class TalvedexRoofAntiSag
         End If
 
         Dim EavesBraceBeam As StraightBeam
-        EavesBraceBeam = ThisJoint.CreateStraightBeam(eBrace.TieClassName, eBrace.TieSectionName, Rolebrace, PointA, Pointapply, EavesBraceCleatCS)
+        EavesBraceBeam = ThisJoint.CreateStraightBeam(eBrace.TieClassName, eBrace.TieSectionName, m_EavesBraceRole, PointA, Pointapply, EavesBraceCleatCS)
         EavesBraceBeam.refAxis = eProfRefAxis.CENTRE_BOTTOM
         EavesBraceBeam.Material = EavesBraceMaterial
         EavesBraceBeam.Coating = EavesBraceCoating

@@ -61,8 +61,7 @@ Partial Public Class TalvedexRoofAntiSag
             MsgBox(DatabaseUtilities.GetGUIString(83600), MsgBoxStyle.Exclamation, ApplicationTitle)
             Throw New ASBaseLibrary.CancelRuleException
         End If
-        Dim mpt As DSCGEOMCOMLib.Point3d = New DSCGEOMCOMLib.Point3dClass
-        mpt = cWebBolt.cs.Origin
+        Dim mpt As DSCGEOMCOMLib.Point3d = cWebBolt.cs.Origin
         ' Moving the bolt origin by the inverse system matrix expresses it in system coordinates,
         ' so x is the distance along the system axis. With axes aligned to world and the system
         ' origin at x=1000, a bolt at 1250 gives 250.

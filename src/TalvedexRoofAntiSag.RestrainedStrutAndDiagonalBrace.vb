@@ -130,7 +130,7 @@ Partial Public Class TalvedexRoofAntiSag
 
         ResultObjects.Add(Strut)
 
-        Dim CS3dMod As New CS3d
+        Dim CS3dMod As CS3d
         Dim BeamShort As BeamShortening
         Dim planeMod As New plane
 

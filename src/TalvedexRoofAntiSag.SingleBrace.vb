@@ -19,7 +19,6 @@ Partial Public Class TalvedexRoofAntiSag
         BraceCs.setFrom(SystemCS)
         Dim ptInsert As New Point3d
         Dim ptEnd As New Point3d
-        Dim myRole As AstSTEELAUTOMATIONLib.Role
 
 
         'TASK 116474: SO THE BRACING ROLE IN THE MODELS (VS THE IFC) SHOULD BE:
@@ -35,7 +34,6 @@ Partial Public Class TalvedexRoofAntiSag
             EnableBeamAttributes(m_DiagonalBraceStadardRole)
         End If
 
-        myRole = m_DiagonalBraceStadardRole
         BracePitchV.setFrom(BraceCs.XAxis)
         BracePitchV.Normalize()
         ' The sign of multiFactor picks which side of BottomPoint along the system X axis the
@@ -89,7 +87,7 @@ Partial Public Class TalvedexRoofAntiSag
         BraceCs1.setFrom(BraceCs)
         Dim DiagonalBrace As AstSTEELAUTOMATIONLib.StraightBeam =
                        ThisJoint.CreateStraightBeam(ClassName,
-                       SectionName, myRole, ptInsert, ptEnd, BraceCs1)
+                       SectionName, m_DiagonalBraceStadardRole, ptInsert, ptEnd, BraceCs1)
 
         DiagonalBrace.Material = DiagonalBraceMaterial
         DiagonalBrace.Coating = DiagonalBraceCoating
