@@ -217,7 +217,7 @@ Partial Public Class TalvedexRoofAntiSag
             For lCounter = 0 To C - 1
                 dDist = dDist + dSpacingOut(lCounter)
                 If lCounter < NumberOfLowerEbCleats Then
-                    ThisCS = CType(LowerEavesBraceCleats(lCounter), StraightBeam).getSysCSMid
+                    ThisCS = LowerEavesBraceCleats(lCounter).getSysCSMid
                     RidgeEaPoint.setFrom(ThisCS.Origin)
                     RidgeEaPoint.TransformBy(SystemCS.Matrix3d.Inverse())
                     LowerDist = Math.Round(RidgeEaPoint.x, 0)
@@ -227,7 +227,7 @@ Partial Public Class TalvedexRoofAntiSag
                     End If
                 End If
                 If lCounter < NumberOfUpperEbCleats Then
-                    ThisCS = CType(UpperEavesBraceCleats(lCounter), StraightBeam).getSysCSMid
+                    ThisCS = UpperEavesBraceCleats(lCounter).getSysCSMid
                     RidgeEaPoint.setFrom(ThisCS.Origin)
                     RidgeEaPoint.TransformBy(SystemCS.Matrix3d.Inverse())
                     UpperDist = Math.Round(RidgeEaPoint.x, 0)

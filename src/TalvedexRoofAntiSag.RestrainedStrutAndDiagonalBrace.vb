@@ -42,7 +42,7 @@ Partial Public Class TalvedexRoofAntiSag
             CurObject = ConnectedObjects.Item(CurObjIndex)
             If CurObject.IsKindOf(eClassType.ClassType_Anchor) OrElse CurObject.IsKindOf(eClassType.ClassType_RectWasher) OrElse CurObject.IsKindOf(eClassType.ClassType_RoundWasher) Then
                 CurBolt = CurObject
-                If CType(CurBolt.cs, CS3d).ZAxis.IsParallelWith(EavCS.YAxis) Then
+                If CurBolt.cs.ZAxis.IsParallelWith(EavCS.YAxis) Then
                     Result = CurBolt
                     Exit For
                 End If
@@ -203,7 +203,7 @@ Partial Public Class TalvedexRoofAntiSag
                 CS3dMod.Origin = pnt3d1
             End If
             Dim HolePatternSecond As Hole
-            HolePatternSecond = CType(Purlins(m_PurlinCount + 1), StraightBeam).CreateHolePattern(BoltRole, eHoleType.eNomHole, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eStart, CS3dMod)
+            HolePatternSecond = Purlins(m_PurlinCount + 1).CreateHolePattern(BoltRole, eHoleType.eNomHole, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eStart, CS3dMod)
             HolePatternSecond.SetRectangularArrangerInfo(StrutData.HolesPitch_X, PurlinData.GaugeLine2, StrutData.HolesIn_X, CharHolesIn_Y)
             ResultObjects.Add(HolePatternSecond)
         End If

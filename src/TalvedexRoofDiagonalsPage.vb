@@ -17,7 +17,7 @@ Public Class TalvedexRoofDiagonalsPage
 
             If Not m_CurrentRule Is Nothing Then
                 'fill levels load list
-                For i = 1 To CInt(m_ThisRule.NumberOfPurlins - 1)
+                For i = 1 To m_ThisRule.NumberOfPurlins - 1
                     ' Adds NumberOfPurlins - 1 levels, numbered from 1. For example, 5 purlins
                     ' give levels 1 to 4, and one purlin gives none.
                     DbPurlinLevelsList.AddItems(ASBaseLibrary.GeneralHelpers.DatabaseUtilities.GetUPSString(83905) & " " & i)
