@@ -15,7 +15,7 @@ Partial Public Class TalvedexRoofAntiSag
             Dim lRow As Integer
             Dim DefaultDiagonalBracePurlinLevels As String = ""
             Dim DefaultMaxSpacingEaves As Double = 0
-            Dim lVer As Integer
+            Dim lInterval As Integer
             Dim EavesPoint As DSCGEOMCOMLib.Point3d
             Dim RidgeEaPoint As DSCGEOMCOMLib.Point3d
             Dim PRHeight As Double
@@ -78,7 +78,7 @@ Partial Public Class TalvedexRoofAntiSag
                         ' 2) / 2 = 2, giving levels "2,4".
                         lCounter = (dEavesDist - DefaultMaxSpacingEaves) / DefaultMaxSpacingEaves
                         If lCounter > 0 Then
-                            lVer = (Purlins.Count - 2) / lCounter
+                            lInterval = (Purlins.Count - 2) / lCounter
                         End If
                     Else
                         ' Non-tiled example: eaves distance 45000 and maximum 20000 give 2.25,
@@ -86,16 +86,16 @@ Partial Public Class TalvedexRoofAntiSag
                         ' which rounds to even 4, giving levels "4,8".
                         lCounter = dEavesDist / DefaultMaxSpacingEaves
                         If lCounter > 0 Then
-                            lVer = (Purlins.Count - 1) / lCounter
+                            lInterval = (Purlins.Count - 1) / lCounter
                         End If
                     End If
-                    Dim DefaultDiagonalBracePurlinLevels3 As String
-                    DefaultDiagonalBracePurlinLevels3 = ""
+                    Dim CalculatedLevels As String
+                    CalculatedLevels = ""
                     For lRow = 1 To lCounter
-                        DefaultDiagonalBracePurlinLevels3 = DefaultDiagonalBracePurlinLevels3 & (lVer * lRow).ToString() & ","
+                        CalculatedLevels = CalculatedLevels & (lInterval * lRow).ToString() & ","
                     Next lRow
-                    If DefaultDiagonalBracePurlinLevels3.EndsWith(",") Then
-                        DefaultDiagonalBracePurlinLevels3 = DefaultDiagonalBracePurlinLevels3.Substring(0, DefaultDiagonalBracePurlinLevels3.Length - 1)
+                    If CalculatedLevels.EndsWith(",") Then
+                        CalculatedLevels = CalculatedLevels.Substring(0, CalculatedLevels.Length - 1)
                     End If
 
                     Dim strDefaultDiagonalBrace() As String = Nothing
@@ -104,10 +104,10 @@ Partial Public Class TalvedexRoofAntiSag
                     Dim New_StartIndex As Integer
                     Dim New_EndIndex As Integer
                     Dim Difference As Integer
-                    Dim New_lVer As Integer
+                    Dim New_Level As Integer
 
-                    If DefaultDiagonalBracePurlinLevels3 IsNot Nothing AndAlso DefaultDiagonalBracePurlinLevels3 <> "" Then
-                        strDefaultDiagonalBrace = DefaultDiagonalBracePurlinLevels3.Split(",")
+                    If CalculatedLevels IsNot Nothing AndAlso CalculatedLevels <> "" Then
+                        strDefaultDiagonalBrace = CalculatedLevels.Split(",")
                     End If
                     If strDefaultDiagonalBrace IsNot Nothing AndAlso strDefaultDiagonalBrace.Length > 0 Then
                         ' Retrieve the start and end indexes
@@ -142,18 +142,18 @@ Partial Public Class TalvedexRoofAntiSag
                     Difference = (New_StartIndex - New_EndIndex) / 2
 
                     ' Update the list of Diagonalbrace by subtracting the difference from each integer value
-                    DefaultDiagonalBracePurlinLevels3 = ""
+                    CalculatedLevels = ""
                     If strDefaultDiagonalBrace IsNot Nothing Then
                         For lRow = strDefaultDiagonalBrace.GetLowerBound(0) To strDefaultDiagonalBrace.GetUpperBound(0)
 
-                            New_lVer = CDbl(strDefaultDiagonalBrace(lRow)) - Difference
-                            DefaultDiagonalBracePurlinLevels3 = DefaultDiagonalBracePurlinLevels3 & New_lVer.ToString() & ","
+                            New_Level = CDbl(strDefaultDiagonalBrace(lRow)) - Difference
+                            CalculatedLevels = CalculatedLevels & New_Level.ToString() & ","
                         Next
                     End If
 
                     ' The calculated levels are appended after the default "1," prefix, so a tiled
                     ' roof can end up with "1,2,4,". Every entry keeps a trailing comma.
-                    DefaultDiagonalBracePurlinLevels = DefaultDiagonalBracePurlinLevels & DefaultDiagonalBracePurlinLevels3
+                    DefaultDiagonalBracePurlinLevels = DefaultDiagonalBracePurlinLevels & CalculatedLevels
                 End If
                 ' This is written back only when the design rule is on. Otherwise the levels
                 ' already set are kept.
@@ -382,7 +382,7 @@ Partial Public Class TalvedexRoofAntiSag
             m_RowCount = 0
             Dim dSpacing As Double = 0
             Dim IsPrevDiagonalBrace As Boolean
-            Dim IsDiagonalBrace As Boolean
+            Dim IsNextDiagonalBrace As Boolean
             Dim dValue As Double
             Dim fIsDiagonalBrace As Boolean
 
@@ -439,10 +439,10 @@ Partial Public Class TalvedexRoofAntiSag
             dSpacing = 0
             For m_PurlinCount = 0 To NumberOfPurlins - 2
                 If m_PurlinCount < NumberOfPurlins - 2 Then
-                    IsDiagonalBrace = m_IsDiagonalBrace(m_PurlinCount + 1, nRows)
+                    IsNextDiagonalBrace = m_IsDiagonalBrace(m_PurlinCount + 1, nRows)
                 Else
                     ' The last gap has no next gap, so no braced gap follows it.
-                    IsDiagonalBrace = False
+                    IsNextDiagonalBrace = False
                 End If
                 If m_PurlinCount > 0 Then
                     dValue = m_IsDiagonalBrace(m_PurlinCount - 1, nRows)
@@ -455,20 +455,20 @@ Partial Public Class TalvedexRoofAntiSag
                     ' strut "AD". All other gaps get the restrained strut. With SA clips and no
                     ' sag bars, struts are placed only beside braced gaps.
                     If m_IsDiagonalBrace(m_PurlinCount, nRows) = True AndAlso clipType = "SB" Then
-                        If IsDiagonalBrace = True Then
+                        If IsNextDiagonalBrace = True Then
                             CreateTalvedexNonRestrainedStrut(dSpacing, m_DBStrutData, "")
                         Else
                             CreateTalvedexNonRestrainedStrut(dSpacing, m_DBStrutData, "RD")
                         End If
 
-                    ElseIf clipType = "SB" AndAlso IsDiagonalBrace = True Then
+                    ElseIf clipType = "SB" AndAlso IsNextDiagonalBrace = True Then
                         CreateTalvedexNonRestrainedStrut(dSpacing, m_AdjDbStrutData, "AD")
 
                     ElseIf clipType = "SB" Then
                         CreateTalvedexRestrainedStrut(dSpacing, m_StrutData)
                     ElseIf clipType = "SA" Then
                         If strSagBarType = "None" Then
-                            If m_IsDiagonalBrace(m_PurlinCount, nRows) = True OrElse IsDiagonalBrace = True Then
+                            If m_IsDiagonalBrace(m_PurlinCount, nRows) = True OrElse IsNextDiagonalBrace = True Then
                                 CreateTalvedexNonRestrainedStrut(dSpacing, m_StrutData, "")
                             End If
                         Else
@@ -480,11 +480,11 @@ Partial Public Class TalvedexRoofAntiSag
             Next m_PurlinCount
 
             'Eaves Brace
-            Dim EavesBrace1 As StraightBeam
+            Dim EavesBraceCleat As StraightBeam
 
             dSpacing = 0
             m_EavesBoltsRole.Attribute(eAttributeCodes.eAtt_CreateObjects) = False 'Removing the duplicate bolts for end cleats
-            EavesBrace1 = Nothing
+            EavesBraceCleat = Nothing
             If IsEavesBeam Then
                 GetEavesBraceData(m_EavesBrace, "Standard")
                 For m_RowCount = 0 To nRows - 1
@@ -492,27 +492,27 @@ Partial Public Class TalvedexRoofAntiSag
                     ' When there are fewer cleats than rows, the last cleat assigned is reused for
                     ' the remaining rows.
                     If NumberOfLowerEbCleats > m_RowCount Then
-                        EavesBrace1 = LowerEavesBraceCleats(m_RowCount)
+                        EavesBraceCleat = LowerEavesBraceCleats(m_RowCount)
                     End If
-                    CreateTalvedexEavesBrace(dSpacing, m_EavesBrace, False, False, EavesBrace1, ClipType)
+                    CreateTalvedexEavesBrace(dSpacing, m_EavesBrace, False, False, EavesBraceCleat, ClipType)
                 Next m_RowCount
             End If
 
             ' Ridge Brace
-            EavesBrace1 = Nothing
+            EavesBraceCleat = Nothing
             dSpacing = 0
             If IsRidgeEavesBeam Then
                 GetEavesBraceData(m_RidgeEaves, "Standard")
                 For m_RowCount = 0 To nRows - 1
                     dSpacing = dSpacing + m_SettingOut(m_RowCount)
                     If NumberOfUpperEbCleats > m_RowCount Then
-                        EavesBrace1 = UpperEavesBraceCleats(m_RowCount)
+                        EavesBraceCleat = UpperEavesBraceCleats(m_RowCount)
                     End If
                     ' A hot-rolled ridge reuses no existing eaves-brace cleat.
                     If IsRidgeHotRolled Then
                         CreateTalvedexEavesBrace(dSpacing, m_RidgeEaves, True, True, Nothing, ClipType)
                     Else
-                        CreateTalvedexEavesBrace(dSpacing, m_RidgeEaves, True, False, EavesBrace1, ClipType)
+                        CreateTalvedexEavesBrace(dSpacing, m_RidgeEaves, True, False, EavesBraceCleat, ClipType)
                     End If
                 Next m_RowCount
             End If
