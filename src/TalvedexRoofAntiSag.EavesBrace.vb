@@ -46,34 +46,34 @@ Partial Public Class TalvedexRoofAntiSag
             End If
         End If
 
-        ' SYAR is SystemCS moved SettingOut along its own X axis, so a SettingOut of 500 puts
+        ' SettingOutCS is SystemCS moved SettingOut along its own X axis, so a SettingOut of 500 puts
         ' the origin 500 further along X. The purlin ray cast and the weld both use this
         ' shifted frame.
-        Dim SYAR As CS3d = New CS3d()
-        SYAR.setFrom(SystemCS)
+        Dim SettingOutCS As CS3d = New CS3d()
+        SettingOutCS.setFrom(SystemCS)
 
         Dim BraceVector As Vector3d = New Vector3d()
         Dim BracePoint As Point3d = New Point3d()
-        BraceVector.setFrom(SYAR.XAxis)
+        BraceVector.setFrom(SettingOutCS.XAxis)
         BraceVector.Normalize()
         BraceVector.Multiply(SettingOut)
-        BracePoint.setFrom(SYAR.Origin)
+        BracePoint.setFrom(SettingOutCS.Origin)
         BracePoint.Add(BraceVector)
-        SYAR.Origin = BracePoint
+        SettingOutCS.Origin = BracePoint
 
         ' The brace CS keeps the vertical beam's Z direction. Its X and Y are the system axes
         ' projected onto the plane normal to that Z, and Z is rebuilt as X × Y so the frame
         ' stays right-handed.
         Dim EavesBracePlane As Plane = New Plane()
         Dim eaveBraceCS As CS3d = verticalBeam.getSysCSStart()
-        BracePoint.setFrom(SYAR.Origin)
+        BracePoint.setFrom(SettingOutCS.Origin)
         eaveBraceCS.Origin = BracePoint
-        BraceVector.setFrom(SYAR.XAxis)
-        EavesBracePlane.CreateFromPointAndNormal(SYAR.Origin, eaveBraceCS.ZAxis)
+        BraceVector.setFrom(SettingOutCS.XAxis)
+        EavesBracePlane.CreateFromPointAndNormal(SettingOutCS.Origin, eaveBraceCS.ZAxis)
         BraceVector.Project(EavesBracePlane)
         BraceVector.Normalize()
         eaveBraceCS.XAxis = BraceVector
-        BraceVector.setFrom(SYAR.YAxis)
+        BraceVector.setFrom(SettingOutCS.YAxis)
         BraceVector.Project(EavesBracePlane)
         BraceVector.Normalize()
         eaveBraceCS.YAxis = BraceVector
@@ -85,7 +85,7 @@ Partial Public Class TalvedexRoofAntiSag
         ' the shifted origin normal to system X, so the detail sits at SettingOut along the
         ' beam.
         verticalBeam.getRefAxisWCS(eProfRefAxis.CENTRE_BOTTOM, BracePoint, BraceVector)
-        EavesBracePlane.CreateFromPointAndNormal(SYAR.Origin, SYAR.XAxis)
+        EavesBracePlane.CreateFromPointAndNormal(SettingOutCS.Origin, SettingOutCS.XAxis)
         BracePoint.orthoProject(EavesBracePlane)
         eaveBraceCS.Origin = BracePoint
         ' Half a turn about Z reverses X and Y, so the ridge detail mirrors the eaves one.
@@ -95,7 +95,7 @@ Partial Public Class TalvedexRoofAntiSag
 
         Dim PointA As Point3d = New Point3d()
         Dim Pointapply As Point3d = New Point3d()
-        Dim PackingPlateLength As Double = 0
+        Dim PackingThickness As Double = 0
         Dim PackingPlate As StraightBeam = Nothing
         Dim exstCleat As StraightBeam = Nothing
         Dim EavesBraceCleat As StraightBeam = Nothing
@@ -138,9 +138,9 @@ Partial Public Class TalvedexRoofAntiSag
             End If
             ResultObjects.Add(PackingPlate)
 
-            ' PackingPlateLength holds the plate section's h, not its run. Later steps add it
+            ' PackingThickness holds the plate section's h, not its run. Later steps add it
             ' along Y so the cleat and the brace bottom point clear the plate.
-            PackingPlateLength = PackingPlate.getProfType().getGeometricalData(eProfCommonData.h)
+            PackingThickness = PackingPlate.getProfType().getGeometricalData(eProfCommonData.h)
         Else
             ' With a reused cleat, the gap between the beam web face and the cleat start takes
             ' the place of the packing thickness. For example, a local y of -18 and a beam
@@ -148,8 +148,8 @@ Partial Public Class TalvedexRoofAntiSag
             If IsExistingCleatAvailable Then
                 BracePoint = existingCleat.StartPoint
                 BracePoint.TransformBy(eaveBraceCS.Matrix3d.Inverse)
-                PackingPlateLength = Abs(BracePoint.y)
-                PackingPlateLength = PackingPlateLength - eBrace.EavesBeamThickness
+                PackingThickness = Abs(BracePoint.y)
+                PackingThickness = PackingThickness - eBrace.EavesBeamThickness
             End If
         End If
 
@@ -255,7 +255,7 @@ Partial Public Class TalvedexRoofAntiSag
             End If
         End If
 
-        Dim vvalue As Double = 0
+        Dim ExistingCleatWidth As Double = 0
         EavesBraceCleatCS.setFrom(eaveBraceCS)
         If IsHotRolled Then
             EavesBraceCleatCS.Origin = IntersectionA
@@ -263,14 +263,14 @@ Partial Public Class TalvedexRoofAntiSag
             ' A reused parallel cleat pushes the new cleat out by its b width, added to the
             ' beam thickness and any packing along Y.
             If IsExistingCleatAvailable AndAlso Not CleatNotParallel Then
-                vvalue = exstCleat.getProfType().getGeometricalData(eProfCommonData.b)
+                ExistingCleatWidth = exstCleat.getProfType().getGeometricalData(eProfCommonData.b)
             Else
-                vvalue = 0
+                ExistingCleatWidth = 0
             End If
 
             BraceVector.setFrom(EavesBraceCleatCS.YAxis)
             BraceVector.Normalize()
-            BraceVector.Multiply(eBrace.EavesBeamThickness + PackingPlateLength + vvalue)
+            BraceVector.Multiply(eBrace.EavesBeamThickness + PackingThickness + ExistingCleatWidth)
             BracePoint.setFrom(EavesBraceCleatCS.Origin)
             BracePoint.Add(BraceVector)
             EavesBraceCleatCS.Origin = BracePoint
@@ -420,22 +420,22 @@ Partial Public Class TalvedexRoofAntiSag
         If EavesBeamCSKbolt AndAlso Not IsHotRolled AndAlso Not IsExistingCleatAvailable Then
             ' The countersunk head sits inside the eaves beam. Its head diameter is twice the
             ' bolt's, so a 12 bolt gets 24, with a sunk depth of 7 and a 90 degree angle.
-            Dim Boltparpa2tmp As BoltHoleDefinition = ThisJoint.CreateBoltHoleParameter()
-            Boltparpa2tmp.HoleType = eHoleType.CountersunkHeadInside
-            Boltparpa2tmp.HoleTolerance = 2
-            Boltparpa2tmp.HoleHeadDiameter = eBrace.WebBoltsDiameter * 2
-            Boltparpa2tmp.HoleSunkDepth = 7
-            Boltparpa2tmp.HoleAlpha_e = 90
-            boltEB.ChangeHole(verticalBeam, Boltparpa2tmp)
+            Dim CskHoleDefinition As BoltHoleDefinition = ThisJoint.CreateBoltHoleParameter()
+            CskHoleDefinition.HoleType = eHoleType.CountersunkHeadInside
+            CskHoleDefinition.HoleTolerance = 2
+            CskHoleDefinition.HoleHeadDiameter = eBrace.WebBoltsDiameter * 2
+            CskHoleDefinition.HoleSunkDepth = 7
+            CskHoleDefinition.HoleAlpha_e = 90
+            boltEB.ChangeHole(verticalBeam, CskHoleDefinition)
         End If
         'middle hole dia
         If Not IsHotRolled AndAlso Not IsExistingCleatAvailable AndAlso EavesBeamCSKbolt Then
-            Dim Boltparpa6tmp As BoltHoleDefinition = ThisJoint.CreateBoltHoleParameter()
-            Boltparpa6tmp.HoleType = eHoleType.RoundHole
+            Dim PackingPlateHoleDefinition As BoltHoleDefinition = ThisJoint.CreateBoltHoleParameter()
+            PackingPlateHoleDefinition.HoleType = eHoleType.RoundHole
             ' The tolerance is the plate hole minus the bolt diameter, for example 18 − 12 =
             ' 6, so that bolt diameter plus tolerance equals PackingPlateHoleDia.
-            Boltparpa6tmp.HoleTolerance = eBrace.PackingPlateHoleDia - eBrace.WebBoltsDiameter
-            boltEB.ChangeHole(PackingPlate, Boltparpa6tmp)
+            PackingPlateHoleDefinition.HoleTolerance = eBrace.PackingPlateHoleDia - eBrace.WebBoltsDiameter
+            boltEB.ChangeHole(PackingPlate, PackingPlateHoleDefinition)
         End If
 
         WBAxis.Direction.setFrom(SystemCS.YAxis)
@@ -444,7 +444,7 @@ Partial Public Class TalvedexRoofAntiSag
         ' first at the eaves. A miss cancels the rule.
         BracePoint.Create(0, 999999, PurlinData.GaugeLine1 + PurlinData.GaugeLine2 / 2)
         WBAxis.Direction.Multiply(-1)
-        BracePoint.TransformBy(SYAR.Matrix3d)
+        BracePoint.TransformBy(SettingOutCS.Matrix3d)
         WBAxis.Origin.setFrom(BracePoint)
         'get the intersection point with the web of the purlin
         If IsRidge = True Then
@@ -482,7 +482,7 @@ Partial Public Class TalvedexRoofAntiSag
 
             BracePoint.setFrom(EavesBraceCleatCS.Origin)
         Else
-            BraceVector.Multiply(eBrace.EavesBeamThickness + eBrace.BottomPointOffset + vvalue + PackingPlateLength)
+            BraceVector.Multiply(eBrace.EavesBeamThickness + eBrace.BottomPointOffset + ExistingCleatWidth + PackingThickness)
 
             BracePoint.setFrom(eaveBraceCS.Origin)
         End If
@@ -743,7 +743,7 @@ Partial Public Class TalvedexRoofAntiSag
         CType(UpperWeldType, eWeldType),
         UpperWeldSize,
         BBPointAApplyWeld,
-        SYAR)
+        SettingOutCS)
         BraceWeld.AssemblyLocation = eAssembleLocation.ON_SITE_ASSEMBLY
 
         BraceWeld.ChangeSeamType(eWeldSeam.UPPERSEAM,
