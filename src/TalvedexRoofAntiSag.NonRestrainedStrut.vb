@@ -61,12 +61,12 @@ Partial Public Class TalvedexRoofAntiSag
         StrutEndCleatPoint1.Add(TmpVec)
         StrutEndCleatPoint2.setFrom(StrutEndCleatPoint1)
 
-        Dim direct As Boolean = 0
+        Dim IsEnd1RidgeCleat As Boolean = 0
         ' With a cleat length of 100, a plain cleat runs from +50 to -50 about the gauge midline,
         ' while "AD" makes a ridge cleat that runs only from +50 to 0.
         If CleatType = "AD" Then
             TmpVec.Multiply(-1) 'direction
-            direct = True
+            IsEnd1RidgeCleat = True
         Else
             TmpVec.Multiply(-2)
         End If
@@ -78,7 +78,7 @@ Partial Public Class TalvedexRoofAntiSag
         StrutCs.RotateCSAroundZ(Math.PI)
         StrutCs.RotateCSAroundX(Math.PI / 2)
         Dim StrutEndCleat_Beam As StraightBeam
-        If direct = True Then
+        If IsEnd1RidgeCleat = True Then
             m_StrutEndCleatRole = ASBaseLibrary.ConstructionHelpers.ConstructRole(StrutEndCleatRoleName & "#18" & m_PurlinCount & m_RowCount)
             EnableBeamAttributes(m_StrutEndCleatRole)
             StrutEndCleat_Beam = ThisJoint.CreateStraightBeam(StrutData.RidgeCleatClassName, StrutData.RidgeCleatSectionName, m_StrutEndCleatRole, StrutEndCleatPoint1, StrutEndCleatPoint2, StrutCs)
@@ -105,13 +105,13 @@ Partial Public Class TalvedexRoofAntiSag
         StrutEndCleatPoint1.Add(TmpVec)
         TmpVec.setFrom(FinalCs.ZAxis)
         TmpVec.Normalize()
-        Dim direct1 As Boolean = 0
+        Dim IsEnd2RidgeCleat As Boolean = 0
         ' "RD" makes the second cleat a ridge cleat from 0 to -50 for length 100, the half
         ' opposite the "AD" case. Otherwise it is centred like the first cleat.
         If CleatType = "RD" Then
             StrutEndCleatPoint2.setFrom(StrutEndCleatPoint1)
             TmpVec.Multiply(StrutData.Cleat.Lenght / -2)
-            direct1 = True
+            IsEnd2RidgeCleat = True
         Else
             TmpVec.Multiply(StrutData.Cleat.Lenght / 2)
             StrutEndCleatPoint1.Add(TmpVec)
@@ -122,7 +122,7 @@ Partial Public Class TalvedexRoofAntiSag
         StrutCs.setFrom(FinalCs)
         StrutCs.RotateCSAroundX(Math.PI / 2)
         Dim StrutEndCleat_Beam1 As StraightBeam
-        If direct1 = True Then
+        If IsEnd2RidgeCleat = True Then
             m_StrutEndCleatRole = ASBaseLibrary.ConstructionHelpers.ConstructRole(StrutEndCleatRoleName & "#38" & m_PurlinCount & m_RowCount & m_RowCount)
             EnableBeamAttributes(m_StrutEndCleatRole)
             StrutEndCleat_Beam1 = ThisJoint.CreateStraightBeam(StrutData.RidgeCleatClassName, StrutData.RidgeCleatSectionName, m_StrutEndCleatRole, StrutEndCleatPoint2, StrutEndCleatPoint1, StrutCs)
@@ -215,7 +215,7 @@ Partial Public Class TalvedexRoofAntiSag
             TmpPoint.setFrom(PurlinStart)
             ' A ridge cleat gets one bolt row, moved up half a gauge from the midline, e.g. from
             ' 70 to 100 with the numbers above.
-            If direct Then
+            If IsEnd1RidgeCleat Then
                 BoltY = 1
                 TmpVec.setFrom(SystemCS.ZAxis())
                 TmpVec.Normalize()
@@ -245,7 +245,7 @@ Partial Public Class TalvedexRoofAntiSag
         BoltY = StrutData.NumberOfBolts_Y
         ' The ridge cleat at End2 extends downward, so its single row moves down half a gauge,
         ' e.g. from 70 to 40.
-        If direct1 Then
+        If IsEnd2RidgeCleat Then
             BoltY = 1
             TmpVec.setFrom(SystemCS.ZAxis())
             TmpVec.Normalize()

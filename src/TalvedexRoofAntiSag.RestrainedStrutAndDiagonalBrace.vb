@@ -163,11 +163,11 @@ Partial Public Class TalvedexRoofAntiSag
 
         pnt3d1.setFrom(MidPTPurlin1)
         Dim HolePattern As Hole
-        Dim CharHolesIn_Y As Integer = StrutData.HolesIn_Y
+        Dim HolesIn_Y As Integer = StrutData.HolesIn_Y
         ' At the eaves the first purlin gets a single row on the upper gauge line, where the strut
         ' starts.
         If IsEavesBeam = True AndAlso m_PurlinCount = 0 Then
-            CharHolesIn_Y = 1
+            HolesIn_Y = 1
             CS3dDisplace.setFrom(SystemCS.ZAxis)
             CS3dDisplace.Normalize()
             CS3dDisplace.Multiply(PurlinData.GaugeLine2 / 2)
@@ -178,7 +178,7 @@ Partial Public Class TalvedexRoofAntiSag
         ' Hole diameter is the bolt diameter plus 2, e.g. 14 for a 12 bolt.
         HolePattern = FirstPurlin.CreateHolePattern(BoltRole, eHoleType.eNomHole, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eStart, CS3dMod)
         ' Rows are GaugeLine2 apart, the spacing of the two gauge lines.
-        HolePattern.SetRectangularArrangerInfo(StrutData.HolesPitch_X, PurlinData.GaugeLine2, StrutData.HolesIn_X, CharHolesIn_Y)
+        HolePattern.SetRectangularArrangerInfo(StrutData.HolesPitch_X, PurlinData.GaugeLine2, StrutData.HolesIn_X, HolesIn_Y)
         ResultObjects.Add(HolePattern)
 
         ' The second purlin is holed here only when it is the last purlin, or when the purlin
@@ -186,7 +186,7 @@ Partial Public Class TalvedexRoofAntiSag
         ' pattern holes it. The test against NumberOfPurlins - 2 comes first so the +2 index stays
         ' in range.
         If m_PurlinCount = NumberOfPurlins - 2 OrElse ((m_PurlinCount < NumberOfPurlins - 2) AndAlso m_IsDiagonalBrace(m_PurlinCount + 2, m_NumberOfRows)) Then
-            CharHolesIn_Y = StrutData.HolesIn_Y
+            HolesIn_Y = StrutData.HolesIn_Y
 
             CS3dMod.setFrom(CS_XParallelSag)
             CS3dMod.Origin = MidPTPurlin2
@@ -194,7 +194,7 @@ Partial Public Class TalvedexRoofAntiSag
             ' Next to a brace only one row is holed, half a gauge below the mid point, on the
             ' lower gauge line where this strut ends.
             If m_PurlinCount < NumberOfPurlins - 2 AndAlso m_IsDiagonalBrace(m_PurlinCount + 2, m_NumberOfRows) Then
-                CharHolesIn_Y = 1
+                HolesIn_Y = 1
                 pnt3d1.setFrom(MidPTPurlin2)
                 CS3dDisplace.setFrom(CS_XParallelSag.ZAxis)
                 CS3dDisplace.Normalize()
@@ -204,7 +204,7 @@ Partial Public Class TalvedexRoofAntiSag
             End If
             Dim HolePatternSecond As Hole
             HolePatternSecond = Purlins(m_PurlinCount + 1).CreateHolePattern(BoltRole, eHoleType.eNomHole, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eStart, CS3dMod)
-            HolePatternSecond.SetRectangularArrangerInfo(StrutData.HolesPitch_X, PurlinData.GaugeLine2, StrutData.HolesIn_X, CharHolesIn_Y)
+            HolePatternSecond.SetRectangularArrangerInfo(StrutData.HolesPitch_X, PurlinData.GaugeLine2, StrutData.HolesIn_X, HolesIn_Y)
             ResultObjects.Add(HolePatternSecond)
         End If
 
