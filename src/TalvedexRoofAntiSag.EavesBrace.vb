@@ -16,7 +16,7 @@ Partial Public Class TalvedexRoofAntiSag
     ''' <summary>
     ''' Call to create the eaves brace connecting between the joint and the structure
     ''' </summary>
-    Private Sub CreateTalvedexEavesBrace(ByVal SettingOut As Double, ByRef eBrace As EavesBrace, Optional ByVal IsRidge As Boolean = False, Optional ByVal IsHotRolled As Boolean = False, Optional ByVal existingCleat As StraightBeam = Nothing, Optional ByVal strutType As String = "")
+    Private Sub CreateTalvedexEavesBrace(ByVal SettingOut As Double, ByRef eBrace As EavesBrace, Optional ByVal IsRidge As Boolean = False, Optional ByVal IsHotRolled As Boolean = False, Optional ByVal existingCleat As StraightBeam = Nothing, Optional ByVal clipType As String = "")
 
         ' note axis is into the joint
         Dim verticalBeam As StraightBeam
@@ -603,7 +603,7 @@ Partial Public Class TalvedexRoofAntiSag
         ' Otherwise one end stays at that point and the cleat runs only half the length; a
         ' Lenght of 100 gives 100 or 50. The ridge reverses the direction. The length comes
         ' from m_DBStrutData, while the section comes from m_StrutData.
-        If strutType = "SA" OrElse OutOfPlane = True Then
+        If clipType = "SA" OrElse OutOfPlane = True Then
             PointA.Add(BraceVector)
             CreateDiagStruts = True
         End If
@@ -663,7 +663,7 @@ Partial Public Class TalvedexRoofAntiSag
         If Not IsRidge Then
             If NumberOfPurlins > 2 Then
                 If m_IsDiagonalBrace(1, m_NumberOfRows) Then
-                    If strutType = "SB" Then
+                    If clipType = "SB" Then
                         IgnoreFixingBolt = True
                     End If
                 End If
