@@ -158,8 +158,8 @@ Partial Public Class TalvedexRoofAntiSag
 
         CS3dMod.setFrom(CS_XParallelSag)
         Dim FirstPurlin As StraightBeam = Purlins(m_PurlinCount)
-        Dim BoltRole As Role
-        BoltRole = ThisJoint.CreateRole("Hole")
+        Dim HoleRole As Role
+        HoleRole = ThisJoint.CreateRole("Hole")
 
         pnt3d1.setFrom(MidPTPurlin1)
         Dim HolePattern As Hole
@@ -176,7 +176,7 @@ Partial Public Class TalvedexRoofAntiSag
         CS3dMod.Origin = pnt3d1
         CS3dMod.RotateCSAroundX(Math.PI / 2)
         ' Hole diameter is the bolt diameter plus 2, e.g. 14 for a 12 bolt.
-        HolePattern = FirstPurlin.CreateHolePattern(BoltRole, eHoleType.eNomHole, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eStart, CS3dMod)
+        HolePattern = FirstPurlin.CreateHolePattern(HoleRole, eHoleType.eNomHole, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eStart, CS3dMod)
         ' Rows are GaugeLine2 apart, the spacing of the two gauge lines.
         HolePattern.SetRectangularArrangerInfo(StrutData.HolesPitch_X, PurlinData.GaugeLine2, StrutData.HolesIn_X, HolesIn_Y)
         ResultObjects.Add(HolePattern)
@@ -203,7 +203,7 @@ Partial Public Class TalvedexRoofAntiSag
                 CS3dMod.Origin = pnt3d1
             End If
             Dim HolePatternSecond As Hole
-            HolePatternSecond = Purlins(m_PurlinCount + 1).CreateHolePattern(BoltRole, eHoleType.eNomHole, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eStart, CS3dMod)
+            HolePatternSecond = Purlins(m_PurlinCount + 1).CreateHolePattern(HoleRole, eHoleType.eNomHole, ePatternArranger.eRectangular, StrutData.BoltDiameter + 2, eBeamEnd.eStart, CS3dMod)
             HolePatternSecond.SetRectangularArrangerInfo(StrutData.HolesPitch_X, PurlinData.GaugeLine2, StrutData.HolesIn_X, HolesIn_Y)
             ResultObjects.Add(HolePatternSecond)
         End If
