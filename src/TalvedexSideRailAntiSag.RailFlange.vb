@@ -10,7 +10,7 @@ Partial Public Class TalvedexSideRailAntiSag
     Inherits SideAntiSagBase2
     Implements _TalvedexSideRailAntiSag
 
-#Region "SPEC: Rule Context Methods"
+#Region "Rule Context Methods"
 
 #Region "Private Helper Methods"
 
