@@ -48,7 +48,7 @@ Public Class TalvedexSideEavesHangerPage
     ''' </summary>
     Public Overrides Sub UpdateDisplay()
         m_IsInitialising = True
-        CType(m_ThisRule.Joint, IJoint).LoadData(CType(m_ThisRule, IRule))
+        m_ThisRule.Joint.LoadData(m_ThisRule)
         ' Values are loaded before enabling is decided, so a disabled check still shows its saved
         ' value.
         EavesHangerStrutCheck.Value = m_ThisRule.EavesHangerStrut
@@ -97,8 +97,8 @@ Public Class TalvedexSideEavesHangerPage
                 m_ThisRule.EavesHangerStrut = EavesHangerStrutCheck.Value
                 ' Save before rebuilding, so the model is built from the new value. UpdateDisplay
                 ' then reloads and re-applies the enabling rules.
-                CType(m_ThisRule.Joint, IJoint).SaveData(CType(m_ThisRule, IRule))
-                CType(m_ThisRule.Joint, IJoint).UpdateDrivenConstruction()
+                m_ThisRule.Joint.SaveData(m_ThisRule)
+                m_ThisRule.Joint.UpdateDrivenConstruction()
                 UpdateDisplay()
             End If
         End If
@@ -108,8 +108,8 @@ Public Class TalvedexSideEavesHangerPage
         If Not m_IsInitialising Then
             If (Not (m_ThisRule.CounterSunkBolts = EavesBraceCounterSunkBoltCheck.Value)) Then
                 m_ThisRule.CounterSunkBolts = EavesBraceCounterSunkBoltCheck.Value
-                CType(m_ThisRule.Joint, IJoint).SaveData(CType(m_ThisRule, IRule))
-                CType(m_ThisRule.Joint, IJoint).UpdateDrivenConstruction()
+                m_ThisRule.Joint.SaveData(m_ThisRule)
+                m_ThisRule.Joint.UpdateDrivenConstruction()
                 UpdateDisplay()
             End If
         End If
@@ -119,8 +119,8 @@ Public Class TalvedexSideEavesHangerPage
         If Not m_IsInitialising Then
             If (Not (m_ThisRule.EavesBraceCleat = EavesBraceCleatCheck.Value)) Then
                 m_ThisRule.EavesBraceCleat = EavesBraceCleatCheck.Value
-                CType(m_ThisRule.Joint, IJoint).SaveData(CType(m_ThisRule, IRule))
-                CType(m_ThisRule.Joint, IJoint).UpdateDrivenConstruction()
+                m_ThisRule.Joint.SaveData(m_ThisRule)
+                m_ThisRule.Joint.UpdateDrivenConstruction()
                 UpdateDisplay()
             End If
         End If
@@ -130,8 +130,8 @@ Public Class TalvedexSideEavesHangerPage
         If Not m_IsInitialising Then
             If (Not (m_ThisRule.EavesBraceCleatChangeHand = ChangeHandingCheck.Value)) Then
                 m_ThisRule.EavesBraceCleatChangeHand = ChangeHandingCheck.Value
-                CType(m_ThisRule.Joint, IJoint).SaveData(CType(m_ThisRule, IRule))
-                CType(m_ThisRule.Joint, IJoint).UpdateDrivenConstruction()
+                m_ThisRule.Joint.SaveData(m_ThisRule)
+                m_ThisRule.Joint.UpdateDrivenConstruction()
                 UpdateDisplay()
             End If
         End If
@@ -140,8 +140,8 @@ Public Class TalvedexSideEavesHangerPage
         If Not m_IsInitialising Then
             If (Not (m_ThisRule.UseTurnedSRS = UseTurnedSRSCheck.Value)) Then
                 m_ThisRule.UseTurnedSRS = UseTurnedSRSCheck.Value
-                CType(m_ThisRule.Joint, IJoint).SaveData(CType(m_ThisRule, IRule))
-                CType(m_ThisRule.Joint, IJoint).UpdateDrivenConstruction()
+                m_ThisRule.Joint.SaveData(m_ThisRule)
+                m_ThisRule.Joint.UpdateDrivenConstruction()
                 UpdateDisplay()
             End If
         End If

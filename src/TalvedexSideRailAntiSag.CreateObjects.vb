@@ -25,7 +25,7 @@ Partial Public Class TalvedexSideRailAntiSag
         Dim BeamBtmFlangeHt As Double
         Dim BeamTopFlangeHt As Double
 
-        CentrePtOfBeamBtmFlangeStartPt = GeometryHelpers.CrossSectionCentre(DirectCast(SideRails(0), IBeam), eBeamEnd.eBeamEndStart)
+        CentrePtOfBeamBtmFlangeStartPt = GeometryHelpers.CrossSectionCentre(SideRails(0), eBeamEnd.eBeamEndStart)
 
         ' Without an eaves hanger strut, the top reference is the top rail, which uses its
         ' eDataCode_bflange value.
@@ -34,7 +34,7 @@ Partial Public Class TalvedexSideRailAntiSag
             CentrePtOfBeamTopFlangeStartPt = GeometryHelpers.CrossSectionCentre(EavesBeam, eBeamEnd.eBeamEndStart)
             BeamTopFlangeHt = EavesBeam.getProfType().getGeometricalData(eProfCommonData.eDataCode_tflange)
         Else
-            CentrePtOfBeamTopFlangeStartPt = GeometryHelpers.CrossSectionCentre(DirectCast(SideRails(NumberOfRails - 1), IBeam), eBeamEnd.eBeamEndStart)
+            CentrePtOfBeamTopFlangeStartPt = GeometryHelpers.CrossSectionCentre(SideRails(NumberOfRails - 1), eBeamEnd.eBeamEndStart)
             BeamTopFlangeHt = SideRails(NumberOfRails - 1).getProfType().getGeometricalData(eProfCommonData.eDataCode_bflange)
         End If
 
@@ -181,7 +181,7 @@ Partial Public Class TalvedexSideRailAntiSag
         Me.m_NumberOfRows = NumberOfDiagonalBrace
 
 
-        If Left(CStr(RailData.StandardKEY), 10) = "Talvedex_C" Then
+        If Left(RailData.StandardKEY, 10) = "Talvedex_C" Then
             IsCSection = True
         Else
             IsCSection = False
@@ -442,11 +442,11 @@ Partial Public Class TalvedexSideRailAntiSag
         Dim pastBeam As StraightBeam
         Dim curBeam As StraightBeam
         If forEaves Then
-            pastBeam = CType(SideRails(SideRails.Count - 1), StraightBeam)
+            pastBeam = SideRails(SideRails.Count - 1)
             curBeam = EavesBeam
         Else
-            pastBeam = CType(SideRails(m_RailCount), StraightBeam)
-            curBeam = CType(SideRails(m_RailCount + 1), StraightBeam)
+            pastBeam = SideRails(m_RailCount)
+            curBeam = SideRails(m_RailCount + 1)
         End If
 
         ' The start point lies far out along +Y at the gauge-line depth. The axis through it along

@@ -50,11 +50,11 @@ Partial Public Class TalvedexSideRailAntiSag
         Dim frontRail As StraightBeam
         Dim backRail As StraightBeam
         If IsEavesHanger Then
-            frontRail = CType(SideRails(SideRails.Count - 1), StraightBeam)
+            frontRail = SideRails(SideRails.Count - 1)
             backRail = EavesBeam
         Else
-            frontRail = CType(SideRails.Item(m_RailCount), StraightBeam)
-            backRail = CType(SideRails.Item(m_RailCount + 1), StraightBeam)
+            frontRail = SideRails.Item(m_RailCount)
+            backRail = SideRails.Item(m_RailCount + 1)
         End If
 
         Dim frontThickness As Double = GetRailThickness(frontRail, ManufacturerName)
@@ -458,7 +458,7 @@ Partial Public Class TalvedexSideRailAntiSag
 
         ' Strut start: BottomInto moved along X by the cleat depth minus the cleat offset, e.g.
         ' depth 60 and offset 50 gives +10. It is then raised to the strut level.
-        cleatLenght = CType(StrutEndCleatInstance.getProfType.getGeometricalData(eProfCommonData.Depth_h), Double)
+        cleatLenght = StrutEndCleatInstance.getProfType.getGeometricalData(eProfCommonData.Depth_h)
         point1.setFrom(BottomInto)
         vect.setFrom(csTmp.XAxis)
         vect.Normalize()
