@@ -20,8 +20,8 @@ Partial Public Class TalvedexSideRailAntiSag
         Dim DistEachDiagonalBraceToAnother As Integer
         Dim LoopCounter As Integer
         Dim DiagonalBraceRailLevelsNew As String
-        Dim CentrePtOfBeamBtmFlangeStartPt As New Point3d
-        Dim CentrePtOfBeamTopFlangeStartPt As New Point3d
+        Dim CentrePtOfBeamBtmFlangeStartPt As Point3d
+        Dim CentrePtOfBeamTopFlangeStartPt As Point3d
         Dim BeamBtmFlangeHt As Double
         Dim BeamTopFlangeHt As Double
 
@@ -340,7 +340,7 @@ Partial Public Class TalvedexSideRailAntiSag
         Next
 
         Dim strStrut As String
-        Dim StrutDia As New ColdRolledStrut
+        Dim StrutDia As ColdRolledStrut
         For m_RailCount = 0 To NumberOfRails - 2
             DistFromReferenceFaceToSettingOutAcc = 0.0
             For m_RowCount = 0 To NumberOfDiagonalBrace - 1

@@ -179,8 +179,6 @@ Partial Public Class TalvedexSideRailAntiSag
                     vect.Multiply(-1)
                     point2.Add(vect)
 
-                    Dim point3 As New Point3d
-                    point3.setFrom(point1)
                     vect.setFrom(csTmp.YAxis)
                     vect.Normalize()
                     vect.Multiply(DroppedCleatOffset / 2)

@@ -171,8 +171,6 @@ Partial Public Class TalvedexSideRailAntiSag
                     _newPtRails.Add(_vector)
                     _vector.Multiply(-1)
                     _newPtRails2.Add(_vector)
-                    Dim _corrFlangeBackup As New Point3d
-                    _corrFlangeBackup.setFrom(_newPtRails)
                     _vector.setFrom(_wcs.YAxis)
                     _vector.Normalize()
                     _vector.Multiply(m_CleatDistance / 2)

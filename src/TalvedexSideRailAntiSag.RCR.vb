@@ -173,8 +173,6 @@ Partial Public Class TalvedexSideRailAntiSag
                     pVector3d.Multiply(-1)
                     PlatePosition2.Add(pVector3d)
 
-                    Dim CleatCenterBis As New Point3d
-                    CleatCenterBis.setFrom(PlatePosition1)
                     pVector3d.setFrom(pCurrentCs3d.YAxis)
                     pVector3d.Normalize()
                     pVector3d.Multiply(packingPlateThickness / 2)

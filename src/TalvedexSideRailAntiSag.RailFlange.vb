@@ -52,7 +52,7 @@ Partial Public Class TalvedexSideRailAntiSag
         Dim distance As Double
         Dim Z As New Vector3d
         Dim facePoint0 As New Point3d
-        Dim ax As New Axis
+        Dim ax As Axis
         ax = New Axis(thisCS.YAxis, refPoint)
         ' A cast that misses the rail finds no face there, so there is no matching face.
         If Not ax.IntersectWithBeam(thisRail, facePoint, eBodyContext.kNormal, True, False) Then Return False

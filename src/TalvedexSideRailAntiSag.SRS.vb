@@ -212,9 +212,6 @@ Partial Public Class TalvedexSideRailAntiSag
                     vect.Multiply(-1)
                     Line1Pt2.Add(vect)
 
-                    Dim tempPoint As New Point3d
-                    tempPoint.setFrom(Line1Pt1)
-
                     vect.setFrom(SystemCS.YAxis)
                     vect.Normalize()
                     vect.Multiply(FlangeLengthOnRail / 2)
@@ -602,8 +599,6 @@ Partial Public Class TalvedexSideRailAntiSag
         End If
 
         Line1Pt1.Add(vect)
-
-        Dim SRSFromStrutEndGap As Double = strutData.EndGap
 
         If IsEavesHanger AndAlso UseTurnedSRS Then 'Apply cleat end gap at beam end to clear cleat.
 

@@ -19,7 +19,6 @@ Partial Public Class TalvedexSideRailAntiSag
         Dim dH As Double = 6
 
         Dim Vector_a As New DSCGEOMCOMLib.Vector3d
-        Dim braceRole As AstSTEELAUTOMATIONLib.Role
 
         Dim sagod As DSCGEOMCOMLib.CS3d
         sagod = New DSCGEOMCOMLib.CS3d
@@ -38,8 +37,6 @@ Partial Public Class TalvedexSideRailAntiSag
             Me.m_DiagonalBraceRole = ConstructionHelpers.ConstructRole(Me.DiagonalBraceRoleName & "#2" & Me.m_RailCount & Me.m_RowCount & Me.m_RowCount, AstSTEELAUTOMATIONLib.eClassType.CLASS_STRAIGHT_BEAM, False)
             RoofAntiSagBase1.EnableBeamAttributes(Me.m_DiagonalBraceRole)
         End If
-
-        braceRole = m_DiagonalBraceRole
 
 
         Vector_a.setFrom(sagod.XAxis)
@@ -248,7 +245,7 @@ Partial Public Class TalvedexSideRailAntiSag
             End If
         End If
 
-        brace = Me.ThisJoint.CreateStraightBeam(braceName, braceSection, braceRole, Point_n, Point_0, sagod)
+        brace = Me.ThisJoint.CreateStraightBeam(braceName, braceSection, m_DiagonalBraceRole, Point_n, Point_0, sagod)
         brace.Material = Me.DiagonalBraceMaterial
         brace.Coating = Me.DiagonalBraceCoating
         brace.Denotation = Me.DiagonalBraceName
