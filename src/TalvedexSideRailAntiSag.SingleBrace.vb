@@ -20,9 +20,9 @@ Partial Public Class TalvedexSideRailAntiSag
 
         Dim Vector_a As New DSCGEOMCOMLib.Vector3d
 
-        Dim sagod As DSCGEOMCOMLib.CS3d
-        sagod = New DSCGEOMCOMLib.CS3d
-        sagod.setFrom(Me.SystemCS)
+        Dim braceCS As DSCGEOMCOMLib.CS3d
+        braceCS = New DSCGEOMCOMLib.CS3d
+        braceCS.setFrom(Me.SystemCS)
 
         Dim Point_n As New DSCGEOMCOMLib.Point3d
         Dim Point_0 As New DSCGEOMCOMLib.Point3d
@@ -39,7 +39,7 @@ Partial Public Class TalvedexSideRailAntiSag
         End If
 
 
-        Vector_a.setFrom(sagod.XAxis)
+        Vector_a.setFrom(braceCS.XAxis)
         Vector_a.Normalize()
 
         Vector_a.Multiply(m_DiagonalBrace.HolesPitchX * multiFactor)
@@ -81,7 +81,7 @@ Partial Public Class TalvedexSideRailAntiSag
 
         Dim brace_angle As Double = 0
 
-        Dim braceName As String = m_DiagonalBrace.ClassName
+        Dim braceClass As String = m_DiagonalBrace.ClassName
         Dim braceSection As String = m_DiagonalBrace.SectionName
 
         ' Eaves braces skip the angle check and always return True with the brace class and
@@ -101,12 +101,12 @@ Partial Public Class TalvedexSideRailAntiSag
             If (brace_angle < MinAngleOfDiagonalBrace) OrElse (brace_angle > MaxAngleOfDiagonalBrace) Then
                 useAsBrace = False
                 ' If the angle is too small then these braces are illegal - however they are required for fixings but we model them as different steelwork
-                braceName = "Talvedex Purlin Cleat"
+                braceClass = "Talvedex Purlin Cleat"
                 braceSection = "MET-Unavailable"
             ElseIf IsTest Then
                 useAsBrace = False
                 ' If the angle is too small then these braces are illegal - however they are required for fixings but we model them as different steelwork
-                braceName = "Talvedex Purlin Cleat"
+                braceClass = "Talvedex Purlin Cleat"
                 braceSection = "MET-Unavailable"
             End If
         End If
@@ -117,14 +117,14 @@ Partial Public Class TalvedexSideRailAntiSag
         Dim packingPOne As Boolean = False
         Dim packingPTwo As Boolean = False
 
-        Dim boltSlack As AstSTEELAUTOMATIONLib.Role
+        Dim countersunkBoltRole As AstSTEELAUTOMATIONLib.Role
         ' Shared role for the countersunk bolt pairs at packed ends; unpacked ends use m_BoltsRole
         ' instead.
-        boltSlack = ConstructionHelpers.ConstructRole("Bolt#99", AstSTEELAUTOMATIONLib.eClassType.CLASS_BOLT, False)
-        RoofAntiSagBase1.EnableBoltAttributes(boltSlack)
+        countersunkBoltRole = ConstructionHelpers.ConstructRole("Bolt#99", AstSTEELAUTOMATIONLib.eClassType.CLASS_BOLT, False)
+        RoofAntiSagBase1.EnableBoltAttributes(countersunkBoltRole)
 
-        Dim packingMid As AstSTEELAUTOMATIONLib.StraightBeam = Nothing
-        Dim packingMidCentre As AstSTEELAUTOMATIONLib.StraightBeam = Nothing
+        Dim bottomPacker As AstSTEELAUTOMATIONLib.StraightBeam = Nothing
+        Dim topPacker As AstSTEELAUTOMATIONLib.StraightBeam = Nothing
 
         Dim packingMidPoint As New DSCGEOMCOMLib.Point3d
         Dim packingMidPointBelow As New DSCGEOMCOMLib.Point3d
@@ -134,8 +134,8 @@ Partial Public Class TalvedexSideRailAntiSag
         If (Me.m_RailCount = 0) AndAlso Me.IsCSection Then
             ' Fixings at the bottom due to ties from the bottom
             If Me.SideRailFlushWeb = "Both" OrElse Me.SideRailFlushWeb = "Bottom" Then
-                If CheckRailFlange(sagod, bottomRail, TopPoint, Me.RailData.Height - (Me.RailData.GaugeLine1 + Me.m_DiagonalBrace.OffsetZ), 3) = False Then
-                    Vector_a.setFrom(sagod.YAxis)
+                If CheckRailFlange(braceCS, bottomRail, TopPoint, Me.RailData.Height - (Me.RailData.GaugeLine1 + Me.m_DiagonalBrace.OffsetZ), 3) = False Then
+                    Vector_a.setFrom(braceCS.YAxis)
                     Vector_a.Normalize()
 
                     Vector_a.Multiply(dH)
@@ -159,7 +159,7 @@ Partial Public Class TalvedexSideRailAntiSag
                     packingMidPoint.Add(Vector_a)
                     Vector_a.Multiply(-1)
                     packingMidPointBelow.Add(Vector_a)
-                    Vector_a.setFrom(sagod.YAxis)
+                    Vector_a.setFrom(braceCS.YAxis)
                     Vector_a.Normalize()
                     ' Pulls the plate back by half of the 6 offset, so its centre sits midway
                     ' between the rail face and the moved brace start.
@@ -167,23 +167,23 @@ Partial Public Class TalvedexSideRailAntiSag
                     packingMidPoint.Add(Vector_a)
                     packingMidPointBelow.Add(Vector_a)
 
-                    Rail_0_cs.setFrom(sagod)
+                    Rail_0_cs.setFrom(braceCS)
                     Rail_0_cs.RotateCSAroundY(Math.PI / 2)
                     Rail_0_cs.RotateCSAroundX(Math.PI / 2)
                     ' m_PackingPlateRole is overwritten by each packer, while the plates
-                    ' themselves stay in packingMid and packingMidCentre for bolting.
+                    ' themselves stay in bottomPacker and topPacker for bolting.
                     Me.m_PackingPlateRole = ConstructionHelpers.ConstructRole(Me.PackingPlateRoleName & "#10" & Me.m_RailCount & Me.m_RowCount, AstSTEELAUTOMATIONLib.eClassType.CLASS_STRAIGHT_BEAM, False)
                     RoofAntiSagBase1.EnableBeamAttributes(Me.m_PackingPlateRole)
                     'Create the packing plate as the inital start of the diagonal assembly - fixing to the rail below
-                    packingMid = Me.ThisJoint.CreateStraightBeam(Me.m_StrutData.RidgeCleatClassName, Me.m_StrutData.RidgeCleatSectionName, Me.m_PackingPlateRole, packingMidPoint, packingMidPointBelow, Rail_0_cs)
-                    packingMid.Material = Me.PackingPlateMaterial
-                    packingMid.Coating = Me.PackingPlateCoating
-                    packingMid.Denotation = Me.PackingPlateName
-                    packingMid.Note = Me.PackingPlateOthers
+                    bottomPacker = Me.ThisJoint.CreateStraightBeam(Me.m_StrutData.RidgeCleatClassName, Me.m_StrutData.RidgeCleatSectionName, Me.m_PackingPlateRole, packingMidPoint, packingMidPointBelow, Rail_0_cs)
+                    bottomPacker.Material = Me.PackingPlateMaterial
+                    bottomPacker.Coating = Me.PackingPlateCoating
+                    bottomPacker.Denotation = Me.PackingPlateName
+                    bottomPacker.Note = Me.PackingPlateOthers
                     If Me.PackingPlateCommodity <> "" Then
-                        packingMid.ItemNumber = Me.PackingPlateCommodity
+                        bottomPacker.ItemNumber = Me.PackingPlateCommodity
                     End If
-                    Me.ResultObjects.Add(packingMid)
+                    Me.ResultObjects.Add(bottomPacker)
                     packingPOne = True
                 End If
             End If
@@ -195,8 +195,8 @@ Partial Public Class TalvedexSideRailAntiSag
             ' Fixings at the bottom due to ties from the bottom
             If Me.SideRailFlushWeb = "Both" OrElse Me.SideRailFlushWeb = "Top" Then
                 If (Me.IsEavesBeam = False OrElse Me.EavesHangerStrut = False) Then
-                    If CheckRailFlange(sagod, topRail, BottomPoint, Me.RailData.Height - (Me.RailData.GaugeLine1 + Me.m_DiagonalBrace.OffsetZ), 3) = False Then
-                        Vector_a.setFrom(sagod.YAxis)
+                    If CheckRailFlange(braceCS, topRail, BottomPoint, Me.RailData.Height - (Me.RailData.GaugeLine1 + Me.m_DiagonalBrace.OffsetZ), 3) = False Then
+                        Vector_a.setFrom(braceCS.YAxis)
                         Vector_a.Normalize()
 
                         ' Opposite sign to the bottom packer, so the top end moves the other way
@@ -216,13 +216,13 @@ Partial Public Class TalvedexSideRailAntiSag
                         packingMidPoint.Add(Vector_a)
                         Vector_a.Multiply(-1)
                         packingMidPointBelow.Add(Vector_a)
-                        Vector_a.setFrom(sagod.YAxis)
+                        Vector_a.setFrom(braceCS.YAxis)
                         Vector_a.Normalize()
                         Vector_a.Multiply(dH / 2)
                         packingMidPoint.Add(Vector_a)
                         packingMidPointBelow.Add(Vector_a)
 
-                        Rail_0_cs.setFrom(sagod)
+                        Rail_0_cs.setFrom(braceCS)
                         Rail_0_cs.RotateCSAroundY(Math.PI / 2)
                         Rail_0_cs.RotateCSAroundX(Math.PI / 2)
                         ' RowCount is repeated here too, keeping the top packer role apart from
@@ -230,22 +230,22 @@ Partial Public Class TalvedexSideRailAntiSag
                         Me.m_PackingPlateRole = ConstructionHelpers.ConstructRole(Me.PackingPlateRoleName & "#10" & Me.m_RailCount & Me.m_RowCount & Me.m_RowCount, AstSTEELAUTOMATIONLib.eClassType.CLASS_STRAIGHT_BEAM, False)
                         RoofAntiSagBase1.EnableBeamAttributes(Me.m_PackingPlateRole)
                         'Create the packing plate as the inital start of the diagonal assembly - fixing to the rail below
-                        packingMidCentre = Me.ThisJoint.CreateStraightBeam(Me.m_StrutData.RidgeCleatClassName, Me.m_StrutData.RidgeCleatSectionName, Me.m_PackingPlateRole, packingMidPoint, packingMidPointBelow, Rail_0_cs)
-                        packingMidCentre.Material = Me.PackingPlateMaterial
-                        packingMidCentre.Coating = Me.PackingPlateCoating
-                        packingMidCentre.Denotation = Me.PackingPlateName
-                        packingMidCentre.Note = Me.PackingPlateOthers
+                        topPacker = Me.ThisJoint.CreateStraightBeam(Me.m_StrutData.RidgeCleatClassName, Me.m_StrutData.RidgeCleatSectionName, Me.m_PackingPlateRole, packingMidPoint, packingMidPointBelow, Rail_0_cs)
+                        topPacker.Material = Me.PackingPlateMaterial
+                        topPacker.Coating = Me.PackingPlateCoating
+                        topPacker.Denotation = Me.PackingPlateName
+                        topPacker.Note = Me.PackingPlateOthers
                         If Me.PackingPlateCommodity <> "" Then
-                            packingMidCentre.ItemNumber = Me.PackingPlateCommodity
+                            topPacker.ItemNumber = Me.PackingPlateCommodity
                         End If
-                        Me.ResultObjects.Add(packingMidCentre)
+                        Me.ResultObjects.Add(topPacker)
                         packingPTwo = True
                     End If
                 End If
             End If
         End If
 
-        brace = Me.ThisJoint.CreateStraightBeam(braceName, braceSection, m_DiagonalBraceRole, Point_n, Point_0, sagod)
+        brace = Me.ThisJoint.CreateStraightBeam(braceClass, braceSection, m_DiagonalBraceRole, Point_n, Point_0, braceCS)
         brace.Material = Me.DiagonalBraceMaterial
         brace.Coating = Me.DiagonalBraceCoating
         brace.Denotation = Me.DiagonalBraceName
@@ -297,7 +297,7 @@ Partial Public Class TalvedexSideRailAntiSag
         If IsQuarterMid Then
             '******************** IF WE ARE CONNECTING TO A RAIL AND PACKER ****************************
             Point_1.setFrom(Point_0)
-            Rail_0_cs.setFrom(sagod)
+            Rail_0_cs.setFrom(braceCS)
             Rail_0_cs.Origin = Point_1
             Rail_0_cs.RotateCSAroundX(-Math.PI / 2)
             '***********************************************************************
@@ -307,7 +307,7 @@ Partial Public Class TalvedexSideRailAntiSag
                 ' rotation, so keep the signs paired.
                 Vector_a.Create(0, Me.RailData.GaugeLine2 / 2, 0)
                 Rail_0_cs.TranslateCS(Vector_a)
-                bolt_0 = Me.ThisJoint.CreateBoltInfinitMid(boltSlack, Me.BoltsGrade, "CSK", 0, Me.RailData.GaugeLine2, 1, 2, m_DiagonalBrace.BoltsDiameter, Rail_0_cs)
+                bolt_0 = Me.ThisJoint.CreateBoltInfinitMid(countersunkBoltRole, Me.BoltsGrade, "CSK", 0, Me.RailData.GaugeLine2, 1, 2, m_DiagonalBrace.BoltsDiameter, Rail_0_cs)
                 bolt_0.AssemblyLocation = AstSTEELAUTOMATIONLib.eAssembleLocation.byThisSideObjects
                 bolt_0.BoltSet = Me.BoltsAssembly
                 bolt_0.SetHoleTolerance(2.0, True)
@@ -315,7 +315,7 @@ Partial Public Class TalvedexSideRailAntiSag
                 Array_0_n = Me.ThisJoint.CreateObjectsArray()
                 Array_0_n.Add(brace)
                 Array_0_n.Add(topRail)
-                Array_0_n.Add(packingMidCentre)
+                Array_0_n.Add(topPacker)
                 bolt_0.Connect(Array_0_n, AstSTEELAUTOMATIONLib.eAssembleLocation.byThisSideObjects)
                 Me.ResultObjects.Add(bolt_0)
 
@@ -335,7 +335,7 @@ Partial Public Class TalvedexSideRailAntiSag
                 ' Bolt diameter plus this tolerance is always 32, so the packer hole is oversized
                 ' to give slack; a 12 bolt gets a tolerance of 20.
                 holeDef.HoleTolerance = 32.0 - m_DiagonalBrace.BoltsDiameter
-                bolt_0.ChangeHole(packingMidCentre, holeDef)
+                bolt_0.ChangeHole(topPacker, holeDef)
             Else
                 ' m_BoltsRole is not assigned in this function and must be set before the call, as
                 ' must m_StrutData and m_DiagonalBrace.
@@ -354,14 +354,14 @@ Partial Public Class TalvedexSideRailAntiSag
 
         '******************** IF WE ARE CONNECTING TO A RAIL AND PACKER UNDER THE RAIL - If there is slack in the holes we can move the diagonal in the web direction ****************************
         Point_1.setFrom(Point_n)
-        Rail_0_cs.setFrom(sagod)
+        Rail_0_cs.setFrom(braceCS)
         Rail_0_cs.Origin = Point_1
         Rail_0_cs.RotateCSAroundX(Math.PI / 2)
 
         If packingPOne Then
             Vector_a.Create(0, Me.RailData.GaugeLine2 / -2, 0)
             Rail_0_cs.TranslateCS(Vector_a)
-            bolt_n = Me.ThisJoint.CreateBoltInfinitMid(boltSlack, Me.BoltsGrade, "CSK", 0, Me.RailData.GaugeLine2, 1, 2, m_DiagonalBrace.BoltsDiameter, Rail_0_cs)
+            bolt_n = Me.ThisJoint.CreateBoltInfinitMid(countersunkBoltRole, Me.BoltsGrade, "CSK", 0, Me.RailData.GaugeLine2, 1, 2, m_DiagonalBrace.BoltsDiameter, Rail_0_cs)
             bolt_n.AssemblyLocation = AstSTEELAUTOMATIONLib.eAssembleLocation.byThisSideObjects
             bolt_n.BoltSet = Me.BoltsAssembly
             bolt_n.SetHoleTolerance(2.0, True)
@@ -369,7 +369,7 @@ Partial Public Class TalvedexSideRailAntiSag
             Array_0_n = Me.ThisJoint.CreateObjectsArray()
             Array_0_n.Add(brace)
             Array_0_n.Add(bottomRail)
-            Array_0_n.Add(packingMid)
+            Array_0_n.Add(bottomPacker)
             bolt_n.Connect(Array_0_n, AstSTEELAUTOMATIONLib.eAssembleLocation.byThisSideObjects)
             Me.ResultObjects.Add(bolt_n)
 
@@ -385,7 +385,7 @@ Partial Public Class TalvedexSideRailAntiSag
             ' Change the packed one to have a larger hole
             holeDef.HoleType = AstSTEELAUTOMATIONLib.eHoleType.VLOT
             holeDef.HoleTolerance = 32.0 - m_DiagonalBrace.BoltsDiameter
-            bolt_n.ChangeHole(packingMid, holeDef)
+            bolt_n.ChangeHole(bottomPacker, holeDef)
         Else
             bolt_n = Me.ThisJoint.CreateBoltInfinitMid(Me.m_BoltsRole, Me.BoltsGrade, Me.BoltsType, 0, 0, 1, 1, m_DiagonalBrace.BoltsDiameter, Rail_0_cs)
             bolt_n.AssemblyLocation = AstSTEELAUTOMATIONLib.eAssembleLocation.byThisSideObjects
