@@ -14,7 +14,7 @@ Partial Public Class TalvedexSideRailAntiSag
     ''' either rail.
     ''' </summary>
     Private Sub CreateTalvedexPJR(ByVal settingOut As Double, ByVal strutData As ColdRolledStrut, Optional ByVal IsEavesHanger As Boolean = False)
-        Const m_CleatDistance As Double = 6 'MM
+        Const PackingPlateThickness As Double = 6 'MM
         ' _wcs copies SystemCS and only its origin moves, so its axes match SystemCS and the two
         ' are used interchangeably below.
         Dim _wcs As New CS3d
@@ -85,11 +85,11 @@ Partial Public Class TalvedexSideRailAntiSag
         Dim _newPtRails2 As New Point3d
 
         Dim _cs As New CS3d 'z is vertical, y to the right
-        Dim _isLeftPJR As Boolean = False
-        Dim _isRightPJR As Boolean = False
+        Dim _hasLeftPackingPlate As Boolean = False
+        Dim _hasRightPackingPlate As Boolean = False
         Dim _pJRBoltRole As Role = ConstructionHelpers.ConstructRole("Bolt#99", eClassType.Bolt, False)
         EnableBoltAttributes(_pJRBoltRole)
-        Dim _leftPJR As StraightBeam = Nothing
+        Dim _leftPackingPlate As StraightBeam = Nothing
         ' Only the first bay gets a left packing plate, and only for C sections.
         If m_RailCount = 0 AndAlso IsCSection Then 'Place packing plate
             If SideRailFlushWeb = "Both" OrElse SideRailFlushWeb = "Bottom" Then
@@ -105,7 +105,7 @@ Partial Public Class TalvedexSideRailAntiSag
                 Else
                     _vector.setFrom(_wcs.YAxis)
                     _vector.Normalize()
-                    _vector.Multiply(m_CleatDistance)
+                    _vector.Multiply(PackingPlateThickness)
                     ' This moves _origin itself 6 mm off the left rail. Whenever the left packing
                     ' plate is placed, the end cleat, its bolts and the strut below all start 6 mm
                     ' further along Y.
@@ -122,7 +122,7 @@ Partial Public Class TalvedexSideRailAntiSag
                     _newPtRails2.Add(_vector)
                     _vector.setFrom(_wcs.YAxis)
                     _vector.Normalize()
-                    _vector.Multiply(-m_CleatDistance / 2)
+                    _vector.Multiply(-PackingPlateThickness / 2)
                     _newPtRails.Add(_vector)
                     _newPtRails2.Add(_vector)
                     _cs.setFrom(_wcs)
@@ -131,19 +131,19 @@ Partial Public Class TalvedexSideRailAntiSag
 
                     m_PackingPlateRole = ConstructionHelpers.ConstructRole(PackingPlateRoleName & "#" & 10 & m_RailCount & m_RowCount, eClassType.StraightBeam, False)
                     EnableBeamAttributes(m_PackingPlateRole)
-                    _leftPJR = ThisJoint.CreateStraightBeam(strutData.RidgeCleatClassName, strutData.RidgeCleatSectionName, m_PackingPlateRole, _newPtRails, _newPtRails2, _cs)
-                    _leftPJR.Material = PackingPlateMaterial
-                    _leftPJR.Coating = PackingPlateCoating
-                    _leftPJR.Denotation = PackingPlateName
-                    _leftPJR.Note = PackingPlateOthers
-                    If PackingPlateCommodity <> "" Then _leftPJR.ItemNumber = PackingPlateCommodity
-                    ResultObjects.Add(_leftPJR)
-                    _isLeftPJR = True
+                    _leftPackingPlate = ThisJoint.CreateStraightBeam(strutData.RidgeCleatClassName, strutData.RidgeCleatSectionName, m_PackingPlateRole, _newPtRails, _newPtRails2, _cs)
+                    _leftPackingPlate.Material = PackingPlateMaterial
+                    _leftPackingPlate.Coating = PackingPlateCoating
+                    _leftPackingPlate.Denotation = PackingPlateName
+                    _leftPackingPlate.Note = PackingPlateOthers
+                    If PackingPlateCommodity <> "" Then _leftPackingPlate.ItemNumber = PackingPlateCommodity
+                    ResultObjects.Add(_leftPackingPlate)
+                    _hasLeftPackingPlate = True
                 End If
             End If
         End If
 
-        Dim _rightPJR As StraightBeam = Nothing
+        Dim _rightPackingPlate As StraightBeam = Nothing
         ' Only the bay between the last two rails gets a right packing plate.
         If m_RailCount = NumberOfRails - 2 AndAlso IsCSection Then 'Place packing plate
             If SideRailFlushWeb = "Both" OrElse SideRailFlushWeb = "Top" Then
@@ -158,7 +158,7 @@ Partial Public Class TalvedexSideRailAntiSag
                 Else
                     _vector.setFrom(_wcs.YAxis)
                     _vector.Normalize()
-                    _vector.Multiply(-m_CleatDistance)
+                    _vector.Multiply(-PackingPlateThickness)
                     ' Likewise _corrFlange is moved 6 mm back from the right rail. This shifts the
                     ' second cleat, the right bolts, the strut end and the weld point.
                     _corrFlange.Add(_vector)
@@ -173,7 +173,7 @@ Partial Public Class TalvedexSideRailAntiSag
                     _newPtRails2.Add(_vector)
                     _vector.setFrom(_wcs.YAxis)
                     _vector.Normalize()
-                    _vector.Multiply(m_CleatDistance / 2)
+                    _vector.Multiply(PackingPlateThickness / 2)
                     _newPtRails.Add(_vector)
                     _newPtRails2.Add(_vector)
 
@@ -184,14 +184,14 @@ Partial Public Class TalvedexSideRailAntiSag
                     ' same bay.
                     m_PackingPlateRole = ConstructionHelpers.ConstructRole(PackingPlateRoleName & "#" & 10 & m_RailCount & m_RowCount & m_RowCount, eClassType.StraightBeam, False)
                     EnableBeamAttributes(m_PackingPlateRole)
-                    _rightPJR = ThisJoint.CreateStraightBeam(strutData.RidgeCleatClassName, strutData.RidgeCleatSectionName, m_PackingPlateRole, _newPtRails, _newPtRails2, _cs)
-                    _rightPJR.Material = PackingPlateMaterial
-                    _rightPJR.Coating = PackingPlateCoating
-                    _rightPJR.Denotation = PackingPlateName
-                    _rightPJR.Note = PackingPlateOthers
-                    If PackingPlateCommodity <> "" Then _rightPJR.ItemNumber = PackingPlateCommodity
-                    ResultObjects.Add(_rightPJR)
-                    _isRightPJR = True
+                    _rightPackingPlate = ThisJoint.CreateStraightBeam(strutData.RidgeCleatClassName, strutData.RidgeCleatSectionName, m_PackingPlateRole, _newPtRails, _newPtRails2, _cs)
+                    _rightPackingPlate.Material = PackingPlateMaterial
+                    _rightPackingPlate.Coating = PackingPlateCoating
+                    _rightPackingPlate.Denotation = PackingPlateName
+                    _rightPackingPlate.Note = PackingPlateOthers
+                    If PackingPlateCommodity <> "" Then _rightPackingPlate.ItemNumber = PackingPlateCommodity
+                    ResultObjects.Add(_rightPackingPlate)
+                    _hasRightPackingPlate = True
                 End If
             End If
         End If
@@ -242,12 +242,12 @@ Partial Public Class TalvedexSideRailAntiSag
             _cs.RotateCSAroundX(PI / 2)
 
             _cs.Origin = _origin
-            If _isLeftPJR Then
+            If _hasLeftPackingPlate Then
                 _joinBolt = ThisJoint.CreateBoltInfinitMid(_pJRBoltRole, BoltsGrade, "CSK", 0, Me.RailData.GaugeLine2, 1, 2, strutData.BoltDiameter, _cs) 'safety is 1
                 _joinBolt.AssemblyLocation = eAssembleLocation.ASSEMBLE_LOCATION_DEFAULT
                 _joinBolt.BoltSet = BoltsAssembly
                 _joinBolt.SetHoleTolerance(2, True)
-                _assemblyObj.Add(_leftPJR)
+                _assemblyObj.Add(_leftPackingPlate)
                 _assemblyObj.Add(_checkCSRail1)
                 _assemblyObj.Add(_endCleat)
                 _joinBolt.Connect(_assemblyObj, eAssembleLocation.ASSEMBLE_LOCATION_DEFAULT)
@@ -265,7 +265,7 @@ Partial Public Class TalvedexSideRailAntiSag
                 ' This keeps bolt diameter plus tolerance at 36. A 12 mm bolt gives a tolerance of
                 ' 24.
                 _boltHole.HoleTolerance = (36) - strutData.BoltDiameter
-                _joinBolt.ChangeHole(_leftPJR, _boltHole)
+                _joinBolt.ChangeHole(_leftPackingPlate, _boltHole)
             Else
                 _joinBolt = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, 0, Me.RailData.GaugeLine2, 1, 2, strutData.BoltDiameter, _cs) 'safety is 1
                 _joinBolt.AssemblyLocation = eAssembleLocation.ASSEMBLE_LOCATION_DEFAULT
@@ -297,7 +297,7 @@ Partial Public Class TalvedexSideRailAntiSag
         ' cleat's.
         m_StrutEndCleatRole = ConstructionHelpers.ConstructRole(StrutEndCleatRoleName & "#" & 5 & m_RailCount & m_RowCount & m_RailCount, eClassType.StraightBeam, False)
         EnableBeamAttributes(m_StrutEndCleatRole)
-        Dim _lowerPoint As New plane
+        Dim _plane As New plane
         Dim _strutEndCleat As StraightBeam
         If IsEavesHanger Then
             _point.setFrom(_corrFlange)
@@ -343,9 +343,9 @@ Partial Public Class TalvedexSideRailAntiSag
             ' _newPtRails and _newPtRails2 still hold the first cleat's ends. Projecting them onto
             ' the plane through _corrFlange moves them across to the right rail at the same X and
             ' Z.
-            _lowerPoint.CreateFromPointAndNormal(_corrFlange, _wcs.YAxis)
-            _newPtRails.orthoProject(_lowerPoint)
-            _newPtRails2.orthoProject(_lowerPoint)
+            _plane.CreateFromPointAndNormal(_corrFlange, _wcs.YAxis)
+            _newPtRails.orthoProject(_plane)
+            _newPtRails2.orthoProject(_plane)
 
 
             _cs.setFrom(_wcs)
@@ -364,7 +364,7 @@ Partial Public Class TalvedexSideRailAntiSag
             _cs.RotateCSAroundX(PI / 2)
 
             _cs.Origin = _corrFlange
-            If _isRightPJR Then
+            If _hasRightPackingPlate Then
                 _cs.RotateCSAroundX(PI)
                 _joinBolt = ThisJoint.CreateBoltInfinitMid(_pJRBoltRole, BoltsGrade, "CSK", 0, Me.RailData.GaugeLine2, 1, 2, strutData.BoltDiameter, _cs) 'safety is 1
                 _joinBolt.AssemblyLocation = eAssembleLocation.ASSEMBLE_LOCATION_DEFAULT
@@ -378,7 +378,7 @@ Partial Public Class TalvedexSideRailAntiSag
                 _assemblyObj.Add(_strutEndCleat)
 
                 _assemblyObj.Add(_checkRail2)
-                _assemblyObj.Add(_rightPJR)
+                _assemblyObj.Add(_rightPackingPlate)
                 _joinBolt.Connect(_assemblyObj, eAssembleLocation.ASSEMBLE_LOCATION_DEFAULT)
 
                 Dim _boltHole As BoltHoleDefinition = ThisJoint.CreateBoltHoleParameter
@@ -390,7 +390,7 @@ Partial Public Class TalvedexSideRailAntiSag
                 _joinBolt.ChangeHole(_checkRail2, _boltHole)
                 _boltHole.HoleType = eHoleType.ROUND_HOLE
                 _boltHole.HoleTolerance = (36) - strutData.BoltDiameter
-                _joinBolt.ChangeHole(_rightPJR, _boltHole)
+                _joinBolt.ChangeHole(_rightPackingPlate, _boltHole)
             Else
                 _joinBolt = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, 0, Me.RailData.GaugeLine2, 1, 2, strutData.BoltDiameter, _cs) 'safety is 1
                 _joinBolt.AssemblyLocation = eAssembleLocation.ASSEMBLE_LOCATION_DEFAULT
@@ -417,12 +417,12 @@ Partial Public Class TalvedexSideRailAntiSag
         ' This is the section height of the first end cleat. The strut is set back along X by
         ' Offset minus this height, so Offset 50 and height 6 place it at -44 against the cleat at
         ' -50.
-        Dim _lenghtStrutEndCleat As Double = _endCleat.getProfType.getGeometricalData(eProfCommonData.PROF_H)
+        Dim _heightStrutEndCleat As Double = _endCleat.getProfType.getGeometricalData(eProfCommonData.PROF_H)
         'Now place strut
         _newPtRails.setFrom(_origin)
         _vector.setFrom(_wcs.XAxis)
         _vector.Normalize()
-        _vector.Multiply(strutData.Cleat.Offset - _lenghtStrutEndCleat)
+        _vector.Multiply(strutData.Cleat.Offset - _heightStrutEndCleat)
         _vector.Multiply(-1)
         _newPtRails.Add(_vector)
         _vector.setFrom(_wcs.ZAxis)
@@ -442,9 +442,9 @@ Partial Public Class TalvedexSideRailAntiSag
             _newPtRails.Add(_vector)
             _isLeftRailFlangeOK = True
         End If
-        _lowerPoint.CreateFromPointAndNormal(_corrFlange, _wcs.YAxis)
+        _plane.CreateFromPointAndNormal(_corrFlange, _wcs.YAxis)
         _newPtRails2.setFrom(_newPtRails)
-        _newPtRails2.orthoProject(_lowerPoint)
+        _newPtRails2.orthoProject(_plane)
         Dim _isRightRailFlangeOK As Boolean = True
         ' The eaves hanger end is never extended into the eaves beam; it is cut at
         ' strutData.Offset.
@@ -479,24 +479,24 @@ Partial Public Class TalvedexSideRailAntiSag
         _vector.setFrom(_wcs.YAxis)
         _vector.Normalize()
         If _isLeftRailFlangeOK Then
-            If _isLeftPJR Then
+            If _hasLeftPackingPlate Then
                 ' For example, EndGap 10, thickness 1.5 and a packing plate put the cut 17.5 mm
                 ' along Y from the strut start.
-                _vector.Multiply((strutData.EndGap + _railLeftThickness + m_CleatDistance))
+                _vector.Multiply((strutData.EndGap + _railLeftThickness + PackingPlateThickness))
             Else
                 _vector.Multiply((strutData.EndGap + _railLeftThickness))
             End If
         Else
-            If _isLeftPJR Then
-                _vector.Multiply((strutData.Offset + m_CleatDistance))
+            If _hasLeftPackingPlate Then
+                _vector.Multiply((strutData.Offset + PackingPlateThickness))
             Else
                 _vector.Multiply((strutData.Offset))
             End If
         End If
         _point.Add(_vector)
 
-        _lowerPoint.CreateFromPointAndNormal(_point, _wcs.YAxis)
-        Dim _beamShortening As BeamShortening = _strut.addBeamShortening(eBeamEnd.BEAM_END_FLANGE, _lowerPoint)
+        _plane.CreateFromPointAndNormal(_point, _wcs.YAxis)
+        Dim _beamShortening As BeamShortening = _strut.addBeamShortening(eBeamEnd.BEAM_END_FLANGE, _plane)
         ResultObjects.Add(_beamShortening)
 
         _point.setFrom(_newPtRails2)
@@ -505,22 +505,22 @@ Partial Public Class TalvedexSideRailAntiSag
         ' Reusing _vector between the two shortenings would break this.
         _vector.Normalize()
         If _isRightRailFlangeOK Then
-            If _isRightPJR Then
-                _vector.Multiply((-strutData.EndGap - _railRightThickness - m_CleatDistance))
+            If _hasRightPackingPlate Then
+                _vector.Multiply((-strutData.EndGap - _railRightThickness - PackingPlateThickness))
             Else
                 _vector.Multiply((-strutData.EndGap - _railRightThickness))
             End If
         Else
-            If _isRightPJR Then
-                _vector.Multiply((-strutData.Offset - m_CleatDistance))
+            If _hasRightPackingPlate Then
+                _vector.Multiply((-strutData.Offset - PackingPlateThickness))
             Else
                 _vector.Multiply((-strutData.Offset))
             End If
         End If
         _point.Add(_vector)
-        _lowerPoint.CreateFromPointAndNormal(_point, _wcs.YAxis)
+        _plane.CreateFromPointAndNormal(_point, _wcs.YAxis)
 
-        _beamShortening = _strut.addBeamShortening(eBeamEnd.BEAM_END_NORMAL, _lowerPoint)
+        _beamShortening = _strut.addBeamShortening(eBeamEnd.BEAM_END_NORMAL, _plane)
         ResultObjects.Add(_beamShortening)
 
         ' The weld sits at the right-hand cut point and joins both end cleats with the strut.
