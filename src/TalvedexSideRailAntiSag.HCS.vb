@@ -18,7 +18,7 @@ Partial Public Class TalvedexSideRailAntiSag
                               Optional ByVal IsEavesHanger As Boolean = False)
         ' Shift along the strut direction when a packing plate is placed. Each strut shortening
         ' grows by this amount on that side.
-        Const DroppedCleatOffset As Double = 6
+        Const PackingPlateThickness As Double = 6
         Dim csTmp As New CS3d
         csTmp.setFrom(SystemCS)
 
@@ -86,12 +86,12 @@ Partial Public Class TalvedexSideRailAntiSag
         Dim point1 As New Point3d
         Dim point2 As New Point3d
         Dim cs As New CS3d
-        Dim TopPackPlateDirected As Boolean = False
-        Dim BottomPackPlateDirected As Boolean = False
+        Dim FrontPackingPlateCreated As Boolean = False
+        Dim BackPackingPlateCreated As Boolean = False
 
-        Dim TopPackPlate As Role = ConstructionHelpers.ConstructRole("Bolt#99", eClassType.eClassBolt, False)
-        RoofAntiSagBase1.EnableBoltAttributes(TopPackPlate)
-        Dim TopPakPlateInstance As StraightBeam
+        Dim countersunkBoltRole As Role = ConstructionHelpers.ConstructRole("Bolt#99", eClassType.eClassBolt, False)
+        RoofAntiSagBase1.EnableBoltAttributes(countersunkBoltRole)
+        Dim FrontPackingPlate As StraightBeam
 
         ' A packing plate can only sit at the first strut of a C section. When the flange check
         ' passes, no plate is made and the matching side is removed from SideRailFlushWeb. That
@@ -109,9 +109,9 @@ Partial Public Class TalvedexSideRailAntiSag
                 Else
                     vect.setFrom(csTmp.YAxis)
                     vect.Normalize()
-                    vect.Multiply(DroppedCleatOffset)
+                    vect.Multiply(PackingPlateThickness)
                     ' Moves BottomInto itself, so the front cleat, bolts and strut below all shift
-                    ' by DroppedCleatOffset too.
+                    ' by PackingPlateThickness too.
                     BottomInto.Add(vect)
 
                     point1.setFrom(BottomInto)
@@ -127,8 +127,8 @@ Partial Public Class TalvedexSideRailAntiSag
 
                     vect.setFrom(csTmp.YAxis)
                     vect.Normalize()
-                    ' Puts the plate axis halfway back across the DroppedCleatOffset shift.
-                    vect.Multiply(-DroppedCleatOffset / 2)
+                    ' Puts the plate axis halfway back across the PackingPlateThickness shift.
+                    vect.Multiply(-PackingPlateThickness / 2)
                     point1.Add(vect)
                     point2.Add(vect)
 
@@ -139,23 +139,23 @@ Partial Public Class TalvedexSideRailAntiSag
                     m_PackingPlateRole = ConstructionHelpers.ConstructRole(PackingPlateRoleName & "#10" _
                                          & CStr(m_RailCount) & CStr(m_RowCount), eClassType.eClassBeam, False)
                     RoofAntiSagBase1.EnableBeamAttributes(m_PackingPlateRole)
-                    TopPakPlateInstance = ThisJoint.CreateStraightBeam(strutData.RidgeCleatClassName,
+                    FrontPackingPlate = ThisJoint.CreateStraightBeam(strutData.RidgeCleatClassName,
                                                      strutData.RidgeCleatSectionName, m_PackingPlateRole,
                                                      point1, point2, cs)
-                    TopPakPlateInstance.Material = PackingPlateMaterial
-                    TopPakPlateInstance.Coating = PackingPlateCoating
-                    TopPakPlateInstance.Denotation = PackingPlateName
-                    TopPakPlateInstance.Note = PackingPlateOthers
-                    If PackingPlateCommodity <> "" Then TopPakPlateInstance.ItemNumber = PackingPlateCommodity
-                    ResultObjects.Add(TopPakPlateInstance)
-                    TopPackPlateDirected = True
+                    FrontPackingPlate.Material = PackingPlateMaterial
+                    FrontPackingPlate.Coating = PackingPlateCoating
+                    FrontPackingPlate.Denotation = PackingPlateName
+                    FrontPackingPlate.Note = PackingPlateOthers
+                    If PackingPlateCommodity <> "" Then FrontPackingPlate.ItemNumber = PackingPlateCommodity
+                    ResultObjects.Add(FrontPackingPlate)
+                    FrontPackingPlateCreated = True
                 End If
             End If
         End If
 
-        Dim BottomPakPlateInstance As StraightBeam
+        Dim BackPackingPlate As StraightBeam
         ' Struts span rail pairs, so NumberOfRails - 2 is the last strut in the column. An eaves
-        ' hanger strut at an eaves beam never gets a bottom plate.
+        ' hanger strut at an eaves beam never gets a back plate.
         If m_RailCount = NumberOfRails - 2 AndAlso IsCSection Then
             If SideRailFlushWeb = "Both" OrElse SideRailFlushWeb = "Top" Then
                 If (IsEavesBeam AndAlso EavesHangerStrut) OrElse CheckRailFlange(csTmp, backRail, BottomInto, RailData.Height - (RailData.GaugeLine1 + RailData.GaugeLine2 / 2), 3) Then
@@ -167,7 +167,7 @@ Partial Public Class TalvedexSideRailAntiSag
                 Else
                     vect.setFrom(csTmp.YAxis)
                     vect.Normalize()
-                    vect.Multiply(-DroppedCleatOffset)
+                    vect.Multiply(-PackingPlateThickness)
                     TopInto.Add(vect)
 
                     point1.setFrom(TopInto)
@@ -181,27 +181,27 @@ Partial Public Class TalvedexSideRailAntiSag
 
                     vect.setFrom(csTmp.YAxis)
                     vect.Normalize()
-                    vect.Multiply(DroppedCleatOffset / 2)
+                    vect.Multiply(PackingPlateThickness / 2)
                     point1.Add(vect)
                     point2.Add(vect)
                     cs.setFrom(csTmp)
                     cs.RotateCSAroundY(1.5707963267948966)
                     cs.RotateCSAroundX(1.5707963267948966)
 
-                    ' The row count is repeated so this role name differs from the top plate's.
+                    ' The row count is repeated so this role name differs from the front plate's.
                     m_PackingPlateRole = ConstructionHelpers.ConstructRole(PackingPlateRoleName & "#10" _
                                          & CStr(m_RailCount) & CStr(m_RowCount) & CStr(m_RowCount), eClassType.eClassBeam, False)
                     RoofAntiSagBase1.EnableBeamAttributes(m_PackingPlateRole)
-                    BottomPakPlateInstance = ThisJoint.CreateStraightBeam(strutData.RidgeCleatClassName,
+                    BackPackingPlate = ThisJoint.CreateStraightBeam(strutData.RidgeCleatClassName,
                                                      strutData.RidgeCleatSectionName, m_PackingPlateRole,
                                                      point1, point2, cs)
-                    BottomPakPlateInstance.Material = PackingPlateMaterial
-                    BottomPakPlateInstance.Coating = PackingPlateCoating
-                    BottomPakPlateInstance.Denotation = PackingPlateName
-                    BottomPakPlateInstance.Note = PackingPlateOthers
-                    If PackingPlateCommodity <> "" Then BottomPakPlateInstance.ItemNumber = PackingPlateCommodity
-                    ResultObjects.Add(BottomPakPlateInstance)
-                    BottomPackPlateDirected = True
+                    BackPackingPlate.Material = PackingPlateMaterial
+                    BackPackingPlate.Coating = PackingPlateCoating
+                    BackPackingPlate.Denotation = PackingPlateName
+                    BackPackingPlate.Note = PackingPlateOthers
+                    If PackingPlateCommodity <> "" Then BackPackingPlate.ItemNumber = PackingPlateCommodity
+                    ResultObjects.Add(BackPackingPlate)
+                    BackPackingPlateCreated = True
                 End If
             End If
         End If
@@ -254,7 +254,7 @@ Partial Public Class TalvedexSideRailAntiSag
         Dim HoleParameter1 As BoltHoleDefinition
         Dim boltPlane As DSCGEOMCOMLib.plane
         Dim EndCleatInstance As StraightBeam
-        Dim cleatLenght As Double
+        Dim cleatDepth As Double
         Dim Face1, Face2 As Boolean
         Dim Strut As StraightBeam
         Dim BeamShort As BeamShortening
@@ -270,13 +270,13 @@ Partial Public Class TalvedexSideRailAntiSag
             cs.RotateCSAroundX(1.5707963267948966)
             cs.Origin = BottomInto
 
-            If TopPackPlateDirected Then
+            If FrontPackingPlateCreated Then
                 ' With a packing plate the bolts are countersunk into the rail.
-                BoltFrontRail = ThisJoint.CreateBoltInfinitMid(TopPackPlate, BoltsGrade, "CSK", 0, RailData.GaugeLine2, 1, 2, strutData.BoltDiameter, cs)
+                BoltFrontRail = ThisJoint.CreateBoltInfinitMid(countersunkBoltRole, BoltsGrade, "CSK", 0, RailData.GaugeLine2, 1, 2, strutData.BoltDiameter, cs)
                 BoltFrontRail.AssemblyLocation = eAssembleLocation.IJK
                 BoltFrontRail.BoltSet = BoltsAssembly
                 BoltFrontRail.SetHoleTolerance(2, True)
-                BoltsArray.Add(TopPakPlateInstance)
+                BoltsArray.Add(FrontPackingPlate)
                 BoltsArray.Add(frontRail)
                 BoltsArray.Add(StrutEndCleatInstance)
                 BoltFrontRail.Connect(BoltsArray, eAssembleLocation.IJK)
@@ -293,7 +293,7 @@ Partial Public Class TalvedexSideRailAntiSag
                 ' Tolerance shrinks as the diameter grows, so d + tolerance stays at 36 for any
                 ' bolt size.
                 HoleParameter.HoleTolerance = 36 - strutData.BoltDiameter
-                BoltFrontRail.ChangeHole(TopPakPlateInstance, HoleParameter)
+                BoltFrontRail.ChangeHole(FrontPackingPlate, HoleParameter)
             Else
                 BoltFrontRail = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, 0, RailData.GaugeLine2, 1, 2, strutData.BoltDiameter, cs)
                 BoltFrontRail.AssemblyLocation = eAssembleLocation.IJK
@@ -403,11 +403,11 @@ Partial Public Class TalvedexSideRailAntiSag
             cs.RotateCSAroundX(1.5707963267948966)
             cs.Origin = TopInto
 
-            If BottomPackPlateDirected Then
+            If BackPackingPlateCreated Then
                 ' Turns the bolt half a turn so its countersunk hole falls in the back rail rather
                 ' than the cleat.
                 cs.RotateCSAroundX(3.1415926535897931)
-                BoltFrontRail = ThisJoint.CreateBoltInfinitMid(TopPackPlate, BoltsGrade, "CSK", 0, RailData.GaugeLine2, 1, 2, strutData.BoltDiameter, cs)
+                BoltFrontRail = ThisJoint.CreateBoltInfinitMid(countersunkBoltRole, BoltsGrade, "CSK", 0, RailData.GaugeLine2, 1, 2, strutData.BoltDiameter, cs)
                 BoltFrontRail.AssemblyLocation = eAssembleLocation.IJK
                 BoltFrontRail.BoltSet = BoltsAssembly
                 BoltFrontRail.SetHoleTolerance(2, True)
@@ -418,7 +418,7 @@ Partial Public Class TalvedexSideRailAntiSag
                 BoltsArray = ThisJoint.CreateObjectsArray
                 BoltsArray.Add(EndCleatInstance)
                 BoltsArray.Add(backRail)
-                BoltsArray.Add(BottomPakPlateInstance)
+                BoltsArray.Add(BackPackingPlate)
                 BoltFrontRail.Connect(BoltsArray, eAssembleLocation.IJK)
                 Dim HoleParameter As BoltHoleDefinition
                 HoleParameter = ThisJoint.CreateBoltHoleParameter
@@ -430,7 +430,7 @@ Partial Public Class TalvedexSideRailAntiSag
                 BoltFrontRail.ChangeHole(backRail, HoleParameter)
                 HoleParameter.HoleType = eHoleType.eHoleRound
                 HoleParameter.HoleTolerance = 36 - strutData.BoltDiameter
-                BoltFrontRail.ChangeHole(BottomPakPlateInstance, HoleParameter)
+                BoltFrontRail.ChangeHole(BackPackingPlate, HoleParameter)
 
             Else
                 BoltFrontRail = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, 0, RailData.GaugeLine2, 1, 2, strutData.BoltDiameter, cs)
@@ -456,11 +456,11 @@ Partial Public Class TalvedexSideRailAntiSag
 
         ' Strut start: BottomInto moved along X by the cleat depth minus the cleat offset, e.g.
         ' depth 60 and offset 50 gives +10. It is then raised to the strut level.
-        cleatLenght = StrutEndCleatInstance.getProfType.getGeometricalData(eProfCommonData.Depth_h)
+        cleatDepth = StrutEndCleatInstance.getProfType.getGeometricalData(eProfCommonData.Depth_h)
         point1.setFrom(BottomInto)
         vect.setFrom(csTmp.XAxis)
         vect.Normalize()
-        vect.Multiply(strutData.Cleat.Offset - cleatLenght)
+        vect.Multiply(strutData.Cleat.Offset - cleatDepth)
         vect.Multiply(-1)
         point1.Add(vect)
         vect.setFrom(csTmp.ZAxis)
@@ -522,14 +522,14 @@ Partial Public Class TalvedexSideRailAntiSag
         vect.setFrom(csTmp.YAxis)
         vect.Normalize()
         If Face1 Then
-            If TopPackPlateDirected Then
-                vect.Multiply(strutData.EndGap + frontThickness + DroppedCleatOffset)
+            If FrontPackingPlateCreated Then
+                vect.Multiply(strutData.EndGap + frontThickness + PackingPlateThickness)
             Else
                 vect.Multiply(strutData.EndGap + frontThickness)
             End If
         Else
-            If TopPackPlateDirected Then
-                vect.Multiply(strutData.Offset + DroppedCleatOffset)
+            If FrontPackingPlateCreated Then
+                vect.Multiply(strutData.Offset + PackingPlateThickness)
             Else
                 vect.Multiply(strutData.Offset)
             End If
@@ -546,14 +546,14 @@ Partial Public Class TalvedexSideRailAntiSag
         vect.Normalize()
 
         If Face2 Then
-            If BottomPackPlateDirected Then
-                vect.Multiply(-strutData.EndGap - backThickness - DroppedCleatOffset)
+            If BackPackingPlateCreated Then
+                vect.Multiply(-strutData.EndGap - backThickness - PackingPlateThickness)
             Else
                 vect.Multiply(-strutData.EndGap - backThickness)
             End If
         Else
-            If BottomPackPlateDirected Then
-                vect.Multiply(-strutData.Offset - DroppedCleatOffset)
+            If BackPackingPlateCreated Then
+                vect.Multiply(-strutData.Offset - PackingPlateThickness)
             Else
                 vect.Multiply(-strutData.Offset)
             End If
