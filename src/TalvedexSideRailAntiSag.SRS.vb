@@ -104,8 +104,8 @@ Partial Public Class TalvedexSideRailAntiSag
         Dim Line1Pt2 As New Point3d
         Dim LineCS As New CS3d
 
-        Dim CreatedStiffener1 As Boolean = False
-        Dim CreatedStiffener2 As Boolean = False
+        Dim CreatedPackingPlate1 As Boolean = False
+        Dim CreatedPackingPlate2 As Boolean = False
 
         Dim CSKBoltsRole As Role = ConstructRole("Bolt#99", CType(406, eClassType))
         EnableBoltAttributes(CSKBoltsRole)
@@ -169,7 +169,7 @@ Partial Public Class TalvedexSideRailAntiSag
 
                     If PackingPlateCommodity <> "" Then PackingPlate.ItemNumber = PackingPlateCommodity
                     ResultObjects.Add(PackingPlate)
-                    CreatedStiffener1 = True
+                    CreatedPackingPlate1 = True
                 End If
 
 
@@ -234,7 +234,7 @@ Partial Public Class TalvedexSideRailAntiSag
 
                     If PackingPlateCommodity <> "" Then PackingPlate2.ItemNumber = PackingPlateCommodity
                     ResultObjects.Add(PackingPlate2)
-                    CreatedStiffener2 = True
+                    CreatedPackingPlate2 = True
                 End If
 
 
@@ -301,7 +301,7 @@ Partial Public Class TalvedexSideRailAntiSag
 
             ' With a packing plate, countersunk bolts are used and the plate joins the
             ' connection.
-            If CreatedStiffener1 = True Then
+            If CreatedPackingPlate1 = True Then
                 StrutEndBolt = ThisJoint.CreateBoltInfinitMid(CSKBoltsRole, BoltsGrade, "CSK", 0, RailData.GaugeLine2, 1, 2, strutData.BoltDiameter, LineCS)
 
                 StrutEndBolt.AssemblyLocation = eAssembleLocation.FromHigher
@@ -517,30 +517,30 @@ Partial Public Class TalvedexSideRailAntiSag
             SRSStart.Add(vect)
             LineCS.Origin = SRSStart
 
-            Dim STRUCtEavesstrutBolt As Bolt
-            If CreatedStiffener2 Then
+            Dim UpperEndBolt As Bolt
+            If CreatedPackingPlate2 Then
 
                 ' Flips the bolt axis relative to the lower countersunk bolt before it is
                 ' created.
                 LineCS.RotateCSAroundX(Math.PI)
 
-                STRUCtEavesstrutBolt = ThisJoint.CreateBoltInfinitMid(CSKBoltsRole, BoltsGrade, "CSK", 0, RailData.GaugeLine2, 1, 2, strutData.BoltDiameter, LineCS)
-                STRUCtEavesstrutBolt.AssemblyLocation = eAssembleLocation.FromHigher
-                STRUCtEavesstrutBolt.BoltSet = BoltsAssembly
-                STRUCtEavesstrutBolt.SetHoleTolerance(2, True)
-                ResultObjects.Add(STRUCtEavesstrutBolt)
+                UpperEndBolt = ThisJoint.CreateBoltInfinitMid(CSKBoltsRole, BoltsGrade, "CSK", 0, RailData.GaugeLine2, 1, 2, strutData.BoltDiameter, LineCS)
+                UpperEndBolt.AssemblyLocation = eAssembleLocation.FromHigher
+                UpperEndBolt.BoltSet = BoltsAssembly
+                UpperEndBolt.SetHoleTolerance(2, True)
+                ResultObjects.Add(UpperEndBolt)
 
                 ' Stored one rail up so that the next strut in this row finds it at its lower
                 ' end and only connects its own cleat.
-                m_StrutFixingBolts(m_RowCount, m_RailCount + 1) = STRUCtEavesstrutBolt
+                m_StrutFixingBolts(m_RowCount, m_RailCount + 1) = UpperEndBolt
 
                 BoltConnectedObjects = ThisJoint.CreateObjectsArray()
                 BoltConnectedObjects.Add(SRSEndCleat)
                 BoltConnectedObjects.Add(UpperSideRail)
-                ' The upper plate is connected only when CreatedStiffener2 is set, the only
+                ' The upper plate is connected only when CreatedPackingPlate2 is set, the only
                 ' case where PackingPlate2 was assigned.
                 BoltConnectedObjects.Add(PackingPlate2)
-                STRUCtEavesstrutBolt.Connect(BoltConnectedObjects, eAssembleLocation.FromHigher)
+                UpperEndBolt.Connect(BoltConnectedObjects, eAssembleLocation.FromHigher)
 
                 Dim boleHoleDef As BoltHoleDefinition = ThisJoint.CreateBoltHoleParameter()
 
@@ -549,26 +549,26 @@ Partial Public Class TalvedexSideRailAntiSag
                 boleHoleDef.HoleHeadDiameter = strutData.BoltDiameter * 2
                 boleHoleDef.HoleSunkDepth = ((strutData.BoltDiameter * 2) - strutData.BoltDiameter - 2) / 2
                 boleHoleDef.HoleAlpha_e = 90
-                STRUCtEavesstrutBolt.ChangeHole(UpperSideRail, boleHoleDef)
+                UpperEndBolt.ChangeHole(UpperSideRail, boleHoleDef)
 
                 boleHoleDef.HoleType = eHoleType.Normal
                 boleHoleDef.HoleTolerance = 36 - strutData.BoltDiameter
-                STRUCtEavesstrutBolt.ChangeHole(PackingPlate2, boleHoleDef)
+                UpperEndBolt.ChangeHole(PackingPlate2, boleHoleDef)
 
 
             Else
-                STRUCtEavesstrutBolt = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, 0, RailData.GaugeLine2, 1, 2, strutData.BoltDiameter, LineCS)
-                STRUCtEavesstrutBolt.AssemblyLocation = eAssembleLocation.FromHigher
-                STRUCtEavesstrutBolt.BoltSet = BoltsAssembly
-                STRUCtEavesstrutBolt.SetHoleTolerance(2, True)
-                ResultObjects.Add(STRUCtEavesstrutBolt)
+                UpperEndBolt = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, 0, RailData.GaugeLine2, 1, 2, strutData.BoltDiameter, LineCS)
+                UpperEndBolt.AssemblyLocation = eAssembleLocation.FromHigher
+                UpperEndBolt.BoltSet = BoltsAssembly
+                UpperEndBolt.SetHoleTolerance(2, True)
+                ResultObjects.Add(UpperEndBolt)
 
-                m_StrutFixingBolts(m_RowCount, m_RailCount + 1) = STRUCtEavesstrutBolt
+                m_StrutFixingBolts(m_RowCount, m_RailCount + 1) = UpperEndBolt
 
                 BoltConnectedObjects = ThisJoint.CreateObjectsArray()
                 BoltConnectedObjects.Add(SRSEndCleat)
                 BoltConnectedObjects.Add(UpperSideRail)
-                STRUCtEavesstrutBolt.Connect(BoltConnectedObjects, eAssembleLocation.FromHigher)
+                UpperEndBolt.Connect(BoltConnectedObjects, eAssembleLocation.FromHigher)
 
             End If
         End If
@@ -576,7 +576,7 @@ Partial Public Class TalvedexSideRailAntiSag
         '//////////////////////////////////////////////////////////////////////////////////////Strut Line 
         'We want to place strut line on centreline of strut using cleat offsets to determine the eccentricities 
 
-        Dim sleeperThickness As Double = StrutEndCleat.getProfType().getGeometricalData(eProfCommonData.t1)
+        Dim cleatThickness As Double = StrutEndCleat.getProfType().getGeometricalData(eProfCommonData.t1)
         Line1Pt1.setFrom(theRefPoint)
 
         vect.setFrom(SystemCS.XAxis)
@@ -584,7 +584,7 @@ Partial Public Class TalvedexSideRailAntiSag
 
         ' The strut is moved off the cleat by Cleat.Offset less the cleat thickness t1.
         ' Example: 20 - 3 = 17.
-        vect.Multiply(strutData.Cleat.Offset - sleeperThickness)
+        vect.Multiply(strutData.Cleat.Offset - cleatThickness)
         Line1Pt1.Add(vect)
 
         vect.setFrom(SystemCS.ZAxis)
@@ -606,7 +606,7 @@ Partial Public Class TalvedexSideRailAntiSag
 
             ' Turned eaves strut: the rise is Height - GaugeLine1 - Offset -
             ' (EavesBeamGaugeLine3 + Cleat.Offset - t1). Mirrored struts get 2 more.
-            heightCSO -= EavesBraceData.EavesBeamGaugeLine3 + strutData.Cleat.Offset - sleeperThickness
+            heightCSO -= EavesBraceData.EavesBeamGaugeLine3 + strutData.Cleat.Offset - cleatThickness
 
             vect.setFrom(SystemCS.ZAxis)
             vect.Normalize()
@@ -633,7 +633,7 @@ Partial Public Class TalvedexSideRailAntiSag
 
         vect.setFrom(SystemCS.YAxis)
         vect.Normalize()
-        If CreatedStiffener1 Then
+        If CreatedPackingPlate1 Then
             ' This undoes the 6 mm added to theRefPoint when a plate exists. The strut start
             ' then sits the rail thickness back from the original intersection either way.
             ' Example: +6 - 1.6 - 6 = -1.6.
@@ -653,7 +653,7 @@ Partial Public Class TalvedexSideRailAntiSag
         Line1Pt2.orthoProject(tempPlane)
 
 
-        If CreatedStiffener2 Then
+        If CreatedPackingPlate2 Then
             vect.setFrom(SystemCS.YAxis)
             vect.Normalize()
             vect.Multiply(FlangeLengthOnRail)
@@ -703,23 +703,23 @@ Partial Public Class TalvedexSideRailAntiSag
 
         vect.setFrom(SystemCS.YAxis)
         vect.Normalize()
-        Dim cleatSleeperThickness As Double = strutData.EndGap
+        Dim strutEndGap As Double = strutData.EndGap
         ' The start gap is EndGap, except for eaves hangers: 30 when mirrored, otherwise
         ' Cleat.CSRotation.
         If IsEavesHanger AndAlso isMirrored <> False Then
-            cleatSleeperThickness = 30
+            strutEndGap = 30
         ElseIf IsEavesHanger Then
-            cleatSleeperThickness = strutData.Cleat.CSRotation
+            strutEndGap = strutData.Cleat.CSRotation
         End If
 
 
 
         'All end gaps are same plus gauge line 2
-        If CreatedStiffener1 Then
+        If CreatedPackingPlate1 Then
             ' Example: EndGap 10, rail 1.6 and a plate give a 17.6 cut-back from the start.
-            vect.Multiply(cleatSleeperThickness + LowerSideRailThickness + FlangeLengthOnRail)
+            vect.Multiply(strutEndGap + LowerSideRailThickness + FlangeLengthOnRail)
         Else
-            vect.Multiply(cleatSleeperThickness + LowerSideRailThickness)
+            vect.Multiply(strutEndGap + LowerSideRailThickness)
         End If
         SRSStart.Add(vect)
 
@@ -729,7 +729,7 @@ Partial Public Class TalvedexSideRailAntiSag
 
         If IsEavesHanger Then
             ' Eaves hangers take twice EndGap at the upper end.
-            cleatSleeperThickness = strutData.EndGap * 2
+            strutEndGap = strutData.EndGap * 2
         End If
 
         SRSStart.setFrom(Line1Pt2)
@@ -737,10 +737,10 @@ Partial Public Class TalvedexSideRailAntiSag
         ' length before the end gap is applied.
         vect.Normalize()
 
-        If CreatedStiffener2 Then
-            vect.Multiply(-cleatSleeperThickness - FlangeLengthOnRail)
+        If CreatedPackingPlate2 Then
+            vect.Multiply(-strutEndGap - FlangeLengthOnRail)
         Else
-            vect.Multiply(-cleatSleeperThickness)
+            vect.Multiply(-strutEndGap)
         End If
         SRSStart.Add(vect)
 
