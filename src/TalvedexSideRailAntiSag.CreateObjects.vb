@@ -16,7 +16,7 @@ Partial Public Class TalvedexSideRailAntiSag
         Dim StrutName As String, AltStrutName As String
         TalvedexCreateAllRoles()
         Dim DistFromReferenceFaceToSettingOut As Double
-        Dim NumberOfDiagonalBrace As Integer
+        Dim NumberOfRows As Integer
         Dim DistEachDiagonalBraceToAnother As Integer
         Dim LoopCounter As Integer
         Dim DiagonalBraceRailLevelsNew As String
@@ -90,7 +90,7 @@ Partial Public Class TalvedexSideRailAntiSag
                 End If
                 Dim FirstGroupRailLevel As Integer = 0
                 Dim LastGroupRailLevel As Integer = NumberOfRails - 1
-                Dim TotalBraces As Integer
+                Dim ShiftedLevel As Integer
                 If Not DiagonalBraceRailLevelArray Is Nothing AndAlso DiagonalBraceRailLevelArray.Length > 0 Then
                     FirstGroupRailLevel = CType(DiagonalBraceRailLevelArray(0), Integer)
                     LastGroupRailLevel = CType(DiagonalBraceRailLevelArray(DiagonalBraceRailLevelArray.GetUpperBound(0)), Integer)
@@ -120,8 +120,8 @@ Partial Public Class TalvedexSideRailAntiSag
                 DiagonalBraceRailLevelsNew = ""
                 If Not DiagonalBraceRailLevelArray Is Nothing Then
                     For LoopCounter = DiagonalBraceRailLevelArray.GetLowerBound(0) To DiagonalBraceRailLevelArray.GetUpperBound(0)
-                        TotalBraces = CInt(DiagonalBraceRailLevelArray(LoopCounter) - DistBtwTopAndBottom)
-                        DiagonalBraceRailLevelsNew &= (TotalBraces).ToString & ","
+                        ShiftedLevel = CInt(DiagonalBraceRailLevelArray(LoopCounter) - DistBtwTopAndBottom)
+                        DiagonalBraceRailLevelsNew &= (ShiftedLevel).ToString & ","
                     Next
                 End If
                 DiagonalBraceRailLevels &= DiagonalBraceRailLevelsNew
@@ -160,25 +160,25 @@ Partial Public Class TalvedexSideRailAntiSag
             End If
         End If
 
-        Dim gss(3) As Double
-        gss(0) = SettingOut1
-        gss(1) = SettingOut2
-        gss(2) = SettingOut3
-        gss(3) = SettingOut4
+        Dim SettingOuts(3) As Double
+        SettingOuts(0) = SettingOut1
+        SettingOuts(1) = SettingOut2
+        SettingOuts(2) = SettingOut3
+        SettingOuts(3) = SettingOut4
 
         ' Struts go between setting-outs, so the row count is the number of positive values minus
         ' one. For example, a 9000 span gives 3000, 3000, 3000, which means two rows, at 3000 and
         ' 6000.
-        NumberOfDiagonalBrace = -1
-        Dim GsIndex As Integer = 0
+        NumberOfRows = -1
+        Dim SettingOutIndex As Integer = 0
         For LoopCounter = 0 To 3
-            If gss(LoopCounter) > 0 Then
-                Me.m_SettingOut(GsIndex) = gss(LoopCounter)
-                GsIndex += 1
-                NumberOfDiagonalBrace += 1
+            If SettingOuts(LoopCounter) > 0 Then
+                Me.m_SettingOut(SettingOutIndex) = SettingOuts(LoopCounter)
+                SettingOutIndex += 1
+                NumberOfRows += 1
             End If
         Next
-        Me.m_NumberOfRows = NumberOfDiagonalBrace
+        Me.m_NumberOfRows = NumberOfRows
 
 
         If Left(RailData.StandardKEY, 10) = "Talvedex_C" Then
@@ -294,19 +294,19 @@ Partial Public Class TalvedexSideRailAntiSag
         Dim DistFromReferenceFaceToSettingOutAcc As Double = 0.0
         m_RailCount = 0
         m_RowCount = 0
-        ' Column NumberOfDiagonalBrace holds the flag saying whether the rail gap is a brace
+        ' Column NumberOfRows holds the flag saying whether the rail gap is a brace
         ' level. The lower columns record, for each strut row, whether a brace was created.
-        ReDim m_IsDiagonalBrace(NumberOfRails - 1, NumberOfDiagonalBrace + 1)
-        Dim eavesDiagonalBracesLevel As String()
+        ReDim m_IsDiagonalBrace(NumberOfRails - 1, NumberOfRows + 1)
+        Dim BraceLevels As String()
         DiagonalBraceRailLevels = Me.DiagonalBraceRailLevels
-        eavesDiagonalBracesLevel = DiagonalBraceRailLevels.Split(",")
+        BraceLevels = DiagonalBraceRailLevels.Split(",")
         For m_RailCount = 0 To NumberOfRails - 2
-            m_IsDiagonalBrace(m_RailCount, NumberOfDiagonalBrace) = False
+            m_IsDiagonalBrace(m_RailCount, NumberOfRows) = False
             ' Levels are 1-based. Level n is the gap between rail n-1 and rail n, counted from 0.
-            For Each RailLevel As String In eavesDiagonalBracesLevel
+            For Each RailLevel As String In BraceLevels
                 If IsNumeric(RailLevel) Then
                     If CInt(RailLevel) = m_RailCount + 1 Then
-                        m_IsDiagonalBrace(m_RailCount, NumberOfDiagonalBrace) = True
+                        m_IsDiagonalBrace(m_RailCount, NumberOfRows) = True
                         Exit For
                     End If
                 End If
@@ -317,9 +317,9 @@ Partial Public Class TalvedexSideRailAntiSag
         IsDiagonalBrace = False
         For m_RailCount = 0 To NumberOfRails - 2
             IsDiagonalBrace = False
-            For m_RowCount = 0 To NumberOfDiagonalBrace - 1
+            For m_RowCount = 0 To NumberOfRows - 1
                 DistFromReferenceFaceToSettingOutAcc += m_SettingOut(m_RowCount)
-                If m_IsDiagonalBrace(m_RailCount, NumberOfDiagonalBrace) Then
+                If m_IsDiagonalBrace(m_RailCount, NumberOfRows) Then
                     m_IsDiagonalBrace(m_RailCount, m_RowCount) = False
                     ' The next entry is passed as the following segment. There is always one more
                     ' positive setting-out than there are strut rows, so index m_RowCount + 1
@@ -332,7 +332,7 @@ Partial Public Class TalvedexSideRailAntiSag
             Next
             ' A gap flagged as a brace level where no row produced a brace gives a warning. The
             ' message includes the level and the angle limits.
-            If m_IsDiagonalBrace(m_RailCount, NumberOfDiagonalBrace) And IsDiagonalBrace = False Then
+            If m_IsDiagonalBrace(m_RailCount, NumberOfRows) And IsDiagonalBrace = False Then
                 MsgBox(String.Format(DatabaseUtilities.GetGUIString(83593) & " " & DatabaseUtilities.GetGUIString(83599) & " " & DatabaseUtilities.GetGUIString(83596), m_RailCount + 1, MinAngleOfDiagonalBrace, MaxAngleOfDiagonalBrace), MsgBoxStyle.Information, ApplicationTitle)
             End If
             ' The setting-out sum is cumulative along the rail and restarts for each rail gap.
@@ -340,10 +340,10 @@ Partial Public Class TalvedexSideRailAntiSag
         Next
 
         Dim strStrut As String
-        Dim StrutDia As ColdRolledStrut
+        Dim StrutData As ColdRolledStrut
         For m_RailCount = 0 To NumberOfRails - 2
             DistFromReferenceFaceToSettingOutAcc = 0.0
-            For m_RowCount = 0 To NumberOfDiagonalBrace - 1
+            For m_RowCount = 0 To NumberOfRows - 1
 
 
                 DistFromReferenceFaceToSettingOutAcc += m_SettingOut(m_RowCount)
@@ -352,21 +352,21 @@ Partial Public Class TalvedexSideRailAntiSag
                 ' strut.
                 If m_RowCount = 1 Then
                     strStrut = BtmStrutTypename
-                    StrutDia = m_AltStrutData
+                    StrutData = m_AltStrutData
                 Else
                     strStrut = TopStrutTypename
-                    StrutDia = m_StrutData
+                    StrutData = m_StrutData
                 End If
 
                 Select Case strStrut
                     Case "SRS"
-                        CreateTalvedexSRS(DistFromReferenceFaceToSettingOutAcc, StrutDia)
+                        CreateTalvedexSRS(DistFromReferenceFaceToSettingOutAcc, StrutData)
                     Case "RCR"
-                        CreateTalvedexRCR(DistFromReferenceFaceToSettingOutAcc, StrutDia)
+                        CreateTalvedexRCR(DistFromReferenceFaceToSettingOutAcc, StrutData)
                     Case "PJR"
-                        CreateTalvedexPJR(DistFromReferenceFaceToSettingOutAcc, StrutDia)
+                        CreateTalvedexPJR(DistFromReferenceFaceToSettingOutAcc, StrutData)
                     Case "HCS"
-                        CreateTalvedexHCS(DistFromReferenceFaceToSettingOutAcc, StrutDia)
+                        CreateTalvedexHCS(DistFromReferenceFaceToSettingOutAcc, StrutData)
                 End Select
 
             Next
@@ -375,29 +375,29 @@ Partial Public Class TalvedexSideRailAntiSag
         m_RailCount = NumberOfRails - 1
         If IsEavesBeam AndAlso EavesHangerStrut Then
             DistFromReferenceFaceToSettingOutAcc = 0
-            For m_RowCount = 0 To NumberOfDiagonalBrace - 1
+            For m_RowCount = 0 To NumberOfRows - 1
 
                 DistFromReferenceFaceToSettingOutAcc += m_SettingOut(m_RowCount)
 
                 If m_RowCount = 1 Then
                     strStrut = BtmStrutTypename
-                    StrutDia = m_AltStrutData
+                    StrutData = m_AltStrutData
                 Else
                     strStrut = TopStrutTypename
-                    StrutDia = m_StrutData
+                    StrutData = m_StrutData
                 End If
 
                 Select Case strStrut
                     Case "SRS"
-                        CreateTalvedexSRS(DistFromReferenceFaceToSettingOutAcc, StrutDia, True)
+                        CreateTalvedexSRS(DistFromReferenceFaceToSettingOutAcc, StrutData, True)
                     Case "RCR"
                         ' At the eaves, RCR is drawn through the SRS routine with an extra flag
                         ' set.
-                        CreateTalvedexSRS(DistFromReferenceFaceToSettingOutAcc, StrutDia, True, True)
+                        CreateTalvedexSRS(DistFromReferenceFaceToSettingOutAcc, StrutData, True, True)
                     Case "PJR"
-                        CreateTalvedexPJR(DistFromReferenceFaceToSettingOutAcc, StrutDia, True)
+                        CreateTalvedexPJR(DistFromReferenceFaceToSettingOutAcc, StrutData, True)
                     Case "HCS"
-                        CreateTalvedexHCS(DistFromReferenceFaceToSettingOutAcc, StrutDia, True)
+                        CreateTalvedexHCS(DistFromReferenceFaceToSettingOutAcc, StrutData, True)
                 End Select
 
             Next
@@ -407,7 +407,7 @@ Partial Public Class TalvedexSideRailAntiSag
         ' survive, written with a trailing comma.
         DiagonalBraceRailLevels = ""
         For m_RailCount = 0 To NumberOfRails - 2
-            If m_IsDiagonalBrace(m_RailCount, NumberOfDiagonalBrace) Then
+            If m_IsDiagonalBrace(m_RailCount, NumberOfRows) Then
                 DiagonalBraceRailLevels &= (m_RailCount + 1).ToString & ","
             End If
         Next
