@@ -221,16 +221,16 @@ Partial Public Class TalvedexSideRailAntiSag
         PlateCS.RotateCSAroundZ(pi / 2)
         m_StrutEndCleatRole = ConstructRole(StrutEndCleatRoleName & "#5" & m_RailCount & m_RowCount, eClassType.eStraightBeam, False)
         EnableBeamAttributes(m_StrutEndCleatRole)
-        Dim clewClip As StraightBeam = ThisJoint.CreateStraightBeam(strutData.Cleat.ClassName, strutData.Cleat.SectionName, m_StrutEndCleatRole, PlatePosition1, PlatePosition2, PlateCS)
-        clewClip.refAxis = Abs_Y
-        clewClip.Material = StrutEndCleatMaterial
-        clewClip.Coating = StrutEndCleatCoating
-        clewClip.Denotation = StrutEndCleatName
-        clewClip.Note = StrutEndCleatOthers
+        Dim endCleat As StraightBeam = ThisJoint.CreateStraightBeam(strutData.Cleat.ClassName, strutData.Cleat.SectionName, m_StrutEndCleatRole, PlatePosition1, PlatePosition2, PlateCS)
+        endCleat.refAxis = Abs_Y
+        endCleat.Material = StrutEndCleatMaterial
+        endCleat.Coating = StrutEndCleatCoating
+        endCleat.Denotation = StrutEndCleatName
+        endCleat.Note = StrutEndCleatOthers
         If StrutEndCleatCommodity <> "" Then
-            clewClip.ItemNumber = StrutEndCleatCommodity
+            endCleat.ItemNumber = StrutEndCleatCommodity
         End If
-        ResultObjects.Add(clewClip)
+        ResultObjects.Add(endCleat)
 
         '### CREATES THE MAIN BOLTS '### 
         Dim mainBolt As Bolt
@@ -255,7 +255,7 @@ Partial Public Class TalvedexSideRailAntiSag
                 mainBolt.SetHoleTolerance(2, True)
                 boltAssembly.Add(pPackingPlate)
                 boltAssembly.Add(pRailLeft)
-                boltAssembly.Add(clewClip)
+                boltAssembly.Add(endCleat)
                 mainBolt.Connect(boltAssembly, AssembleOnFirst)
                 Dim holeDef As BoltHoleDefinition = ThisJoint.CreateBoltHoleParameter
                 holeDef.HoleType = eHoleType.eHTranslated
@@ -277,14 +277,14 @@ Partial Public Class TalvedexSideRailAntiSag
                 mainBolt.BoltSet = BoltsAssembly
                 mainBolt.SetHoleTolerance(2, True)
                 boltAssembly.Add(pRailLeft)
-                boltAssembly.Add(clewClip)
+                boltAssembly.Add(endCleat)
                 mainBolt.Connect(boltAssembly, AssembleOnFirst)
             End If
             ResultObjects.Add(mainBolt)
             m_StrutFixingBolts(m_RowCount, m_RailCount) = mainBolt
         Else
             mainBolt = m_StrutFixingBolts(m_RowCount, m_RailCount)
-            boltAssembly.Add(clewClip)
+            boltAssembly.Add(endCleat)
             mainBolt.Connect(boltAssembly, AssembleOnFirst)
         End If
         ' The second cleat gets its own role, again told apart from the first by the repeated
@@ -301,16 +301,16 @@ Partial Public Class TalvedexSideRailAntiSag
         PlateCS.setFrom(pCurrentCs3d)
         PlateCS.RotateCSAroundZ(pi)
         PlateCS.RotateCSAroundX(-(pi / 2))
-        Dim clewClip2 As StraightBeam = ThisJoint.CreateStraightBeam(strutData.Cleat.ClassName, strutData.Cleat.SectionName, m_StrutEndCleatRole, PlatePosition2, PlatePosition1, PlateCS)
-        clewClip2.refAxis = Abs_Y
-        clewClip2.Material = StrutEndCleatMaterial
-        clewClip2.Coating = StrutEndCleatCoating
-        clewClip2.Denotation = StrutEndCleatName
-        clewClip2.Note = StrutEndCleatOthers
+        Dim otherEndCleat As StraightBeam = ThisJoint.CreateStraightBeam(strutData.Cleat.ClassName, strutData.Cleat.SectionName, m_StrutEndCleatRole, PlatePosition2, PlatePosition1, PlateCS)
+        otherEndCleat.refAxis = Abs_Y
+        otherEndCleat.Material = StrutEndCleatMaterial
+        otherEndCleat.Coating = StrutEndCleatCoating
+        otherEndCleat.Denotation = StrutEndCleatName
+        otherEndCleat.Note = StrutEndCleatOthers
         If StrutEndCleatCommodity <> "" Then
-            clewClip2.ItemNumber = StrutEndCleatCommodity
+            otherEndCleat.ItemNumber = StrutEndCleatCommodity
         End If
-        ResultObjects.Add(clewClip2)
+        ResultObjects.Add(otherEndCleat)
 
         '### CREATES THE SECOND MAIN BOLTS '### 
         PlateCS.setFrom(pCurrentCs3d)
@@ -332,7 +332,7 @@ Partial Public Class TalvedexSideRailAntiSag
             ' its left finds the bolt group and reuses it instead of making a second one.
             m_StrutFixingBolts(m_RowCount, m_RailCount + 1) = mainBolt2
             boltAssembly = ThisJoint.CreateObjectsArray
-            boltAssembly.Add(clewClip2)
+            boltAssembly.Add(otherEndCleat)
             boltAssembly.Add(pRailRight)
             boltAssembly.Add(pPackingPlate2)
             mainBolt2.Connect(boltAssembly, AssembleOnFirst)
@@ -354,12 +354,12 @@ Partial Public Class TalvedexSideRailAntiSag
             ResultObjects.Add(mainBolt2)
             m_StrutFixingBolts(m_RowCount, m_RailCount + 1) = mainBolt2
             boltAssembly = ThisJoint.CreateObjectsArray
-            boltAssembly.Add(clewClip2)
+            boltAssembly.Add(otherEndCleat)
             boltAssembly.Add(pRailRight)
             mainBolt2.Connect(boltAssembly, AssembleOnFirst)
         End If
 
-        Dim clewClipThickness As Double = clewClip.getProfType.getGeometricalData(LSecondDim)
+        Dim endCleatThickness As Double = endCleat.getProfType.getGeometricalData(LSecondDim)
 
         '#### GET THE QUOTE BETWEEN THE TWO PURLIN -STRUT ENDS
         PlatePosition1.setFrom(RailPositionLeft)
@@ -367,10 +367,10 @@ Partial Public Class TalvedexSideRailAntiSag
         pVector3d.Normalize()
         ' The strut sits one cleat thickness nearer than the cleat line. With Offset 50 and
         ' thickness 6, the cleat is at -50 and the strut at -44 along X.
-        pVector3d.Multiply(strutData.Cleat.Offset - clewClipThickness)
+        pVector3d.Multiply(strutData.Cleat.Offset - endCleatThickness)
         pVector3d.Multiply(-1)
         PlatePosition1.Add(pVector3d)
-        '##### INCLUDE THE GAP BETWEEN THE CLEW CLIP AND THE RAIL AXIS IF ENABLED
+        '##### INCLUDE THE GAP BETWEEN THE END CLEAT AND THE RAIL AXIS IF ENABLED
         If railWebContactLeftSide = True Then
             pVector3d.setFrom(pCurrentCs3d.YAxis)
             pVector3d.Normalize()
@@ -478,15 +478,15 @@ Partial Public Class TalvedexSideRailAntiSag
         findShortening = [strut].addBeamShortening(eEndBeam, railPlane)
         ResultObjects.Add(findShortening)
 
-        '### CREATES THE UPPER AND LOWER WELD ON THE CLEW CLIP'### 
+        '### CREATES THE UPPER AND LOWER WELD ON THE END CLEAT'### 
         Dim weldPosition As Point3d = New Point3d
         ' The weld sits at the end-cut point, and a single weld object joins both cleats and the
         ' strut.
         weldPosition.setFrom(pOrigin)
         Dim WeldingElements As AstObjectsArr = ThisJoint.CreateObjectsArray
-        WeldingElements.Add(clewClip)
+        WeldingElements.Add(endCleat)
         WeldingElements.Add([strut])
-        WeldingElements.Add(clewClip2)
+        WeldingElements.Add(otherEndCleat)
         PlateCS.setFrom(pCurrentCs3d)
         PlateCS.Origin = weldPosition
         Dim VerticalWeld As Weld = ThisJoint.CreateWeld(m_WeldsRole, UpperWeldType, UpperWeldSize, weldPosition, PlateCS)
