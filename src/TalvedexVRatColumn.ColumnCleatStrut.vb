@@ -20,20 +20,19 @@ Partial Public Class TalvedexVRatColumn
     ''' </summary>
     Private Sub CreateColumnCleatStrut(settingOut As Double, strutData As ColdRolledStrut, Optional IsEavesStrut As Boolean = False)
 
-        Dim handing As TalvedexVRatColumn = Me
         Dim requiredStruts As AstObjectsArr = ThisJoint.CreateObjectsArray()
         Dim eavesBeam As AstSTEELAUTOMATIONLib.StraightBeam
         Dim railCount As Integer
 
         ' Select the requied rail array and the start position based on the type of the Eaves Beam
-        If (handing.VRatColumnChangeHanding) Then
+        If (VRatColumnChangeHanding) Then
             eavesBeam = Me.m_RightEavesBeam
             requiredStruts = Me.m_RightSideRails
-            railCount = handing.NumberOfRightRails
+            railCount = NumberOfRightRails
         Else
             eavesBeam = Me.m_LeftEavesBeam
             requiredStruts = Me.m_LeftSideRails
-            railCount = handing.NumberOfLeftRails
+            railCount = NumberOfLeftRails
         End If
         Dim requiredReferencePoint As AstSTEELAUTOMATIONLib.StraightBeam
         Dim gapReferencePoint As AstSTEELAUTOMATIONLib.StraightBeam
@@ -41,7 +40,7 @@ Partial Public Class TalvedexVRatColumn
         'determine the gap
         Dim gapSize As Double
 
-        If handing.VRatColumnFixingFace = "Narrow" Then
+        If VRatColumnFixingFace = "Narrow" Then
             gapSize = 70
         Else
             gapSize = 70
@@ -136,7 +135,7 @@ Partial Public Class TalvedexVRatColumn
         ' Start and end swap with handing, so the end on requiredReferencePoint is eBEFrom
         ' normally and eBETo when handed. The flange shifts and shortenings below rely on this
         ' pairing.
-        If handing.VRatColumnChangeHanding Then
+        If VRatColumnChangeHanding Then
             strutBeam = ThisJoint.CreateStraightBeam(strutData.ClassName, strutData.SectionName, strutRole, rpo, rpPoint, insdata)
         Else
             strutBeam = ThisJoint.CreateStraightBeam(strutData.ClassName, strutData.SectionName, strutRole, rpPoint, rpo, insdata)
@@ -219,7 +218,7 @@ Partial Public Class TalvedexVRatColumn
         DR.Add(dummyvec)
 
         'Check to see if any of the flanges needs to be cut back - only on one side
-        If handing.VRatColumnChangeHanding Then
+        If VRatColumnChangeHanding Then
             ' Example of the flange limit: 170 - (30 + 40) - 5 = 95. When the check fails, that
             ' strut end moves by the rail thickness along Y. The two rails use opposite signs.
             If Not CheckRailFlange(rp, requiredReferencePoint, gapPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
@@ -287,7 +286,7 @@ Partial Public Class TalvedexVRatColumn
         dummyvec.setFrom(m_SystemCS.XAxis)
         dummyvec.Normalize()
         ' The 2 mm offset along X changes sign with handing.
-        If handing.VRatColumnChangeHanding Then
+        If VRatColumnChangeHanding Then
             dummyvec.Multiply(2)
         Else
             dummyvec.Multiply(-2)
@@ -315,7 +314,7 @@ Partial Public Class TalvedexVRatColumn
 
         Dim chanForCleat As AstSTEELAUTOMATIONLib.StraightBeam
 
-        If handing.VRatColumnChangeHanding Then
+        If VRatColumnChangeHanding Then
             ' Start and end swap with handing, in the same way as the strut.
             chanForCleat = ThisJoint.CreateStraightBeam(strutData.RidgeCleatClassName, strutData.RidgeCleatSectionName, Me.m_RightStrutEndCleatRole, rpo, rpPoint, insdata)
         Else
@@ -339,7 +338,7 @@ Partial Public Class TalvedexVRatColumn
         ' The bolt centre moves 38 along X, opposite in sign to the 2 mm cleat offset.
         dummyvec.setFrom(m_SystemCS.XAxis)
         dummyvec.Normalize()
-        If handing.VRatColumnChangeHanding Then
+        If VRatColumnChangeHanding Then
             dummyvec.Multiply(-38)
 
         Else
@@ -400,7 +399,7 @@ Partial Public Class TalvedexVRatColumn
         'object located 2mm in the X direction from the column
         dummyvec.setFrom(m_SystemCS.XAxis)
         dummyvec.Normalize()
-        If handing.VRatColumnChangeHanding Then
+        If VRatColumnChangeHanding Then
             dummyvec.Multiply(2)
         Else
             dummyvec.Multiply(-2)
@@ -428,7 +427,7 @@ Partial Public Class TalvedexVRatColumn
         ASBaseLibrary.RoofAntiSagBase1.EnableBeamAttributes(Me.m_RightStrutEndCleatRole)
 
         Dim secondChanForCleat As AstSTEELAUTOMATIONLib.StraightBeam
-        If handing.VRatColumnChangeHanding Then
+        If VRatColumnChangeHanding Then
             secondChanForCleat = ThisJoint.CreateStraightBeam(strutData.RidgeCleatClassName, strutData.RidgeCleatSectionName, Me.m_RightStrutEndCleatRole, rpPoint, rpo, insdata)
         Else
             secondChanForCleat = (ThisJoint.CreateStraightBeam(strutData.RidgeCleatClassName, strutData.RidgeCleatSectionName, Me.m_LeftStrutEndCleatRole, rpo, rpPoint, insdata))
@@ -450,7 +449,7 @@ Partial Public Class TalvedexVRatColumn
         dummypoint = GeometryHelpers.RelativePoint(rpPoint, rpo, 0.5)
         dummyvec.setFrom(m_SystemCS.XAxis)
         dummyvec.Normalize()
-        If handing.VRatColumnChangeHanding Then
+        If VRatColumnChangeHanding Then
             dummyvec.Multiply(-38)
         Else
             dummyvec.Multiply(38)
