@@ -20,22 +20,22 @@ Partial Public Class TalvedexVRatColumn
     ''' </summary>
     Private Sub CreateColumnCleatStrut(settingOut As Double, strutData As ColdRolledStrut, Optional IsEavesStrut As Boolean = False)
 
-        Dim requiredStruts As AstObjectsArr = ThisJoint.CreateObjectsArray()
+        Dim rails As AstObjectsArr
         Dim eavesBeam As AstSTEELAUTOMATIONLib.StraightBeam
         Dim railCount As Integer
 
         ' Select the requied rail array and the start position based on the type of the Eaves Beam
         If (VRatColumnChangeHanding) Then
             eavesBeam = Me.m_RightEavesBeam
-            requiredStruts = Me.m_RightSideRails
+            rails = Me.m_RightSideRails
             railCount = NumberOfRightRails
         Else
             eavesBeam = Me.m_LeftEavesBeam
-            requiredStruts = Me.m_LeftSideRails
+            rails = Me.m_LeftSideRails
             railCount = NumberOfLeftRails
         End If
-        Dim requiredReferencePoint As AstSTEELAUTOMATIONLib.StraightBeam
-        Dim gapReferencePoint As AstSTEELAUTOMATIONLib.StraightBeam
+        Dim firstMember As AstSTEELAUTOMATIONLib.StraightBeam
+        Dim secondMember As AstSTEELAUTOMATIONLib.StraightBeam
 
         'determine the gap
         Dim gapSize As Double
@@ -65,54 +65,54 @@ Partial Public Class TalvedexVRatColumn
         If IsEavesStrut Then
             ' The eaves strut runs from the last rail (index railCount - 1) to the eaves beam, so
             ' the rail array must not be empty.
-            requiredReferencePoint = DirectCast(requiredStruts.Item(railCount - 1), AstSTEELAUTOMATIONLib.StraightBeam)
-            gapReferencePoint = eavesBeam
+            firstMember = DirectCast(rails.Item(railCount - 1), AstSTEELAUTOMATIONLib.StraightBeam)
+            secondMember = eavesBeam
         Else
             ' An ordinary strut spans rail m_RailCount and rail m_RailCount + 1, so both indices
             ' must exist in the chosen array.
-            requiredReferencePoint = DirectCast(requiredStruts.Item(m_RailCount), AstSTEELAUTOMATIONLib.StraightBeam)
-            gapReferencePoint = DirectCast(requiredStruts.Item(m_RailCount + 1), AstSTEELAUTOMATIONLib.StraightBeam)
+            firstMember = DirectCast(rails.Item(m_RailCount), AstSTEELAUTOMATIONLib.StraightBeam)
+            secondMember = DirectCast(rails.Item(m_RailCount + 1), AstSTEELAUTOMATIONLib.StraightBeam)
         End If
 
         'find the strut ends on the two rails
-        Dim requiredPoint As New Point3d
-        Dim gapPoint As New Point3d
+        Dim firstPoint As New Point3d
+        Dim secondPoint As New Point3d
         ' Example for Z: GaugeLine1 40, GaugeLine2 60 and Height 170 give 40 + 60 - 85 = 15.
-        requiredPoint.Create(0, 999999, Me.m_RailData.GaugeLine1 + Me.m_RailData.GaugeLine2 - Me.m_RailData.Height / 2)
-        requiredPoint.TransformBy(rp.Matrix3d)
-        Dim railAxis As New Axis(rp.YAxis, requiredPoint)
+        firstPoint.Create(0, 999999, Me.m_RailData.GaugeLine1 + Me.m_RailData.GaugeLine2 - Me.m_RailData.Height / 2)
+        firstPoint.TransformBy(rp.Matrix3d)
+        Dim railAxis As New Axis(rp.YAxis, firstPoint)
         Dim hitPoint As New Point3d
-        If Not railAxis.IntersectWithBeam(requiredReferencePoint, hitPoint, eBodyContext.eNormal, True, False) Then
+        If Not railAxis.IntersectWithBeam(firstMember, hitPoint, eBodyContext.eNormal, True, False) Then
             Throw New CancelRuleException
         End If
         ' The second ray starts from the first rail's hit point, so both strut ends share one line
         ' parallel to rp.YAxis.
-        requiredPoint.setFrom(hitPoint)
-        If Not (New Axis(rp.YAxis, requiredPoint)).IntersectWithBeam(gapReferencePoint, hitPoint, eBodyContext.eNormal, True, False) Then
+        firstPoint.setFrom(hitPoint)
+        If Not (New Axis(rp.YAxis, firstPoint)).IntersectWithBeam(secondMember, hitPoint, eBodyContext.eNormal, True, False) Then
             Throw New CancelRuleException
         End If
-        gapPoint.setFrom(hitPoint)
+        secondPoint.setFrom(hitPoint)
         dummyvec.setFrom(rp.ZAxis)
         dummyvec.Normalize()
         ' Both ends drop by half GaugeLine2 along Z, for example 30 when GaugeLine2 is 60.
         dummyvec.Multiply(Me.m_RailData.GaugeLine2 / -2)
-        requiredPoint.Add(dummyvec)
-        gapPoint.Add(dummyvec)
+        firstPoint.Add(dummyvec)
+        secondPoint.Add(dummyvec)
 
         Dim rpPoint As New Point3d
         Dim rpo As New Point3d
         Dim insdata As New CS3d
-        rpPoint.setFrom(requiredPoint)
+        rpPoint.setFrom(firstPoint)
         dummyvec.setFrom(rp.ZAxis)
         dummyvec.Normalize()
-        ' Example: -30 - 40 + 170 = 100 along Z from requiredPoint, with the same rail data as
+        ' Example: -30 - 40 + 170 = 100 along Z from firstPoint, with the same rail data as
         ' above.
         dummyvec.Multiply(Me.m_RailData.GaugeLine2 / -2 - Me.m_RailData.GaugeLine1 + Me.m_RailData.Height)
         rpPoint.Add(dummyvec)
         Dim dd As New planeClass
-        dd.CreateFromPointAndNormal(gapPoint, rp.YAxis)
+        dd.CreateFromPointAndNormal(secondPoint, rp.YAxis)
         rpo.setFrom(rpPoint)
-        ' Projecting onto the plane through gapPoint, normal to Y, keeps the strut parallel to
+        ' Projecting onto the plane through secondPoint, normal to Y, keeps the strut parallel to
         ' rp.YAxis.
         rpo.orthoProject(dd)
         insdata.setFrom(rp)
@@ -132,7 +132,7 @@ Partial Public Class TalvedexVRatColumn
             ASBaseLibrary.RoofAntiSagBase1.EnableBeamAttributes(Me.m_HCSRole)
             strutRole = Me.m_HCSRole
         End If
-        ' Start and end swap with handing, so the end on requiredReferencePoint is eBEFrom
+        ' Start and end swap with handing, so the end on firstMember is eBEFrom
         ' normally and eBETo when handed. The flange shifts and shortenings below rely on this
         ' pairing.
         If VRatColumnChangeHanding Then
@@ -175,16 +175,16 @@ Partial Public Class TalvedexVRatColumn
         dummyvec.Multiply((-1))
 
         'intersect the beam with the CS at the rail at back of rail lip nearest to the column
-        dd.CreateFromPointAndNormal(requiredReferencePoint.getSysCSMid.Origin, m_SystemCS.XAxis)
-        dummypoint.setFrom(gapPoint)
+        dd.CreateFromPointAndNormal(firstMember.getSysCSMid.Origin, m_SystemCS.XAxis)
+        dummypoint.setFrom(secondPoint)
         dummypoint.orthoProject(dd)
-        If Not (New Axis(dummyvec, dummypoint)).IntersectWithBeam(requiredReferencePoint, drr, eBodyContext.eTwinGeometry, True, False) Then
+        If Not (New Axis(dummyvec, dummypoint)).IntersectWithBeam(firstMember, drr, eBodyContext.eTwinGeometry, True, False) Then
             Throw New CancelRuleException
         End If
 
         'project the end point to the rail back face
-        dd.CreateFromPointAndNormal(gapPoint, m_SystemCS.XAxis)
-        ' Projecting back to gapPoint's X plane keeps the cut point on the strut's own line.
+        dd.CreateFromPointAndNormal(secondPoint, m_SystemCS.XAxis)
+        ' Projecting back to secondPoint's X plane keeps the cut point on the strut's own line.
         drr.orthoProject(dd)
 
         'set the point back by the offset
@@ -195,19 +195,19 @@ Partial Public Class TalvedexVRatColumn
         drr.Add(dummyvec)
 
         If IsEavesStrut Then
-            ' The eaves end is cut at gapPoint itself, with no twin-geometry hit on the eaves
+            ' The eaves end is cut at secondPoint itself, with no twin-geometry hit on the eaves
             ' beam.
-            DR.setFrom(gapPoint)
+            DR.setFrom(secondPoint)
         Else
-            dd.CreateFromPointAndNormal(gapReferencePoint.getSysCSMid.Origin, m_SystemCS.XAxis)
-            dummypoint.setFrom(requiredPoint)
+            dd.CreateFromPointAndNormal(secondMember.getSysCSMid.Origin, m_SystemCS.XAxis)
+            dummypoint.setFrom(firstPoint)
             dummypoint.orthoProject(dd)
 
-            If Not (New Axis(m_SystemCS.YAxis, dummypoint)).IntersectWithBeam(gapReferencePoint, DR, eBodyContext.eTwinGeometry, True, False) Then
+            If Not (New Axis(m_SystemCS.YAxis, dummypoint)).IntersectWithBeam(secondMember, DR, eBodyContext.eTwinGeometry, True, False) Then
                 Throw New CancelRuleException
             End If
 
-            dd.CreateFromPointAndNormal(requiredPoint, m_SystemCS.XAxis)
+            dd.CreateFromPointAndNormal(firstPoint, m_SystemCS.XAxis)
 
             DR.orthoProject(dd)
         End If
@@ -221,18 +221,18 @@ Partial Public Class TalvedexVRatColumn
         If VRatColumnChangeHanding Then
             ' Example of the flange limit: 170 - (30 + 40) - 5 = 95. When the check fails, that
             ' strut end moves by the rail thickness along Y. The two rails use opposite signs.
-            If Not CheckRailFlange(rp, requiredReferencePoint, gapPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
+            If Not CheckRailFlange(rp, firstMember, secondPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
                 dummyvec.setFrom(m_SystemCS.YAxis)
                 dummyvec.Normalize()
-                dummyvec.Multiply(-ASBaseLibrary.SideAntiSagBase2.GetRailThickness(requiredReferencePoint, m_ManufacturerName))
+                dummyvec.Multiply(-ASBaseLibrary.SideAntiSagBase2.GetRailThickness(firstMember, m_ManufacturerName))
                 dummypoint.setFrom(strutBeam.EndPoint)
                 dummypoint.Add(dummyvec)
                 strutBeam.EndPoint = dummypoint
             End If
-            If Not CheckRailFlange(rp, gapReferencePoint, requiredPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
+            If Not CheckRailFlange(rp, secondMember, firstPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
                 dummyvec.setFrom(m_SystemCS.YAxis)
                 dummyvec.Normalize()
-                dummyvec.Multiply(ASBaseLibrary.SideAntiSagBase2.GetRailThickness(gapReferencePoint, m_ManufacturerName))
+                dummyvec.Multiply(ASBaseLibrary.SideAntiSagBase2.GetRailThickness(secondMember, m_ManufacturerName))
                 dummypoint.setFrom(strutBeam.StartPoint)
                 dummypoint.Add(dummyvec)
                 strutBeam.StartPoint = dummypoint
@@ -247,18 +247,18 @@ Partial Public Class TalvedexVRatColumn
             BeamShortening = (strutBeam.addBeamShortening(eBeamEnd.eBEFrom, dd))
             m_ResultObjects.Add(BeamShortening)
         Else
-            If Not CheckRailFlange(rp, requiredReferencePoint, gapPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
+            If Not CheckRailFlange(rp, firstMember, secondPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
                 dummyvec.setFrom(m_SystemCS.YAxis)
                 dummyvec.Normalize()
-                dummyvec.Multiply(-ASBaseLibrary.SideAntiSagBase2.GetRailThickness(requiredReferencePoint, m_ManufacturerName))
+                dummyvec.Multiply(-ASBaseLibrary.SideAntiSagBase2.GetRailThickness(firstMember, m_ManufacturerName))
                 dummypoint.setFrom(strutBeam.StartPoint)
                 dummypoint.Add(dummyvec)
                 strutBeam.StartPoint = dummypoint
             End If
-            If Not CheckRailFlange(rp, gapReferencePoint, requiredPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
+            If Not CheckRailFlange(rp, secondMember, firstPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
                 dummyvec.setFrom(m_SystemCS.YAxis)
                 dummyvec.Normalize()
-                dummyvec.Multiply(ASBaseLibrary.SideAntiSagBase2.GetRailThickness(gapReferencePoint, m_ManufacturerName))
+                dummyvec.Multiply(ASBaseLibrary.SideAntiSagBase2.GetRailThickness(secondMember, m_ManufacturerName))
                 dummypoint.setFrom(strutBeam.EndPoint)
                 dummypoint.Add(dummyvec)
                 strutBeam.EndPoint = dummypoint
