@@ -109,12 +109,12 @@ Partial Public Class TalvedexVRatColumn
         ' above.
         dummyvec.Multiply(Me.m_RailData.GaugeLine2 / -2 - Me.m_RailData.GaugeLine1 + Me.m_RailData.Height)
         rpPoint.Add(dummyvec)
-        Dim dd As New planeClass
-        dd.CreateFromPointAndNormal(secondPoint, rp.YAxis)
+        Dim plane3d As New planeClass
+        plane3d.CreateFromPointAndNormal(secondPoint, rp.YAxis)
         rpo.setFrom(rpPoint)
         ' Projecting onto the plane through secondPoint, normal to Y, keeps the strut parallel to
         ' rp.YAxis.
-        rpo.orthoProject(dd)
+        rpo.orthoProject(plane3d)
         insdata.setFrom(rp)
         insdata.RotateCSAroundZ(Math.PI / 2)
 
@@ -168,54 +168,54 @@ Partial Public Class TalvedexVRatColumn
         m_ResultObjects.Add(strutBeam)
 
         Dim BeamShortening As AstSTEELAUTOMATIONLib.BeamShortening
-        Dim drr As New Point3d
-        Dim DR As New Point3d
+        Dim firstCutPoint As New Point3d
+        Dim secondCutPoint As New Point3d
 
         dummyvec.setFrom(m_SystemCS.YAxis)
         dummyvec.Multiply((-1))
 
         'intersect the beam with the CS at the rail at back of rail lip nearest to the column
-        dd.CreateFromPointAndNormal(firstMember.getSysCSMid.Origin, m_SystemCS.XAxis)
+        plane3d.CreateFromPointAndNormal(firstMember.getSysCSMid.Origin, m_SystemCS.XAxis)
         dummypoint.setFrom(secondPoint)
-        dummypoint.orthoProject(dd)
-        If Not (New Axis(dummyvec, dummypoint)).IntersectWithBeam(firstMember, drr, eBodyContext.eTwinGeometry, True, False) Then
+        dummypoint.orthoProject(plane3d)
+        If Not (New Axis(dummyvec, dummypoint)).IntersectWithBeam(firstMember, firstCutPoint, eBodyContext.eTwinGeometry, True, False) Then
             Throw New CancelRuleException
         End If
 
         'project the end point to the rail back face
-        dd.CreateFromPointAndNormal(secondPoint, m_SystemCS.XAxis)
+        plane3d.CreateFromPointAndNormal(secondPoint, m_SystemCS.XAxis)
         ' Projecting back to secondPoint's X plane keeps the cut point on the strut's own line.
-        drr.orthoProject(dd)
+        firstCutPoint.orthoProject(plane3d)
 
         'set the point back by the offset
         dummyvec.setFrom(m_SystemCS.YAxis)
         dummyvec.Normalize()
         dummyvec.Multiply(VRatColumnGap)
-        ' drr and DR are pulled by VRatColumnGap in opposite Y directions.
-        drr.Add(dummyvec)
+        ' firstCutPoint and secondCutPoint are pulled by VRatColumnGap in opposite Y directions.
+        firstCutPoint.Add(dummyvec)
 
         If IsEavesStrut Then
             ' The eaves end is cut at secondPoint itself, with no twin-geometry hit on the eaves
             ' beam.
-            DR.setFrom(secondPoint)
+            secondCutPoint.setFrom(secondPoint)
         Else
-            dd.CreateFromPointAndNormal(secondMember.getSysCSMid.Origin, m_SystemCS.XAxis)
+            plane3d.CreateFromPointAndNormal(secondMember.getSysCSMid.Origin, m_SystemCS.XAxis)
             dummypoint.setFrom(firstPoint)
-            dummypoint.orthoProject(dd)
+            dummypoint.orthoProject(plane3d)
 
-            If Not (New Axis(m_SystemCS.YAxis, dummypoint)).IntersectWithBeam(secondMember, DR, eBodyContext.eTwinGeometry, True, False) Then
+            If Not (New Axis(m_SystemCS.YAxis, dummypoint)).IntersectWithBeam(secondMember, secondCutPoint, eBodyContext.eTwinGeometry, True, False) Then
                 Throw New CancelRuleException
             End If
 
-            dd.CreateFromPointAndNormal(firstPoint, m_SystemCS.XAxis)
+            plane3d.CreateFromPointAndNormal(firstPoint, m_SystemCS.XAxis)
 
-            DR.orthoProject(dd)
+            secondCutPoint.orthoProject(plane3d)
         End If
 
         dummyvec.setFrom(m_SystemCS.YAxis)
         dummyvec.Normalize()
         dummyvec.Multiply(-VRatColumnGap)
-        DR.Add(dummyvec)
+        secondCutPoint.Add(dummyvec)
 
         'Check to see if any of the flanges needs to be cut back - only on one side
         If VRatColumnChangeHanding Then
@@ -238,13 +238,13 @@ Partial Public Class TalvedexVRatColumn
                 strutBeam.StartPoint = dummypoint
             End If
             ' End points are moved before the shortenings are added. The cut planes are normal to
-            ' rp.YAxis through drr and DR.
-            dd.CreateFromPointAndNormal(drr, rp.YAxis)
-            BeamShortening = (strutBeam.addBeamShortening(eBeamEnd.eBETo, dd))
+            ' rp.YAxis through firstCutPoint and secondCutPoint.
+            plane3d.CreateFromPointAndNormal(firstCutPoint, rp.YAxis)
+            BeamShortening = (strutBeam.addBeamShortening(eBeamEnd.eBETo, plane3d))
             m_ResultObjects.Add(BeamShortening)
 
-            dd.CreateFromPointAndNormal(DR, rp.YAxis)
-            BeamShortening = (strutBeam.addBeamShortening(eBeamEnd.eBEFrom, dd))
+            plane3d.CreateFromPointAndNormal(secondCutPoint, rp.YAxis)
+            BeamShortening = (strutBeam.addBeamShortening(eBeamEnd.eBEFrom, plane3d))
             m_ResultObjects.Add(BeamShortening)
         Else
             If Not CheckRailFlange(rp, firstMember, secondPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
@@ -263,12 +263,12 @@ Partial Public Class TalvedexVRatColumn
                 dummypoint.Add(dummyvec)
                 strutBeam.EndPoint = dummypoint
             End If
-            dd.CreateFromPointAndNormal(drr, rp.YAxis)
-            BeamShortening = (strutBeam.addBeamShortening(eBeamEnd.eBEFrom, dd))
+            plane3d.CreateFromPointAndNormal(firstCutPoint, rp.YAxis)
+            BeamShortening = (strutBeam.addBeamShortening(eBeamEnd.eBEFrom, plane3d))
             m_ResultObjects.Add(BeamShortening)
 
-            dd.CreateFromPointAndNormal(DR, rp.YAxis)
-            BeamShortening = (strutBeam.addBeamShortening(eBeamEnd.eBETo, dd))
+            plane3d.CreateFromPointAndNormal(secondCutPoint, rp.YAxis)
+            BeamShortening = (strutBeam.addBeamShortening(eBeamEnd.eBETo, plane3d))
             m_ResultObjects.Add(BeamShortening)
         End If
 
@@ -278,7 +278,7 @@ Partial Public Class TalvedexVRatColumn
         'Z is the vertical direction
         dummyvec.setFrom(m_SystemCS.Zaxis)
         ' The cleat sits where a vertical line through the strut's cut point meets the column.
-        If (New Axis(dummyvec, drr)).IntersectWithBeam(m_SupportingColumn, hitPoint, eBodyContext.eNormal, True, False) = False Then _
+        If (New Axis(dummyvec, firstCutPoint)).IntersectWithBeam(m_SupportingColumn, hitPoint, eBodyContext.eNormal, True, False) = False Then _
         Throw New CancelRuleException
         rpPoint.setFrom(hitPoint)
 
@@ -371,7 +371,7 @@ Partial Public Class TalvedexVRatColumn
 
         'holes in column
 
-        Dim rrr As Role = ConstructionHelpers.ConstructRole("Hole#11", eClassType.eIHole, False)
+        Dim holeRole As Role = ConstructionHelpers.ConstructRole("Hole#11", eClassType.eIHole, False)
         ' Both optional hole patterns share the role "Hole#11".
         If VRCCreateOppositeHolesOnColumn Then
             'offset the cs to drill through the column
@@ -385,14 +385,14 @@ Partial Public Class TalvedexVRatColumn
 
 
             'the normal hole
-            Dim HoleToSupportingColumn = Me.m_SupportingColumn.CreateHolePattern(rrr, eHoleType.eBHole, ePatternArranger.eRectangular, strutData.BoltDiameter + 2, 0, insdata)
+            Dim HoleToSupportingColumn = Me.m_SupportingColumn.CreateHolePattern(holeRole, eHoleType.eBHole, ePatternArranger.eRectangular, strutData.BoltDiameter + 2, 0, insdata)
             HoleToSupportingColumn.SetRectangularArrangerInfo(0, 60, 1, 2)
             m_ResultObjects.Add(HoleToSupportingColumn)
 
         End If
         'The second strut support ...similar to first but inverted relative to the yaxis
 
-        If Not (New Axis((m_SystemCS.ZAxis), DR)).IntersectWithBeam(m_SupportingColumn, hitPoint, eBodyContext.eNormal, True, False) Then _
+        If Not (New Axis((m_SystemCS.ZAxis), secondCutPoint)).IntersectWithBeam(m_SupportingColumn, hitPoint, eBodyContext.eNormal, True, False) Then _
         Throw New CancelRuleException
         rpPoint.setFrom(hitPoint)
 
@@ -484,7 +484,7 @@ Partial Public Class TalvedexVRatColumn
 
 
             'the normal hole
-            Dim HoleToSupportingColumn = Me.m_SupportingColumn.CreateHolePattern(rrr, eHoleType.eBHole, ePatternArranger.eRectangular, strutData.BoltDiameter + 2, 0, insdata)
+            Dim HoleToSupportingColumn = Me.m_SupportingColumn.CreateHolePattern(holeRole, eHoleType.eBHole, ePatternArranger.eRectangular, strutData.BoltDiameter + 2, 0, insdata)
             HoleToSupportingColumn.SetRectangularArrangerInfo(0, 60, 1, 2)
             m_ResultObjects.Add(HoleToSupportingColumn)
 
@@ -498,12 +498,12 @@ Partial Public Class TalvedexVRatColumn
         dummyvec.Multiply(chanForCleat.getProfType.getGeometricalData(1))
         dummypoint.Add(dummyvec)
 
-        Dim welldato1 As Point3d
-        welldato1 = New Point3d
-        welldato1.setFrom(dummypoint)
+        Dim weldPoint As Point3d
+        weldPoint = New Point3d
+        weldPoint.setFrom(dummypoint)
 
         Dim ofweld As AstSTEELAUTOMATIONLib.AstObjectsArr
-        Dim z3t As AstSTEELAUTOMATIONLib.Weld
+        Dim strutWeld As AstSTEELAUTOMATIONLib.Weld
 
         ' One weld connects the first cleat, the strut and the second cleat together.
         ofweld = ThisJoint.CreateObjectsArray()
@@ -512,22 +512,22 @@ Partial Public Class TalvedexVRatColumn
         ofweld.Add(secondChanForCleat)
 
         insdata.setFrom(rp)
-        insdata.Origin = welldato1
+        insdata.Origin = weldPoint
 
 
         ' The weld is created with the upper type and size, then both seams are set explicitly
         ' below.
-        z3t = ThisJoint.CreateWeld(m_WeldsRole, Me.UpperWeldType, Me.UpperWeldSize, welldato1, insdata)
+        strutWeld = ThisJoint.CreateWeld(m_WeldsRole, Me.UpperWeldType, Me.UpperWeldSize, weldPoint, insdata)
 
         ' Welds use Sequence1, while the bolts above use Sequence0.
-        z3t.AssemblyLocation = eAssembleLocation.eAssL_Sequence1
-        z3t.ChangeSeamType(eWeldSeam.eWeldSeamMainFirst, Me.UpperWeldType, Me.UpperWeldSurfaceShape, Me.UpperWeldPreparation, Me.UpperWeldSize, Me.LowerWeldDistanceFromUpper)
-        z3t.ChangeSeamType(eWeldSeam.eWeldSeamMainSecond, Me.LowerWeldType, Me.LowerWeldSurfaceShape, Me.LowerWeldPreparation, Me.LowerWeldSize, Me.LowerWeldDistanceFromUpper)
-        z3t.ChangeWeldInfos(Me.WeldSingleLength, Me.WeldContinuous, Me.WeldText)
+        strutWeld.AssemblyLocation = eAssembleLocation.eAssL_Sequence1
+        strutWeld.ChangeSeamType(eWeldSeam.eWeldSeamMainFirst, Me.UpperWeldType, Me.UpperWeldSurfaceShape, Me.UpperWeldPreparation, Me.UpperWeldSize, Me.LowerWeldDistanceFromUpper)
+        strutWeld.ChangeSeamType(eWeldSeam.eWeldSeamMainSecond, Me.LowerWeldType, Me.LowerWeldSurfaceShape, Me.LowerWeldPreparation, Me.LowerWeldSize, Me.LowerWeldDistanceFromUpper)
+        strutWeld.ChangeWeldInfos(Me.WeldSingleLength, Me.WeldContinuous, Me.WeldText)
 
-        z3t.Connect(ofweld, eAssembleLocation.eAssL_Sequence1)
+        strutWeld.Connect(ofweld, eAssembleLocation.eAssL_Sequence1)
 
-        m_ResultObjects.Add(z3t)
+        m_ResultObjects.Add(strutWeld)
 
 
     End Sub
