@@ -7,7 +7,7 @@ Imports Microsoft.VisualBasic.MyServices
 Partial Public Class TalvedexVRatColumn
     Inherits VCRAtColumnBase1
 
-#Region "Property"
+#Region "Nearest Bolt and Rail Flange"
 
     ''' <summary>
     ''' Returns the first bolt on tbeam whose origin lies within 1 unit of the wanted offset along
@@ -114,7 +114,7 @@ Partial Public Class TalvedexVRatColumn
     ''' </summary>
     Private Function CheckRailFlange(ByVal thisCS As CS3d, ByVal thisRail As StraightBeam, ByVal refPoint As Point3d, ByVal dist As Double, Optional ByVal EPS As Double = 3) As Boolean
         Dim DistInit As Double
-        Dim DistDead As Double
+        Dim DistShifted As Double
 
         Dim intersectionPoint As New Point3d
         Dim tempAxis As New Axis
@@ -137,9 +137,9 @@ Partial Public Class TalvedexVRatColumn
         tempAxis = New Axis(thisCS.YAxis, ptemp2)
         If Not tempAxis.IntersectWithBeam(thisRail, intersectionPoint) Then Return False
 
-        DistDead = ptemp2.DistanceTo(intersectionPoint)
+        DistShifted = ptemp2.DistanceTo(intersectionPoint)
 
-        If Math.Abs(DistInit - DistDead) < EPS Then
+        If Math.Abs(DistInit - DistShifted) < EPS Then
             CheckRailFlange = True
             Return True
         Else
