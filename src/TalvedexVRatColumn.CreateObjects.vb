@@ -45,7 +45,6 @@ Partial Public Class TalvedexVRatColumn : Inherits VCRAtColumnBase1
             CreateAllRoles()
             TalvedexVRCCreateObjects()
 
-            lResultColl = ThisJoint.CreateObjectsArray
             lResultColl = ThisJoint.InputObjects
 
             With Status
@@ -179,8 +178,6 @@ Partial Public Class TalvedexVRatColumn : Inherits VCRAtColumnBase1
         If (IsNumeric(lProfileCategory) AndAlso CType(lProfileCategory.ToString, String) = "-1") Then
             Throw New CancelRuleException("Support database not found for the selected cold rolled members")
         End If
-
-        lbeamkey = New String("")
 
         lbeamkey = objOdbcTablerc_stds.GetAt(5)
         lOffsetValue = objOdbcTablerc_stds.GetAt(9)

@@ -14,10 +14,6 @@ Partial Public Class TalvedexVRatColumn
     ''' <param name="IsEavesStrut"></param>
     Private Sub CreateFinPlateStrut(ByVal settingOut As Double, ByVal strutData As ColdRolledStrut,
                               Optional ByVal IsEavesStrut As Boolean = False)
-        Dim IsChangeHanding As Boolean = VRatColumnChangeHanding
-
-        'Last Side Rail
-        Dim currentCategory As AstObjectsArr = ThisJoint.CreateObjectsArray
 
         'Eaves strut
         Dim EavesStrut As StraightBeam

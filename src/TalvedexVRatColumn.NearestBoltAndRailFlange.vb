@@ -18,7 +18,7 @@ Partial Public Class TalvedexVRatColumn
         GetNearestBolt = Nothing
         Dim bolt_ As Bolt = Nothing
         Dim pt As New Point3d
-        Dim result As AstObjectsArr = ThisJoint.CreateObjectsArray
+        Dim result As AstObjectsArr
 
         result = tbeam.GetConnectedObjects
 
@@ -117,7 +117,7 @@ Partial Public Class TalvedexVRatColumn
         Dim DistShifted As Double
 
         Dim intersectionPoint As New Point3d
-        Dim tempAxis As New Axis
+        Dim tempAxis As Axis
         Dim ptemp2 As New Point3d
         Dim tvect As New Vector3d
 

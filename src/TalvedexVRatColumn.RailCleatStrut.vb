@@ -22,7 +22,7 @@ Partial Public Class TalvedexVRatColumn
         'INITIALIZATIONS
         Dim CleatThickness As Double = 0
         Dim RailCleatThickness As Double = 0
-        Dim lSelObjs As AstObjectsArr = ThisJoint.CreateObjectsArray
+        Dim lSelObjs As AstObjectsArr
         Dim lEavesBeam As StraightBeam
 
         Dim lSelfNumberOfRails As Integer
