@@ -98,7 +98,7 @@ Partial Public Class TalvedexVRatColumn : Inherits VCRAtColumnBase1
         Dim lReplace As String, lProfileCategory As Object, lbeamkey As String, lOffset As Double
         Dim lOffsetValue As String
 
-        If Left(CStr(m_RailData.StandardKEY), 10) = "Talvedex_C" Then
+        If Left(m_RailData.StandardKEY, 10) = "Talvedex_C" Then
             Me.IsCSection = True
         Else
             Me.IsCSection = False
@@ -175,7 +175,7 @@ Partial Public Class TalvedexVRatColumn : Inherits VCRAtColumnBase1
         lProfileCategory = objOdbcTablerc_stds.Search
 
         ' A search result of -1 means no standards row for this rail standard and face.
-        If (IsNumeric(lProfileCategory) AndAlso CType(lProfileCategory.ToString, String) = "-1") Then
+        If (IsNumeric(lProfileCategory) AndAlso lProfileCategory.ToString = "-1") Then
             Throw New CancelRuleException("Support database not found for the selected cold rolled members")
         End If
 
