@@ -95,7 +95,7 @@ Partial Public Class TalvedexVRatColumn : Inherits VCRAtColumnBase1
         Dim CHS_Profile_Size As Integer
         Dim lRails As Integer
         Dim lRailsColl As AstObjectsArr
-        Dim lReplace As String, lProfileCategory As Object, lbeamkey As String, lOffset As Double
+        Dim lApplication As String, lSearchResult As Object, lbeamkey As String, lOffset As Double
         Dim lOffsetValue As String
 
         If Left(m_RailData.StandardKEY, 10) = "Talvedex_C" Then
@@ -166,16 +166,16 @@ Partial Public Class TalvedexVRatColumn : Inherits VCRAtColumnBase1
         objOdbcTablerc_stds.SetCurrent("AstorRules.UK_SPT_CR_Accessories_Stds")
         ' The fixing face chooses which standard row is looked up for the strut section.
         If VRatColumnFixingFace = "Narrow" Then
-            lReplace = "vrc_HCS"
+            lApplication = "vrc_HCS"
         Else
-            lReplace = "vrc_PJR"
+            lApplication = "vrc_PJR"
         End If
         objOdbcTablerc_stds.AddSearchCriteria(1, CType(m_RailData.StandardKEY, Object))
-        objOdbcTablerc_stds.AddSearchCriteria(2, lReplace)
-        lProfileCategory = objOdbcTablerc_stds.Search
+        objOdbcTablerc_stds.AddSearchCriteria(2, lApplication)
+        lSearchResult = objOdbcTablerc_stds.Search
 
         ' A search result of -1 means no standards row for this rail standard and face.
-        If (IsNumeric(lProfileCategory) AndAlso lProfileCategory.ToString = "-1") Then
+        If (IsNumeric(lSearchResult) AndAlso lSearchResult.ToString = "-1") Then
             Throw New CancelRuleException("Support database not found for the selected cold rolled members")
         End If
 
