@@ -15,20 +15,20 @@ Partial Public Class TalvedexVRatColumn
     Private Sub CreateFinPlateStrut(ByVal settingOut As Double, ByVal strutData As ColdRolledStrut,
                               Optional ByVal IsEavesStrut As Boolean = False)
 
-        'Eaves strut
-        Dim EavesStrut As StraightBeam
+        'Eaves beam
+        Dim EavesBeam As StraightBeam
         ' Handing picks the eaves beam and the side rail set with its count. Everything below uses
         ' only these.
         Dim SideRails As AstObjectsArr
         Dim SideRailNumber As Integer
         If VRatColumnChangeHanding Then
             ' Rh Handing
-            EavesStrut = m_RightEavesBeam
+            EavesBeam = m_RightEavesBeam
             SideRails = m_RightSideRails
             SideRailNumber = NumberOfRightRails
         Else
             ' Lh Handing
-            EavesStrut = m_LeftEavesBeam
+            EavesBeam = m_LeftEavesBeam
             SideRails = m_LeftSideRails
             SideRailNumber = NumberOfLeftRails
         End If
@@ -64,17 +64,17 @@ Partial Public Class TalvedexVRatColumn
         SystemCS.Origin = point3d
 
         '2. Intersection of eaves/rail
-        Dim supportStrut1 As StraightBeam
-        Dim supportStrut2 As StraightBeam
+        Dim firstMember As StraightBeam
+        Dim secondMember As StraightBeam
         If IsEavesStrut Then
             ' For an eaves strut, the pair is the last side rail and the eaves beam. Otherwise it
             ' is rail m_RailCount and rail m_RailCount + 1, so both indexes must exist in
             ' SideRails.
-            supportStrut1 = SideRails.Item((SideRailNumber - 1))
-            supportStrut2 = EavesStrut
+            firstMember = SideRails.Item((SideRailNumber - 1))
+            secondMember = EavesBeam
         Else
-            supportStrut1 = SideRails.Item(m_RailCount)
-            supportStrut2 = SideRails.Item(m_RailCount + 1)
+            firstMember = SideRails.Item(m_RailCount)
+            secondMember = SideRails.Item(m_RailCount + 1)
         End If
 
         'For Xref checking - 
@@ -90,14 +90,14 @@ Partial Public Class TalvedexVRatColumn
 
         ' If the Y axis misses a rail, the rule cancels before any object is added to
         ' m_ResultObjects.
-        If axisY.IntersectWithBeam(supportStrut1, intpnt, eBodyContext.eBody) = False Then
+        If axisY.IntersectWithBeam(firstMember, intpnt, eBodyContext.eBody) = False Then
             Throw New CancelRuleException
         End If
         ipntA1.setFrom(intpnt)
 
         ' 2nd Strut intersection
         Dim axis2 As New Axis(SystemCS.YAxis, ipntA1)
-        If axis2.IntersectWithBeam(supportStrut2, intpnt, eBodyContext.eBody) = False Then
+        If axis2.IntersectWithBeam(secondMember, intpnt, eBodyContext.eBody) = False Then
             Throw New CancelRuleException
         End If
         ipntA2.setFrom(intpnt)
@@ -156,7 +156,7 @@ Partial Public Class TalvedexVRatColumn
         End If
 
         If VRatColumnChangeHanding Then
-            ' Right handing builds the strut from ipntB2 to ipntB1. So the supportStrut1 end is
+            ' Right handing builds the strut from ipntB2 to ipntB1. So the firstMember end is
             ' EndPoint here and StartPoint in the left branch, and every "Right" crank, trim and
             ' fin plate below follows that swap.
             columnStruts = ThisJoint.CreateStraightBeam(strutData.ClassName, strutData.SectionName, StructRole, ipntB2, ipntB1, csSTRB)
@@ -193,7 +193,7 @@ Partial Public Class TalvedexVRatColumn
         ' Crank of Strut
         Dim StrutCrankRight As Double = 0
         Dim StrutCrankLeft As Double = 0
-        Dim RailZedWidth As Double
+        Dim RailWebThickness As Double
         Dim trimTo As BeamShortening
         Dim arcRadius As Double = 25
         Dim rotationAngle As Double
@@ -211,11 +211,11 @@ Partial Public Class TalvedexVRatColumn
             ' If the check passes, the crank is just the gap. Otherwise it adds the rail's flange
             ' width and web thickness, and the strut end is pulled back by the web thickness
             ' before trimming.
-            If CheckRailFlange(SystemCS, supportStrut1, ipntA2, m_RailData.Height - (m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1) - 5, 3) = True Then
+            If CheckRailFlange(SystemCS, firstMember, ipntA2, m_RailData.Height - (m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1) - 5, 3) = True Then
                 StrutCrankRight = VRatColumnGap
             Else
                 ' Rail A Web Thickness
-                RailZedWidth = SideAntiSagBase2.GetRailThickness(supportStrut1, m_ManufacturerName)
+                RailWebThickness = SideAntiSagBase2.GetRailThickness(firstMember, m_ManufacturerName)
 
                 ' Rail A Web point
                 tmpPoint3d1.setFrom(ipntB1)
@@ -233,12 +233,12 @@ Partial Public Class TalvedexVRatColumn
                 tmpPoint3d1.Add(vector3d)
 
                 ' For example, flange 60, web 1.5 and gap 10 give a crank of 71.5.
-                StrutCrankRight = GetFlangeWidth(supportStrut1, tmpPoint3d1) + RailZedWidth + VRatColumnGap
+                StrutCrankRight = GetFlangeWidth(firstMember, tmpPoint3d1) + RailWebThickness + VRatColumnGap
 
                 'reset startpoint
                 tmpPoint3d1.setFrom(columnStruts.EndPoint)
                 vector3d.setFrom(SystemCS.YAxis)
-                vector3d.Multiply(-RailZedWidth)
+                vector3d.Multiply(-RailWebThickness)
                 tmpPoint3d1.Add(vector3d)
                 columnStruts.EndPoint = tmpPoint3d1
             End If
@@ -246,11 +246,11 @@ Partial Public Class TalvedexVRatColumn
             If IsEavesStrut Then
                 StrutCrankLeft = VRatColumnGap
             Else
-                If CheckRailFlange(SystemCS, supportStrut2, ipntA1, m_RailData.Height - (m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1) - 5, 3) = True Then
+                If CheckRailFlange(SystemCS, secondMember, ipntA1, m_RailData.Height - (m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1) - 5, 3) = True Then
                     StrutCrankLeft = VRatColumnGap
                 Else
                     ' Rail B Web Thickness
-                    RailZedWidth = SideAntiSagBase2.GetRailThickness(supportStrut2, m_ManufacturerName)
+                    RailWebThickness = SideAntiSagBase2.GetRailThickness(secondMember, m_ManufacturerName)
 
                     ' Rail B Web point
                     tmpPoint3d1.setFrom(ipntB1)
@@ -259,12 +259,12 @@ Partial Public Class TalvedexVRatColumn
                     vector3d.Multiply(-5)
                     tmpPoint3d1.Add(vector3d)
 
-                    StrutCrankLeft = GetFlangeWidth(supportStrut2, tmpPoint3d1) + RailZedWidth + VRatColumnGap
+                    StrutCrankLeft = GetFlangeWidth(secondMember, tmpPoint3d1) + RailWebThickness + VRatColumnGap
 
                     'reset startpoint
                     tmpPoint3d1.setFrom(columnStruts.StartPoint)
                     vector3d.setFrom(SystemCS.YAxis)
-                    vector3d.Multiply(RailZedWidth)
+                    vector3d.Multiply(RailWebThickness)
                     tmpPoint3d1.Add(vector3d)
                     columnStruts.StartPoint = tmpPoint3d1
                 End If
@@ -303,7 +303,7 @@ Partial Public Class TalvedexVRatColumn
                 Dim notchOffsetRight As Double
                 ' This check is made with a different offset, -(GaugeLine2 / 2 + GaugeLine1 - 5),
                 ' from the crank check.
-                If CheckRailFlange(SystemCS, supportStrut1, ipntA2, -(m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1 - 5), 3) = False Then
+                If CheckRailFlange(SystemCS, firstMember, ipntA2, -(m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1 - 5), 3) = False Then
                     ' Notch
                     notchOffsetRight = strutData.Offset
                     notchDepthRight = strutData.CSRotation
@@ -339,7 +339,7 @@ Partial Public Class TalvedexVRatColumn
 
                 Dim notchDepthLeft As Double
                 Dim notchOffsetLeft As Double
-                If CheckRailFlange(SystemCS, supportStrut2, ipntA1, -(m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1 - 5), 3) = False Then
+                If CheckRailFlange(SystemCS, secondMember, ipntA1, -(m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1 - 5), 3) = False Then
                     ' Notch
                     notchOffsetLeft = strutData.Offset
                     notchDepthLeft = strutData.CSRotation
@@ -369,11 +369,11 @@ Partial Public Class TalvedexVRatColumn
             End If
 
         Else
-            If CheckRailFlange(SystemCS, supportStrut1, ipntA2, m_RailData.Height - (m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1) - 5, 3) = True Then
+            If CheckRailFlange(SystemCS, firstMember, ipntA2, m_RailData.Height - (m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1) - 5, 3) = True Then
                 StrutCrankRight = VRatColumnGap
             Else
                 ' Rail A Web Thickness
-                RailZedWidth = SideAntiSagBase2.GetRailThickness(supportStrut1, m_ManufacturerName)
+                RailWebThickness = SideAntiSagBase2.GetRailThickness(firstMember, m_ManufacturerName)
 
                 ' Rail A Web point
                 tmpPoint3d1.setFrom(ipntB1)
@@ -388,12 +388,12 @@ Partial Public Class TalvedexVRatColumn
                 vector3d.Multiply(-5)
                 tmpPoint3d1.Add(vector3d)
 
-                StrutCrankRight = GetFlangeWidth(supportStrut1, tmpPoint3d1) + RailZedWidth + VRatColumnGap
+                StrutCrankRight = GetFlangeWidth(firstMember, tmpPoint3d1) + RailWebThickness + VRatColumnGap
 
                 'reset startpoint
                 tmpPoint3d1.setFrom(columnStruts.StartPoint)
                 vector3d.setFrom(SystemCS.YAxis)
-                vector3d.Multiply(-RailZedWidth)
+                vector3d.Multiply(-RailWebThickness)
                 tmpPoint3d1.Add(vector3d)
                 columnStruts.StartPoint = tmpPoint3d1
             End If
@@ -401,11 +401,11 @@ Partial Public Class TalvedexVRatColumn
             If IsEavesStrut Then
                 StrutCrankLeft = VRatColumnGap
             Else
-                If CheckRailFlange(SystemCS, supportStrut2, ipntA1, m_RailData.Height - (m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1) - 5, 3) = True Then
+                If CheckRailFlange(SystemCS, secondMember, ipntA1, m_RailData.Height - (m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1) - 5, 3) = True Then
                     StrutCrankLeft = VRatColumnGap
                 Else
                     ' Rail B Web Thickness
-                    RailZedWidth = SideAntiSagBase2.GetRailThickness(supportStrut2, m_ManufacturerName)
+                    RailWebThickness = SideAntiSagBase2.GetRailThickness(secondMember, m_ManufacturerName)
 
                     ' Rail B Web point
                     tmpPoint3d1.setFrom(ipntB1)
@@ -414,12 +414,12 @@ Partial Public Class TalvedexVRatColumn
                     vector3d.Multiply(-5)
                     tmpPoint3d1.Add(vector3d)
 
-                    StrutCrankLeft = GetFlangeWidth(supportStrut2, tmpPoint3d1) + RailZedWidth + VRatColumnGap
+                    StrutCrankLeft = GetFlangeWidth(secondMember, tmpPoint3d1) + RailWebThickness + VRatColumnGap
 
                     'reset endpoint
                     tmpPoint3d1.setFrom(columnStruts.EndPoint)
                     vector3d.setFrom(SystemCS.YAxis)
-                    vector3d.Multiply(RailZedWidth)
+                    vector3d.Multiply(RailWebThickness)
                     tmpPoint3d1.Add(vector3d)
                     columnStruts.EndPoint = tmpPoint3d1
                 End If
@@ -455,7 +455,7 @@ Partial Public Class TalvedexVRatColumn
                     ' NOTCH / SQUARE
                     Dim notchDepth1 As Double
                     Dim notchOffset1 As Double
-                    If CheckRailFlange(SystemCS, supportStrut1, ipntA2, -(m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1 - 5), 3) = False Then
+                    If CheckRailFlange(SystemCS, firstMember, ipntA2, -(m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1 - 5), 3) = False Then
                         ' Notch
                         notchOffset1 = strutData.Offset
                         notchDepth1 = strutData.CSRotation
@@ -485,7 +485,7 @@ Partial Public Class TalvedexVRatColumn
 
                     Dim notchDepth2 As Double
                     Dim notchOffset2 As Double
-                    If CheckRailFlange(SystemCS, supportStrut2, ipntA1, -(m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1 - 5), 3) = False Then
+                    If CheckRailFlange(SystemCS, secondMember, ipntA1, -(m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1 - 5), 3) = False Then
                         ' Notch
                         notchOffset2 = strutData.Offset
                         notchDepth2 = strutData.CSRotation
@@ -529,7 +529,7 @@ Partial Public Class TalvedexVRatColumn
         ' Translation
         vector3d.setFrom(SystemCS.YAxis)
         vector3d.Normalize()
-        ' The bolt point sits the crank plus VRatColumnEndDistance in from the supportStrut1 end.
+        ' The bolt point sits the crank plus VRatColumnEndDistance in from the firstMember end.
         ' The other side applies the same distance in -Y.
         vector3d.Multiply(StrutCrankRight + VRatColumnEndDistance)
         tmpPoint3d1.Add(vector3d)
