@@ -66,17 +66,17 @@ Partial Public Class TalvedexVRatColumn
         lPoint.Add(lVector)
         lSideCS.Origin = lPoint
 
-        Dim lMemberSelPlane As StraightBeam
-        Dim lMemberSelSecondPlane As StraightBeam
+        Dim lFirstMember As StraightBeam
+        Dim lSecondMember As StraightBeam
         If IsEavesStrut Then
             ' An eaves strut runs from the last rail, at index NumberOfRails - 1, to the eaves
             ' beam. Other struts run from rail m_RailCount to m_RailCount + 1, so m_RailCount + 1
             ' must be a valid index in lSelObjs.
-            lMemberSelPlane = lSelObjs(lSelfNumberOfRails - 1)
-            lMemberSelSecondPlane = lEavesBeam
+            lFirstMember = lSelObjs(lSelfNumberOfRails - 1)
+            lSecondMember = lEavesBeam
         Else
-            lMemberSelPlane = lSelObjs(Me.m_RailCount)
-            lMemberSelSecondPlane = lSelObjs(Me.m_RailCount + 1)
+            lFirstMember = lSelObjs(Me.m_RailCount)
+            lSecondMember = lSelObjs(Me.m_RailCount + 1)
         End If
         Dim cleatRDEndPoint As Point3d = New Point3dClass
         Dim cleatRDSecondPoint As Point3d = New Point3dClass
@@ -90,15 +90,15 @@ Partial Public Class TalvedexVRatColumn
         Dim lCleatRDStartPoint As Point3d = New Point3dClass
         ' Both intersections must succeed. CancelRuleException is thrown before any role, cleat,
         ' bolt or strut is created, so a failed lookup leaves nothing half built.
-        If Not lAxis.IntersectWithBeam(lMemberSelPlane, lCleatRDStartPoint, eBodyContext.eBodyUncut, True, False) Then
+        If Not lAxis.IntersectWithBeam(lFirstMember, lCleatRDStartPoint, eBodyContext.eBodyUncut, True, False) Then
             Throw New CancelRuleException
         End If
-        ' The first hit on lMemberSelPlane becomes the base of a second axis along the same Y
-        ' direction, so the second point lies on lMemberSelSecondPlane directly opposite the
+        ' The first hit on lFirstMember becomes the base of a second axis along the same Y
+        ' direction, so the second point lies on lSecondMember directly opposite the
         ' first. The two cleat reference points therefore share X and Z and differ only along side
         ' Y.
         cleatRDEndPoint.setFrom(lCleatRDStartPoint)
-        If Not (New ASBaseLibrary.Axis(lSideCS.YAxis, cleatRDEndPoint)).IntersectWithBeam(lMemberSelSecondPlane, lCleatRDStartPoint, eBodyContext.eBodyUncut, True, False) Then
+        If Not (New ASBaseLibrary.Axis(lSideCS.YAxis, cleatRDEndPoint)).IntersectWithBeam(lSecondMember, lCleatRDStartPoint, eBodyContext.eBodyUncut, True, False) Then
             Throw New CancelRuleException
         End If
         cleatRDSecondPoint.setFrom(lCleatRDStartPoint)
@@ -130,7 +130,7 @@ Partial Public Class TalvedexVRatColumn
 
         ' RailCleat3 is used only when CheckRailFlange accepts the first member with a margin of
         ' 10. Otherwise the general cleat from strutData.Cleat is built in the Else branch.
-        If Me.VRatColumnFixingMethod = "RailCleat3" AndAlso CheckRailFlange(lSideCS, lMemberSelPlane, cleatRDSecondPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 10, 3) Then
+        If Me.VRatColumnFixingMethod = "RailCleat3" AndAlso CheckRailFlange(lSideCS, lFirstMember, cleatRDSecondPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 10, 3) Then
             lTempPoint.setFrom(cleatRDEndPoint)
             lVector.setFrom(Me.m_SystemCS.ZAxis)
             lVector.Normalize()
@@ -172,7 +172,7 @@ Partial Public Class TalvedexVRatColumn
             ' bolt and the other through its last argument. Either may be Nothing.
             ' Where a side has no rail at this index, the strut's own rail stands in for the left one and
             ' the right one is left out.
-            lFixingBolt2 = GetNearestBolt(If(Me.m_RailCount < Me.NumberOfLeftRails, Me.m_LeftSideRails(Me.m_RailCount), lMemberSelPlane), strutData.HolesPitch_X / 2, Nothing, True, If(Me.m_RailCount < Me.NumberOfRightRails, Me.m_RightSideRails(Me.m_RailCount), Nothing), lFixingBolt1)
+            lFixingBolt2 = GetNearestBolt(If(Me.m_RailCount < Me.NumberOfLeftRails, Me.m_LeftSideRails(Me.m_RailCount), lFirstMember), strutData.HolesPitch_X / 2, Nothing, True, If(Me.m_RailCount < Me.NumberOfRightRails, Me.m_RightSideRails(Me.m_RailCount), Nothing), lFixingBolt1)
             If Not lFixingBolt2 Is Nothing OrElse Not lFixingBolt1 Is Nothing Then
                 Dim IsSlot As Boolean
                 Dim IsCleat As Boolean
@@ -313,7 +313,7 @@ Partial Public Class TalvedexVRatColumn
             ' by any later call that reaches the same index, and the second side stores its bolt
             ' under m_RailCount + 1 at 628.
             If Me.m_StrutFixingBolts(Me.m_RailCount) Is Nothing Then
-                lFixingBolt2 = Me.GetNearestBolt(lMemberSelPlane, strutData.HolesPitch_X / 2, cleatRDEndPoint, False, Nothing, Nothing)
+                lFixingBolt2 = Me.GetNearestBolt(lFirstMember, strutData.HolesPitch_X / 2, cleatRDEndPoint, False, Nothing, Nothing)
             Else
                 lFixingBolt2 = Me.m_StrutFixingBolts(Me.m_RailCount)
             End If
@@ -492,7 +492,7 @@ Partial Public Class TalvedexVRatColumn
             End If
             Me.m_ResultObjects.Add(lLeftStrutEndCleat)
             Me.m_ResultObjects.Add(lFixingBolt3)
-        ElseIf Me.VRatColumnFixingMethod = "RailCleat3" AndAlso CheckRailFlange(lSideCS, lMemberSelSecondPlane, cleatRDEndPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 10, 3) Then
+        ElseIf Me.VRatColumnFixingMethod = "RailCleat3" AndAlso CheckRailFlange(lSideCS, lSecondMember, cleatRDEndPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 10, 3) Then
             lTempPoint.setFrom(cleatRDSecondPoint)
             lVector.setFrom(Me.m_SystemCS.ZAxis)
             lVector.Normalize()
@@ -522,7 +522,7 @@ Partial Public Class TalvedexVRatColumn
                 lLeftStrutEndCleat.ItemNumber = StrutEndCleatCommodity
             End If
             lFixingBolt4 = Nothing
-            lFixingBolt3 = GetNearestBolt(If(Me.m_RailCount + 1 < Me.NumberOfLeftRails, Me.m_LeftSideRails(Me.m_RailCount + 1), lMemberSelSecondPlane), strutData.HolesPitch_X / 2, Nothing, True, If(Me.m_RailCount + 1 < Me.NumberOfRightRails, Me.m_RightSideRails(Me.m_RailCount + 1), Nothing), lFixingBolt4)
+            lFixingBolt3 = GetNearestBolt(If(Me.m_RailCount + 1 < Me.NumberOfLeftRails, Me.m_LeftSideRails(Me.m_RailCount + 1), lSecondMember), strutData.HolesPitch_X / 2, Nothing, True, If(Me.m_RailCount + 1 < Me.NumberOfRightRails, Me.m_RightSideRails(Me.m_RailCount + 1), Nothing), lFixingBolt4)
             If Not lFixingBolt3 Is Nothing OrElse Not lFixingBolt4 Is Nothing Then
                 Dim IsSlot As Boolean
                 Dim IsCleat As Boolean
@@ -649,14 +649,14 @@ Partial Public Class TalvedexVRatColumn
             lIntCS.setFrom(lSideCS)
             lIntCS.RotateCSAroundX(Math.PI / 2)
             lIntCS.Origin = cleatRDSecondPoint
-            If Not CheckRailFlange(lSideCS, lMemberSelSecondPlane, cleatRDEndPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
+            If Not CheckRailFlange(lSideCS, lSecondMember, cleatRDEndPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
                 lIntCS.RotateCSAroundY(Math.PI)
             End If
 
             If Not Me.m_StrutFixingBolts(Me.m_RailCount + 1) Is Nothing Then
                 lFixingBolt3 = Me.m_StrutFixingBolts(Me.m_RailCount + 1)
             Else
-                lFixingBolt3 = Me.GetNearestBolt(lMemberSelSecondPlane, strutData.HolesPitch_X / 2, cleatRDSecondPoint, False, Nothing, Nothing)
+                lFixingBolt3 = Me.GetNearestBolt(lSecondMember, strutData.HolesPitch_X / 2, cleatRDSecondPoint, False, Nothing, Nothing)
             End If
 
             If Not lFixingBolt3 Is Nothing Then
@@ -787,7 +787,7 @@ Partial Public Class TalvedexVRatColumn
         Me.m_ResultObjects.Add(lStrut)
 
         Dim lPossibleShorteningLenght As Double
-        Dim lRailCleatThickness2 As Double
+        Dim lSecondShorteningLength As Double
         Dim lShortening As BeamShortening
         ' Handing swaps start and end when the strut is created. Here the first member's
         ' shortening goes on EndPoint and the second member's on StartPoint, the reverse of the
@@ -796,27 +796,27 @@ Partial Public Class TalvedexVRatColumn
             ' When the flange check passes, the end is cut back by Offset plus the cleat
             ' thickness. Otherwise EndGap is used instead, and the strut end is also pulled back
             ' along -Y by the rail thickness that SideAntiSagBase2 reports for this manufacturer.
-            If CheckRailFlange(lSideCS, lMemberSelPlane, cleatRDSecondPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
+            If CheckRailFlange(lSideCS, lFirstMember, cleatRDSecondPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
                 lPossibleShorteningLenght = strutData.Offset + RailCleatThickness
             Else
                 lPossibleShorteningLenght = strutData.EndGap + RailCleatThickness
                 lPoint.setFrom(lStrut.EndPoint)
                 lVector.setFrom(lSideCS.YAxis)
-                lVector.Multiply(-SideAntiSagBase2.GetRailThickness(lMemberSelPlane, Me.m_ManufacturerName))
+                lVector.Multiply(-SideAntiSagBase2.GetRailThickness(lFirstMember, Me.m_ManufacturerName))
                 lPoint.Add(lVector)
                 lStrut.EndPoint = lPoint
             End If
             ' An eaves strut's second end sits on the dropped cleat bolted to the eaves beam, so
             ' only Offset is used, with no rail cleat thickness added.
             If IsEavesStrut Then
-                lRailCleatThickness2 = strutData.Offset
-            ElseIf CheckRailFlange(lSideCS, lMemberSelSecondPlane, cleatRDEndPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
-                lRailCleatThickness2 = strutData.Offset + CleatThickness
+                lSecondShorteningLength = strutData.Offset
+            ElseIf CheckRailFlange(lSideCS, lSecondMember, cleatRDEndPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
+                lSecondShorteningLength = strutData.Offset + CleatThickness
             Else
-                lRailCleatThickness2 = strutData.EndGap + CleatThickness
+                lSecondShorteningLength = strutData.EndGap + CleatThickness
                 lPoint.setFrom(lStrut.StartPoint)
                 lVector.setFrom(lSideCS.YAxis)
-                lVector.Multiply(SideAntiSagBase2.GetRailThickness(lMemberSelSecondPlane, Me.m_ManufacturerName))
+                lVector.Multiply(SideAntiSagBase2.GetRailThickness(lSecondMember, Me.m_ManufacturerName))
                 lPoint.Add(lVector)
                 lStrut.StartPoint = lPoint
             End If
@@ -833,35 +833,35 @@ Partial Public Class TalvedexVRatColumn
             Else
                 lPoint.setFrom(lPoint2)
                 ' lVector still carries the side Y direction from the first cut. The second plane
-                ' sits lRailCleatThickness2 back from lPoint2 along -Y. For example, Offset 10 and
+                ' sits lSecondShorteningLength back from lPoint2 along -Y. For example, Offset 10 and
                 ' CleatThickness 3 put it 13 back.
                 lVector.Normalize()
-                lVector.Multiply(-lRailCleatThickness2)
+                lVector.Multiply(-lSecondShorteningLength)
                 lPoint.Add(lVector)
             End If
             lProjectionPlane.CreateFromPointAndNormal(lPoint, lSideCS.YAxis)
             lShortening = lStrut.addBeamShortening(eBeamEnd.eStartPoint, lProjectionPlane)
             Me.m_ResultObjects.Add(lShortening)
         Else
-            If CheckRailFlange(lSideCS, lMemberSelPlane, cleatRDSecondPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
+            If CheckRailFlange(lSideCS, lFirstMember, cleatRDSecondPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
                 lPossibleShorteningLenght = strutData.Offset + RailCleatThickness
             Else
                 lPossibleShorteningLenght = strutData.EndGap + RailCleatThickness
                 lPoint.setFrom(lStrut.StartPoint)
                 lVector.setFrom(lSideCS.YAxis)
-                lVector.Multiply(-SideAntiSagBase2.GetRailThickness(lMemberSelPlane, Me.m_ManufacturerName))
+                lVector.Multiply(-SideAntiSagBase2.GetRailThickness(lFirstMember, Me.m_ManufacturerName))
                 lPoint.Add(lVector)
                 lStrut.StartPoint = lPoint
             End If
             If IsEavesStrut Then
-                lRailCleatThickness2 = strutData.Offset
-            ElseIf CheckRailFlange(lSideCS, lMemberSelSecondPlane, cleatRDEndPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
-                lRailCleatThickness2 = strutData.Offset + CleatThickness
+                lSecondShorteningLength = strutData.Offset
+            ElseIf CheckRailFlange(lSideCS, lSecondMember, cleatRDEndPoint, Me.m_RailData.Height - (Me.m_RailData.GaugeLine2 / 2 + Me.m_RailData.GaugeLine1) - 5, 3) Then
+                lSecondShorteningLength = strutData.Offset + CleatThickness
             Else
-                lRailCleatThickness2 = strutData.EndGap + CleatThickness
+                lSecondShorteningLength = strutData.EndGap + CleatThickness
                 lPoint.setFrom(lStrut.EndPoint)
                 lVector.setFrom(lSideCS.YAxis)
-                lVector.Multiply(SideAntiSagBase2.GetRailThickness(lMemberSelSecondPlane, Me.m_ManufacturerName))
+                lVector.Multiply(SideAntiSagBase2.GetRailThickness(lSecondMember, Me.m_ManufacturerName))
                 lPoint.Add(lVector)
                 lStrut.EndPoint = lPoint
             End If
@@ -878,7 +878,7 @@ Partial Public Class TalvedexVRatColumn
             Else
                 lPoint.setFrom(lPoint2)
                 lVector.Normalize()
-                lVector.Multiply(-lRailCleatThickness2)
+                lVector.Multiply(-lSecondShorteningLength)
                 lPoint.Add(lVector)
             End If
             lProjectionPlane.CreateFromPointAndNormal(lPoint, lSideCS.YAxis)
