@@ -205,7 +205,7 @@ Partial Public Class TalvedexVRatColumn
         ' All notches of this strut share this one role.
         Dim notchRole As Role = ConstructionHelpers.ConstructRole("Not_Visible", eClassType.cltBeamMultiContourNotch)
         Dim notchSymmetrical As BeamMultiContourNotch
-        Dim svarAugPolygon3D As AugPolygon3d
+        Dim notchPolygon As AugPolygon3d
 
         If VRatColumnChangeHanding Then
             ' If the check passes, the crank is just the gap. Otherwise it adds the rail's flange
@@ -331,9 +331,9 @@ Partial Public Class TalvedexVRatColumn
                     polyGonPointArr.Add(tmpPoint3d4)
                     ' Repeating the first vertex closes the contour.
                     polyGonPointArr.Add(tmpPoint3d1)
-                    svarAugPolygon3D = New AugPolygon3dClass
-                    svarAugPolygon3D.AppendVertices(polyGonPointArr)
-                    notchSymmetrical = columnStruts.addBeamMultiContourNotch(notchRole, eBeamEnd.eEndPoint, svarAugPolygon3D)
+                    notchPolygon = New AugPolygon3dClass
+                    notchPolygon.AppendVertices(polyGonPointArr)
+                    notchSymmetrical = columnStruts.addBeamMultiContourNotch(notchRole, eBeamEnd.eEndPoint, notchPolygon)
                     m_ResultObjects.Add(notchSymmetrical)
                 End If
 
@@ -361,9 +361,9 @@ Partial Public Class TalvedexVRatColumn
                     tmpPoint3d4.TransformBy(csSTRB.Matrix3d)
                     polyGonPointArr.Add(tmpPoint3d4)
                     polyGonPointArr.Add(tmpPoint3d1)
-                    svarAugPolygon3D = New AugPolygon3dClass
-                    svarAugPolygon3D.AppendVertices(polyGonPointArr)
-                    notchSymmetrical = columnStruts.addBeamMultiContourNotch(notchRole, eBeamEnd.eStartPoint, svarAugPolygon3D)
+                    notchPolygon = New AugPolygon3dClass
+                    notchPolygon.AppendVertices(polyGonPointArr)
+                    notchSymmetrical = columnStruts.addBeamMultiContourNotch(notchRole, eBeamEnd.eStartPoint, notchPolygon)
                     m_ResultObjects.Add(notchSymmetrical)
                 End If
             End If
@@ -477,9 +477,9 @@ Partial Public Class TalvedexVRatColumn
                         tmpPoint3d4.TransformBy(csSTRB.Matrix3d)
                         polyGonPointArr.Add(tmpPoint3d4)
                         polyGonPointArr.Add(tmpPoint3d1)
-                        svarAugPolygon3D = New AugPolygon3dClass
-                        svarAugPolygon3D.AppendVertices(polyGonPointArr)
-                        notchSymmetrical = columnStruts.addBeamMultiContourNotch(notchRole, eBeamEnd.eStartPoint, svarAugPolygon3D)
+                        notchPolygon = New AugPolygon3dClass
+                        notchPolygon.AppendVertices(polyGonPointArr)
+                        notchSymmetrical = columnStruts.addBeamMultiContourNotch(notchRole, eBeamEnd.eStartPoint, notchPolygon)
                         m_ResultObjects.Add(notchSymmetrical)
                     End If
 
@@ -507,9 +507,9 @@ Partial Public Class TalvedexVRatColumn
                         tmpPoint3d4.TransformBy(csSTRB.Matrix3d)
                         polyGonPointArr.Add(tmpPoint3d4)
                         polyGonPointArr.Add(tmpPoint3d1)
-                        svarAugPolygon3D = New AugPolygon3dClass
-                        svarAugPolygon3D.AppendVertices(polyGonPointArr)
-                        notchSymmetrical = columnStruts.addBeamMultiContourNotch(notchRole, eBeamEnd.eEndPoint, svarAugPolygon3D)
+                        notchPolygon = New AugPolygon3dClass
+                        notchPolygon.AppendVertices(polyGonPointArr)
+                        notchSymmetrical = columnStruts.addBeamMultiContourNotch(notchRole, eBeamEnd.eEndPoint, notchPolygon)
                         m_ResultObjects.Add(notchSymmetrical)
                     End If
                 End If
