@@ -151,8 +151,8 @@ Partial Public Class TalvedexVRatColumn
             lVector.Multiply(-114)
             lPoint2.Add(lVector)
             lIntCS.setFrom(lSideCS)
-            ' The two RailCleat3 cleats are turned -90 and +90 degrees about side X, at 124 and
-            ' 443, so they face each other across the strut.
+            ' The two RailCleat3 cleats are turned -90 and +90 degrees about side X (this one and
+            ' the second side's below), so they face each other across the strut.
             lIntCS.RotateCSAroundX(Math.PI / -2)
             If Me.VRatColumnChangeHanding Then
                 lRightStrutEndCleat = ThisJoint.CreateStraightBeam(strutData.Cleat.ClassName, strutData.HoleType, Me.m_RightStrutEndCleatRole, lTempPoint, lPoint2, lIntCS)
@@ -205,7 +205,7 @@ Partial Public Class TalvedexVRatColumn
                 lVector.setFrom(Me.m_SystemCS.YAxis)
                 lVector.Normalize()
                 ' The first-side cleat moves along +Y by the resolved thickness, and the second
-                ' side at 487 moves along -Y. Each cleat therefore stands off past any existing
+                ' side's moves along -Y. Each cleat therefore stands off past any existing
                 ' rail cleat at its own end.
                 lVector.Multiply(RailCleatThickness)
                 lPoint.setFrom(lRightStrutEndCleat.StartPoint)
@@ -311,7 +311,7 @@ Partial Public Class TalvedexVRatColumn
 
             ' Bolts are cached per rail index in m_StrutFixingBolts. A bolt found once is reused
             ' by any later call that reaches the same index, and the second side stores its bolt
-            ' under m_RailCount + 1 at 628.
+            ' under m_RailCount + 1.
             If Me.m_StrutFixingBolts(Me.m_RailCount) Is Nothing Then
                 lFixingBolt2 = Me.GetNearestBolt(lFirstMember, strutData.HolesPitch_X / 2, cleatRDEndPoint, False, Nothing, Nothing)
             Else
@@ -462,7 +462,7 @@ Partial Public Class TalvedexVRatColumn
                 lBoltPoint.Add(lVector)
                 lIntCS.Origin = lBoltPoint
                 Dim lHole As Hole = lOppositeEavesBeam.CreateHolePattern(lHoleRole, eHoleType.eRoundHole, ePatternArranger.eRectangularArranger, strutData.BoltDiameter + 2, eBeamEnd.eNoBeamEnd, lIntCS)
-                ' The hole pattern uses the same arrangement values as the bolt created at 376, so
+                ' The hole pattern uses the same arrangement values as lFixingBolt3 above, so
                 ' the holes on the opposite eaves beam match the bolt pattern.
                 lHole.SetRectangularArrangerInfo(0, 40, 1, 2)
                 Me.m_ResultObjects.Add(lHole)
